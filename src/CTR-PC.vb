@@ -10,7 +10,7 @@ Partial Public Class CTR
 #Region " Windows Form Designer generated code "
 
 
-    Private Sub frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim lic As New SerialNET.License
         Dim formTitle As String
         Dim inputString As String
@@ -25,7 +25,7 @@ Partial Public Class CTR
 
 
         'Fix for Fix for strStartupPath weirdness (ReadWriteFile)
-        Dim codeBase As String = Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase
+        Dim codeBase As String = Reflection.Assembly.GetExecutingAssembly.Location
         ' The trailing backslash lets file names be appended straight onto stRootPath.
         stRootPath = System.IO.Path.GetDirectoryName(codeBase) & "\"
 

@@ -199,7 +199,7 @@ Partial Public Class CTR
     ''' On-line, each tick alternates S-meter reads with scan steps or frequency echoes. Off-line,
     ''' it only advances beacon scanning.
     ''' </summary>
-    Private Sub tmrPoll_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tmrPoll_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrPoll.Tick
         Try
             ' A running tmrTimeout means a reply is still awaited, so no new request goes out
             ' until it stops. An open keypad or edit panel also holds polling.
@@ -549,7 +549,7 @@ Partial Public Class CTR
     ''' This timer is one-shot. It stops itself and sets boTimeout, which reopens the polling gate
     ''' in tmrPoll_Tick.
     ''' </summary>
-    Private Sub tmrTimeout_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tmrTimeout_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrTimeout.Tick
         boTimeout = True
         tmrTimeout.Enabled = False          'is re-enabled when data is sent
         Exit Sub

@@ -575,7 +575,7 @@ Partial Public Class CTR
 
 #Region "Program Close"
 
-    Private Sub frmMain_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub frmMain_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 
 
         ' Exit is refused while either serial link is on-line, so a port is not disposed while the

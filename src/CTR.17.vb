@@ -13,6 +13,24 @@ Partial Public Class CTR
     Public inSliderRes As Int32
     Public inIcomAdrs As Byte
     Public boOnLine As Boolean
+    Public CTREditFlag As Boolean
+    Public ReentrantFlag As Boolean
+    Public boDelayTimeout As Boolean
+    Public boFreqModeToggleIcom As Boolean
+    Public boHoldPauseToggle As Boolean
+    Public boHoldPauseToggleIcom As Boolean
+    Public boControlsEnabled As Boolean
+    Public inMnuHardwarePTTBusy As Boolean
+    Public inMnuSoftwarePTTBusy As Boolean
+    Public inTmrSocRadioBusy As Boolean
+    Public inDemoCntr As Integer
+    Public inOldBand As Integer
+    Public inPTTTimeoutCntr As Integer
+    Public inPTTTimeoutMax As Integer
+    Public inSquelchCntr As Integer
+    Public inUnsquelched As Integer
+    Public thOldFreq As String
+    Public stVersion As String = "2.0"
     Public inYaesu100 As Int32
     Public inYaesu757 As Int32
     Public inYaesu817 As Int32

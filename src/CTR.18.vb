@@ -12,6 +12,11 @@ Partial Public Class CTR : Inherits System.Windows.Forms.Form
     Dim vfoFreqB As ArrayList
     Dim vfoModeA As ArrayList
     Dim vfoModeB As ArrayList
+    Dim btnBarFreq As New ArrayList
+    Dim btnBarMode As New ArrayList
+    Dim btnBarTone As New ArrayList
+    Dim btnBarToneType As New ArrayList
+    Dim btnBarTxOffset As New ArrayList
     Dim socRadio As Socket
     Public regKey As String
     Public stRadioModel As String
@@ -19,6 +24,9 @@ Partial Public Class CTR : Inherits System.Windows.Forms.Form
     Public inMaxHistoryTimer As Integer
     Public inHistoryTimer As Integer
     Public inScanRange As Integer
+    Public inScanRangeEdit As Integer
+    Public stHostAdrs As String
+    Public stHostPort As String
     Public inScanList As Integer
     Public inScanListPriority As Integer
     Public inScanDXClstr As Integer

@@ -65,9 +65,9 @@ Partial Public Class CTR
                                 ' because the grid has no rows before then.
                                 inRow = Convert.ToInt32(stText)
                             Case 10
-                                BaudRate = Convert.ToInt32(stText)
+                                SerialPort.BaudRate = Convert.ToInt32(stText)
                             Case 11
-                                ComPort = Convert.ToInt32(stText)
+                                SerialPort.ComPort = Convert.ToInt32(stText)
                             Case 12
                                 inScanSpeed = Convert.ToInt32(stText)
                                 mnuScanSpeed.Text = "Scan Speed=" & inScanSpeed & " mS"

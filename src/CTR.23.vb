@@ -8,6 +8,7 @@ Partial Public Class CTR
 #Region "Declarations"
 
     Dim freqList As DataTable
+    Dim grdListStyle As New DataGridTableStyle
 
     Public boListModified As Boolean
 

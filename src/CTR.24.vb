@@ -5,6 +5,7 @@ Partial Public Class CTR
     Private beaconLoc As ArrayList
     Private beaconFreq As ArrayList
     Private inBeaconPtr As Int32
+    Private lnDemoBeaconTime As Long
 
     Private Sub SetScanMode(ByVal mode As Boolean)
 
@@ -602,7 +603,7 @@ GetOut:
         lstLog.Visible = True
     End Sub
 
-    Private Sub mnuPollSpeed_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuPollSpeed_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPollSpeed.Click
         Dim stPoll As String
         stPoll = CType(inPollSpeed, String)
         txtFreqInput.Text = Trim(stPoll)

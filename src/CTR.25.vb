@@ -155,6 +155,35 @@ Partial Public Class CTR
 
 #Region " Socket Connection to External Radio "
 
+    ''' <summary>
+    ''' The network counterpart of OpenComPort and CloseComPort: connects to stHostAdrs:stHostPort and
+    ''' starts tmrSocRadio, or stops it and closes the socket.
+    ''' </summary>
+    Private Sub RadioTCPIPConn(ByVal flag As Boolean)
+        If flag Then
+            RadioSocConnect(Trim(stHostAdrs), Convert.ToInt32(Trim(stHostPort)))
+            If socRadio IsNot Nothing AndAlso socRadio.Connected Then
+                tmrSocRadio.Enabled = True
+                SetCtrlState(True)
+                stDefaultNote = "On-line: " & Trim(stHostAdrs) & ":" & Trim(stHostPort)
+                lblNotes.Text = stDefaultNote
+            Else
+                SetCtrlState(False)
+            End If
+            stRxType = ""
+            tmrTimeout.Enabled = False
+        Else
+            tmrSocRadio.Enabled = False
+            If socRadio IsNot Nothing AndAlso socRadio.Connected Then
+                CloseRadio()
+                DisablePolling()
+                socRadio.Close()
+            End If
+            SetCtrlState(False)
+        End If
+        SaveIniFile()
+    End Sub
+
     Private Sub RadioSocConnect(ByVal server As String, ByVal port As Integer)
         Dim ipAddress As IPAddress
         Dim remoteEP As IPEndPoint
@@ -344,6 +373,28 @@ quickXit:
 
 #Region " Socket Connection to CW_Skimmer / DX Cluster "
 
+    ''' <summary>
+    ''' Connects to the address chosen in cboDXClstrAdrs (host or host:port, telnet port 23 by default)
+    ''' and starts tmrSocDX. A False flag, or True while connected, disconnects.
+    ''' </summary>
+    Private Sub DXClstrConn(ByVal flag As Boolean)
+        Dim stAdrs() As String = Split(Trim(cboDXClstrAdrs.Text), ":")
+        If flag And Not tmrSocDX.Enabled Then
+            If stAdrs.Length > 1 Then
+                DXSocConnect(stAdrs(0), Convert.ToInt32(stAdrs(1)))
+            Else
+                DXSocConnect(stAdrs(0), 23)
+            End If
+            If socDX IsNot Nothing AndAlso socDX.Connected Then tmrSocDX.Enabled = True
+        Else
+            tmrSocDX.Enabled = False
+            If socDX IsNot Nothing Then socDX.Close()
+        End If
+        btnDXClstrConn.Text = IIf(tmrSocDX.Enabled, "Disconnect", "Connect")
+        btnDXClstrTx.Enabled = tmrSocDX.Enabled
+        cboDXClstrAdrs.Enabled = Not tmrSocDX.Enabled
+    End Sub
+
     Private Sub DXSocConnect(ByVal server As String, ByVal port As Integer)
         Dim ipAddress As IPAddress
         Dim remoteEP As IPEndPoint
@@ -468,7 +519,7 @@ socXit:
     End Sub
 
 
-    Private Sub mnuDXClstrEditTxData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuDXClstrEditTxData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDXClstrEditTxData.Click
         Dim index As Integer
         Dim stResponse As String
 
@@ -485,7 +536,7 @@ socXit:
 
     End Sub
 
-    Private Sub mnuDXClstrAddTxData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuDXClstrAddTxData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDXClstrAddTxData.Click
         Dim stResponse As String
 
         ' Cancel gives an empty string, which adds nothing. A new item becomes the selection.
@@ -503,7 +554,7 @@ socXit:
 
     End Sub
 
-    Private Sub mnuDXClstrDelTxData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuDXClstrDelTxData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDXClstrDelTxData.Click
         Dim response As MsgBoxResult
         Dim index As Integer
         Dim stResponse As String

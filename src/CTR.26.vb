@@ -33,6 +33,7 @@ Partial Public Class CTR
 #Region "Form Declarations"
 
     Public stDXCall As String
+    Public stDXLogFileName As String
     Private boFlag1 As Boolean
     Private boFlag2 As Boolean
     ''' <summary>

@@ -211,7 +211,7 @@ Partial Public Class CTR
     End Sub
 
 
-    Private Sub mnuDXClstrAddAdrs_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuDXClstrAddAdrs_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDXClstrAddAdrs.Click
         Dim stRadioNumber As String = ""
 
         stRadioNumber = InputBox("Add a new DX Cluster address...", "New Address")

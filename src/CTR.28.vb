@@ -9,6 +9,7 @@ Partial Public Class CTR
 #End Region
 
     Dim logList As DataTable
+    Dim grdLogStyle As New DataGridTableStyle
     Public boLogModified As Boolean
     Public stLogFileName As String
     ''' <summary>

@@ -205,7 +205,7 @@ Partial Public Class CTR
     Private Sub mnuAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAbout.Click
         MsgBox("(c) 2005 by Pat Sample, N0CALL" & vbCr _
              & "All rights reserved" & vbCr & vbCr _
-             & "Visit www.vendor.example for additional information.", , "About CTR-PC")
+             & "Visit www.vendor.example for additional information.", , "About CTR-PC " & stVersion)
     End Sub
 
     Private Sub chkVFOMode_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkVFOMode.CheckStateChanged
@@ -553,6 +553,12 @@ Partial Public Class CTR
         DisableKeyPad()
         txtLogEditResult4.SelectAll()
     End Sub
+
+    Dim inScopeCntr As Integer
+    Dim inScopeSamples As Integer
+    Dim inScopeBusy As Boolean
+    Dim lgScopeCenterFreq As Long
+    Dim arScope As New ArrayList
 
     ''' <summary>
     ''' Does nothing unless the scope scan type is selected and no other call is already running.

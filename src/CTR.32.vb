@@ -121,7 +121,7 @@ Partial Public Class CTR
     End Sub
 
 
-    Private Sub CTR_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub CTR_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         SetDisplayWindows()
     End Sub
 

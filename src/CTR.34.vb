@@ -32,6 +32,25 @@ Partial Public Class CTR
 #Region "Keyer stuff"
 
     Public boKeyerComMode As Boolean
+    Public blnCWMsg As Boolean
+    Public blnbtnKeyerOnline As Boolean
+    Public stKeyM1 As String
+    Public stKeyM2 As String
+    Public stKeyM3 As String
+    Public stKeyM4 As String
+    Public stKeyM5 As String
+    Public stKeyM6 As String
+    Public stKeyCQ1 As String
+    Public stKeyCQ2 As String
+    Public stKeyCT1 As String
+    Public stKeyCT2 As String
+    Public stKeyTnx As String
+    Public stKeyRST As String
+    Public stKeyQTH As String
+    Public stKeyName As String
+    Public stKeyBrag As String
+    Public stKeyBk2U As String
+    Public stKeyRpt As String
 
 #End Region
 

@@ -59,6 +59,32 @@ Partial Public Class CTR
     Friend WithEvents MenuItem30 As System.Windows.Forms.MenuItem
     Friend WithEvents mnuKeyCQ1 As System.Windows.Forms.MenuItem
     Friend WithEvents mnuKeyCQ2 As System.Windows.Forms.MenuItem
+    Private components As System.ComponentModel.IContainer
+    Friend WithEvents mainMnu1 As System.Windows.Forms.MainMenu
+    Friend WithEvents mnuFile As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuCom As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem15 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuPollSpeed As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuDXClstrAdrs As System.Windows.Forms.ContextMenu
+    Friend WithEvents mnuDXClstrAddAdrs As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuTxData As System.Windows.Forms.ContextMenu
+    Friend WithEvents mnuDXClstrEditTxData As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuDXClstrAddTxData As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuDXClstrDelTxData As System.Windows.Forms.MenuItem
+    Friend WithEvents grdMem As System.Windows.Forms.DataGridTextBoxColumn
+    Friend WithEvents grdRxFreq As System.Windows.Forms.DataGridTextBoxColumn
+    Friend WithEvents grdRxMode As System.Windows.Forms.DataGridTextBoxColumn
+    Friend WithEvents grdShift As System.Windows.Forms.DataGridTextBoxColumn
+    Friend WithEvents grdTxShift As System.Windows.Forms.DataGridTextBoxColumn
+    Friend WithEvents grdTxMode As System.Windows.Forms.DataGridTextBoxColumn
+    Friend WithEvents grdCTCSS As System.Windows.Forms.DataGridTextBoxColumn
+    Friend WithEvents grdCode As System.Windows.Forms.DataGridTextBoxColumn
+    Friend WithEvents grdDisplay As System.Windows.Forms.DataGridTextBoxColumn
+    Friend WithEvents grdCol1 As System.Windows.Forms.DataGridTextBoxColumn
+    Friend WithEvents grdCol2 As System.Windows.Forms.DataGridTextBoxColumn
+    Friend WithEvents grdCol3 As System.Windows.Forms.DataGridTextBoxColumn
+    Friend WithEvents grdCol4 As System.Windows.Forms.DataGridTextBoxColumn
+    Friend WithEvents saveFileDialog As System.Windows.Forms.SaveFileDialog
 
 #End Region
 
