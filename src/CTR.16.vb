@@ -625,7 +625,7 @@ Partial Public Class CTR
 
     End Sub
 
-    Private Sub ChkFilesModified(ByVal fail As Boolean)
+    Private Sub ChkFilesModified(ByRef fail As Boolean)
         Dim response As MsgBoxResult
 
         fail = False

@@ -538,7 +538,7 @@ GetOut:
     Public inScanPause As Int32
     Public inSMtrThreshold As Int32
     Public stScanNote As String
-    Public stListFileName As String
+    Public stListFileName As String = ""
     Public stDefaultNote As String
 
     Private Sub SetScanNote(ByVal txt As String)

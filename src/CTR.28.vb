@@ -11,7 +11,7 @@ Partial Public Class CTR
     Dim logList As DataTable
     Dim grdLogStyle As New DataGridTableStyle
     Public boLogModified As Boolean
-    Public stLogFileName As String
+    Public stLogFileName As String = ""
     ''' <summary>
     ''' Copied into the power column of every new entry.
     ''' </summary>
