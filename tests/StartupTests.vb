@@ -27,15 +27,16 @@ Public Class StartupTests
     End Sub
 
     <Fact>
-    Public Sub SettingsSavedAreRestoredAndEachStartCountsADemoSession()
+    Public Sub ExitSavesTheSettingsTheNextStartRestoresAndCountsADemoSession()
         Dim f As CTR = StartForm()
         Item(Of ComboBox)(f, "cboRadio").SelectedIndex = f.inIcom
         f.SerialPort.ComPort = 7
         f.SerialPort.BaudRate = 4800
         f.inScanSpeed = 750
         Item(Of MenuItem)(f, "mnuShowLog").Checked = True
-        CallPrivate(f, "SaveIniFile")
-        CloseForm(f)
+        Item(Of MenuItem)(f, "mnuCtrlExit").PerformClick()
+        Assert.True(f.IsDisposed)
+        Assert.True(IO.File.Exists(RootPath & "CTR_ini.txt"))
 
         f = StartForm(freshIni:=False)
         Try
@@ -45,6 +46,50 @@ Public Class StartupTests
             Assert.Equal(750, f.inScanSpeed)
             Assert.True(Item(Of MenuItem)(f, "mnuShowLog").Checked)
             Assert.Equal(2, f.inDemoCntr)
+        Finally
+            CloseForm(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ListLogAndDXButtonsShowAndHideTheirWindows()
+        Dim f As CTR = StartForm()
+        Try
+            For Each pair In New String()() {New String() {"btnShowList", "gbxList"}, New String() {"btnShowLog", "gbxLog"}, New String() {"btnShowDX", "gbxDx"}}
+                Dim window As GroupBox = Item(Of GroupBox)(f, pair(1))
+                Dim before As Boolean = window.Visible
+                Item(Of Button)(f, pair(0)).PerformClick()
+                Assert.NotEqual(before, window.Visible)
+                Item(Of Button)(f, pair(0)).PerformClick()
+                Assert.Equal(before, window.Visible)
+            Next
+        Finally
+            CloseForm(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LockDisablesTheTuningControlsAndUnlockEnablesThem()
+        Dim f As CTR = StartForm()
+        Try
+            Dim lock As Button = Item(Of Button)(f, "btnLock")
+            lock.PerformClick()
+            Assert.Equal("Unlock", lock.Text)
+            Assert.False(Item(Of TextBox)(f, "txtFreq").Enabled)
+            Assert.False(Item(Of ComboBox)(f, "cboBand").Enabled)
+            lock.PerformClick()
+            Assert.True(Item(Of TextBox)(f, "txtFreq").Enabled)
+        Finally
+            CloseForm(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AboutShowsTheVersion()
+        Dim f As CTR = StartForm()
+        Try
+            Item(Of MenuItem)(f, "mnuAbout").PerformClick()
+            Assert.Contains("About CTR-PC " & f.stVersion, Prompts(Prompts.Count - 1))
         Finally
             CloseForm(f)
         End Try
