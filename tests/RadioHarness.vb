@@ -86,6 +86,18 @@ Public Module RadioHarness
         Assert.True(WaitFor(Function() Item(Of TextBox)(f, "txtFreq").Text.Trim() <> ""), "no frequency shown; stand-in said: " & radio.Log)
     End Sub
 
+    ''' <summary>Waits until the stand-in's last logged state holds each "name=value" given.</summary>
+    Public Sub AssertRadio(ByVal radio As StandInRadio, ByVal ParamArray parts() As String)
+        Assert.True(WaitFor(Function() Array.TrueForAll(parts, Function(p) (radio.State & " ").Contains(" " & p & " ") Or radio.State.Contains("[" & p & " ")), 3000), _
+                    "expected " & String.Join(" ", parts) & ", stand-in said:" & vbLf & radio.Log)
+    End Sub
+
+    ''' <summary>Waits until the form shows text in the named control.</summary>
+    Public Sub AssertShown(ByVal f As CTR_PC.CTR, ByVal name As String, ByVal text As String)
+        Dim c As Control = Item(Of Control)(f, name)
+        Assert.True(WaitFor(Function() c.Text = text, 3000), name & " shows """ & c.Text & """, not """ & text & """")
+    End Sub
+
     ''' <summary>Clicks Off-line if the form is on-line, then closes it.</summary>
     Public Sub Finish(ByVal f As CTR_PC.CTR)
         If f.boOnLine Then Item(Of Button)(f, "btnOnLine").PerformClick()

@@ -19,4 +19,85 @@ Public Class RadioTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub KenwoodFrequencyModeSMeterAndModelFollowTheRadio()
+        Using radio As New StandInRadio("kenwood", "--freq 7040000 --busy 7040000=12")
+            Dim f As CTR = StartForm()
+            Try
+                GoOnline(f, radio, f.inKen)
+                Assert.True(WaitFor(Function() Item(Of TextBox)(f, "txtFreq").Text = "   7.040.000"), Item(Of TextBox)(f, "txtFreq").Text & vbLf & radio.Log)
+                Assert.True(WaitFor(Function() Item(Of Label)(f, "lblSMtr").Text = "S9+30"), Item(Of Label)(f, "lblSMtr").Text & vbLf & radio.Log)
+                Assert.True(WaitFor(Function() Item(Of ComboBox)(f, "cboMode").Text = "USB"), Item(Of ComboBox)(f, "cboMode").Text)
+                Assert.Equal("CTR: TS-2000", Item(Of Label)(f, "lblName").Text)
+            Finally
+                Finish(f)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ElecraftFrequencyModeAndSMeterFollowTheRadio()
+        Using radio As New StandInRadio("elecraft", "--freq 3573000 --busy 3573000=5")
+            Dim f As CTR = StartForm()
+            Try
+                GoOnline(f, radio, f.inElecraft)
+                Assert.True(WaitFor(Function() Item(Of TextBox)(f, "txtFreq").Text = "   3.573.000"), Item(Of TextBox)(f, "txtFreq").Text & vbLf & radio.Log)
+                Assert.True(WaitFor(Function() Item(Of Label)(f, "lblSMtr").Text = "S5"), Item(Of Label)(f, "lblSMtr").Text & vbLf & radio.Log)
+                Assert.True(WaitFor(Function() Item(Of ComboBox)(f, "cboMode").Text = "USB"), Item(Of ComboBox)(f, "cboMode").Text)
+            Finally
+                Finish(f)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub YaesuFrequencyModeAndSMeterFollowTheRadio()
+        Using radio As New StandInRadio("yaesu", "--freq 145500000 --busy 145500000=7")
+            Dim f As CTR = StartForm()
+            Try
+                GoOnline(f, radio, f.inYaesu, f.inYaesu817)
+                Assert.True(WaitFor(Function() Item(Of TextBox)(f, "txtFreq").Text = " 145.500.000"), Item(Of TextBox)(f, "txtFreq").Text & vbLf & radio.Log)
+                Assert.True(WaitFor(Function() Item(Of Label)(f, "lblSMtr").Text = "S7"), Item(Of Label)(f, "lblSMtr").Text & vbLf & radio.Log)
+                Assert.True(WaitFor(Function() Item(Of ComboBox)(f, "cboMode").Text = "USB"), Item(Of ComboBox)(f, "cboMode").Text)
+            Finally
+                Finish(f)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TuningByKeypadSlidersCoarseBandSpreadBandAndModeReachesTheRadio()
+        Using radio As New StandInRadio("kenwood", "--freq 14074000")
+            Dim f As CTR = StartForm()
+            Try
+                GoOnline(f, radio, f.inKen)
+                TypeFrequency(f, "14.25")
+                AssertRadio(radio, "freq=14250000")
+                AssertShown(f, "txtFreq", "  14.250.000")
+                Item(Of VScrollBar)(f, "vsc1000").Value = -1
+                AssertRadio(radio, "freq=14251000")
+                Item(Of VScrollBar)(f, "vsc100k").Value = 1
+                AssertRadio(radio, "freq=14151000")
+                ' Coarse tuning: the band's low edge plus steps of the slider resolution (1 kHz).
+                Item(Of HScrollBar)(f, "hscCoarse").Value = 100
+                AssertRadio(radio, "freq=14100000")
+                AssertShown(f, "txtFreq", "  14.100.000")
+                ' Band spread centres the slider on the frequency; each step is then 1 Hz.
+                Item(Of CheckBox)(f, "chkBandSpread").CheckState = CheckState.Checked
+                Dim h As HScrollBar = Item(Of HScrollBar)(f, "hscCoarse")
+                h.Value = h.Maximum \ 2 + 10
+                AssertRadio(radio, "freq=14100010")
+                ' A band goes to that band's stored frequency and mode (40 m: 7.040 MHz LSB).
+                Item(Of ComboBox)(f, "cboBand").SelectedIndex = 7
+                AssertRadio(radio, "freq=7040000", "mode=1")
+                AssertShown(f, "txtFreq", "   7.040.000")
+                Item(Of ComboBox)(f, "cboMode").SelectedIndex = 2
+                AssertRadio(radio, "mode=3")
+                AssertShown(f, "cboMode", "CW")
+            Finally
+                Finish(f)
+            End Try
+        End Using
+    End Sub
+
 End Class
