@@ -266,4 +266,81 @@ Public Class FilesTests
         End Using
     End Sub
 
+    ' ---- Station log ----
+
+    Private Function AdiFile(ByVal dir As String, ByVal ParamArray records() As String) As String
+        Dim path As String = dir & "log.adi"
+        IO.File.WriteAllText(path, "Test log" & vbCrLf & "<EOH>" & vbCrLf & String.Join(vbCrLf, records) & vbCrLf)
+        Return path
+    End Function
+
+    Private Function Cell(ByVal f As CTR, ByVal row As Integer, ByVal col As Integer) As String
+        Return Rows(f, "logList")(row).Split("|"c)(col)
+    End Function
+
+    <Fact>
+    Public Sub LogAddEditAndDeleteThroughTheEditor()
+        Dim f As CTR = StartWithWindows()
+        Try
+            Menu(f, "mnuNewLog").PerformClick()
+            SelectRow(f, "grdLog", 0)
+            Menu(f, "mnuLogOpAdd").PerformClick()
+            Assert.True(Item(Of Panel)(f, "pnlEditLog").Visible)
+            Assert.Equal("59", Item(Of TextBox)(f, "TxtLogEditRSTS").Text)
+            Item(Of TextBox)(f, "txtLogEditCall").Text = "K1ABC"
+            Item(Of Button)(f, "btnLogEditOK").PerformClick()
+            Assert.False(Item(Of Panel)(f, "pnlEditLog").Visible)
+            Assert.Equal(1, Rows(f, "logList").Length)
+            Assert.Equal("K1ABC", Cell(f, 0, 1))
+            Assert.True(Item(Of Label)(f, "lblLogModified").Visible)
+            ' A second contact, with its name and QTH on the editor's QTH tab.
+            Menu(f, "mnuLogAdd").PerformClick()
+            Item(Of TabControl)(f, "tabLogEdit").SelectedTab = Item(Of TabPage)(f, "tabLogEditQTH")
+            Item(Of TextBox)(f, "txtLogEditCall").Text = "W2XYZ"
+            Item(Of TextBox)(f, "txtLogEditName").Text = "Ann"
+            Item(Of TextBox)(f, "txtLogEditQTH").Text = "Paris, FR"
+            Item(Of Button)(f, "btnLogEditOK").PerformClick()
+            Assert.Equal(New String() {"W2XYZ", "Ann", "Paris_ FR"}, {Cell(f, 1, 1), Cell(f, 1, 7), Cell(f, 1, 8)})
+            ' Double-click edits the current row.
+            SelectRow(f, "grdLog", 0)
+            CallPrivate(f, "grdLog_DoubleClick", f, EventArgs.Empty)
+            Assert.Equal("K1ABC", Item(Of TextBox)(f, "txtLogEditCall").Text)
+            Item(Of TabControl)(f, "tabLogEdit").SelectedTab = Item(Of TabPage)(f, "tabLogEditContest")
+            Item(Of TextBox)(f, "txtLogEditCntstID").Text = "ARRL-FD"
+            Item(Of Button)(f, "btnLogEditOK").PerformClick()
+            Assert.Equal("ARRL-FD", Cell(f, 0, 14))
+            ' Delete, from the right-click menu, after the question.
+            Answers.Enqueue("Yes")
+            Menu(f, "mnuLogOpDel").PerformClick()
+            Assert.Equal(1, Rows(f, "logList").Length)
+            Assert.Equal("W2XYZ", Cell(f, 0, 1))
+        Finally
+            CloseForm(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LogSavedAsAdifOpensAgainWithTheSameRows()
+        Dim dir As String = TempDir()
+        Dim f As CTR = StartWithWindows()
+        Try
+            WithFileDialog(AdiFile(dir, "<call:5>K1ABC<QSO_DATE:8>20260305<TIME_ON:6>142530<FREQ:6:N>14.074<MODE:3>FT8<NAME:3>Bob<QSL_SENT:1>Y<EOR>",
+                                   "<CALL:4>W2XY<QSO_DATE:8>20260306<TIME_ON:4>0910<COMMENTS:7>tnx QSO<EOR>"), "Open", Sub() Menu(f, "mnuOpenLog").PerformClick())
+            Dim opened() As String = Rows(f, "logList")
+            Assert.Equal("03/05/2026 14:25:30|K1ABC|14.074|FT8||||Bob|||Yes||||||||||", opened(0))
+            Assert.Equal(2, opened.Length)
+            Assert.Equal(dir & "log.adi", Item(Of Label)(f, "lblLogName").Text)
+            WithFileDialog(dir & "saved.adi", "Save", Sub() Menu(f, "mnuSaveLog").PerformClick())
+            Dim text As String = IO.File.ReadAllText(dir & "saved.adi")
+            Assert.Contains("<EOH>", text)
+            Assert.Contains("<QSO_DATE:8>20260305<TIME_ON:6>142530<CALL:5>K1ABC<FREQ:6>14.074<MODE:3>FT8<NAME:3>Bob<QSL_SENT:1>Y<EOR>", text)
+            Assert.False(Item(Of Label)(f, "lblLogModified").Visible)
+            Menu(f, "mnuNewLog").PerformClick()
+            WithFileDialog(dir & "saved.adi", "Open", Sub() Menu(f, "mnuOpenLog").PerformClick())
+            Assert.Equal(opened, Rows(f, "logList"))
+        Finally
+            CloseForm(f)
+        End Try
+    End Sub
+
 End Class
