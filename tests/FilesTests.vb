@@ -343,4 +343,150 @@ Public Class FilesTests
         End Try
     End Sub
 
+    ' ---- Rules ----
+
+    <Fact>
+    Public Sub CsvRulesQuotesFieldCountHeaderAndBlankLine()
+        Dim dir As String = TempDir()
+        Dim f As CTR = StartWithWindows()
+        Try
+            Dim path As String = dir & "q.csv"
+            IO.File.WriteAllText(path, """name"",""rxfreq"",""rxmode""" & vbLf & """Club"",""28.4"",""USB""" & vbLf & "Short,3.5" & vbLf &
+                                 "Long,1.8,CW,,,,,Freq,n,extra" & vbLf & vbLf & "After,7.1,LSB" & vbLf)
+            OpenList(f, path)
+            Assert.Equal(New String() {"1|Club|  28.400.000|USB||||||", "2|Short|   3.500.000|||||||", "3|Long|   1.800.000|CW|||||Freq|n"}, Rows(f, "freqList"))
+            ' A file whose header has no NAME near its start is refused and the list stays.
+            IO.File.WriteAllText(dir & "bad.csv", "Freq,Name" & vbLf & "7.1,X" & vbLf)
+            Prompts.Clear()
+            OpenList(f, dir & "bad.csv")
+            Assert.Contains("is not a valid CTR List file", String.Join(" ", Prompts))
+            Assert.Equal(3, Rows(f, "freqList").Length)
+            Assert.Equal(path, f.stListFileName)
+        Finally
+            CloseForm(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AdifRulesTagCaseLengthsQslAndUserTags()
+        Dim dir As String = TempDir()
+        Dim f As CTR = StartWithWindows()
+        Try
+            WithFileDialog(AdiFile(dir, "<call:4>G4AB <qsl_rcvd:1>y<QSL_SENT:1>N<GRIDSQUARE:4>IO91<band:3>20m<eor>", "<CALL:4>DL1X<GRIDSQUARE:4>JO62<SOTA_REF:8>G/LD-001"),
+                           "Open", Sub() Menu(f, "mnuOpenLog").PerformClick())
+            Dim r() As String = Rows(f, "logList")
+            Assert.Equal(2, r.Length)
+            ' The length counts the value's characters only: the space after G4AB is not read.
+            Assert.Equal(New String() {"G4AB", "No", "Yes", "20m", "IO91", ""}, {Cell(f, 0, 1), Cell(f, 0, 10), Cell(f, 0, 11), Cell(f, 0, 12), Cell(f, 0, 17), Cell(f, 0, 18)})
+            ' Unknown tags take the user tag boxes in order; a record without <EOR> at the end is read.
+            Assert.Equal("GRIDSQUARE", Item(Of TextBox)(f, "txtLogEditTag1").Text)
+            Assert.Equal("SOTA_REF", Item(Of TextBox)(f, "txtLogEditTag2").Text)
+            Assert.Equal(New String() {"DL1X", "JO62", "G/LD-001"}, {Cell(f, 1, 1), Cell(f, 1, 17), Cell(f, 1, 18)})
+            ' Saved again under the same tag names.
+            WithFileDialog(dir & "saved.adi", "Save", Sub() Menu(f, "mnuSaveLog").PerformClick())
+            Assert.Contains("<CALL:4>G4AB<QSL_SENT:1>N<QSL_RCVD:1>Y<BAND:3>20m<GRIDSQUARE:4>IO91<EOR>", IO.File.ReadAllText(dir & "saved.adi"))
+            Assert.Contains("<CALL:4>DL1X<GRIDSQUARE:4>JO62<SOTA_REF:8>G/LD-001<EOR>", IO.File.ReadAllText(dir & "saved.adi"))
+        Finally
+            CloseForm(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DateFormatMenusShowAndWriteTheAdifDate()
+        Dim dir As String = TempDir()
+        Dim f As CTR = StartWithWindows()
+        Try
+            Dim shown As New Dictionary(Of String, String) From {{"mnuMMDDYYYY", "03/05/2026 14:25:30"}, {"mnuDDMMYYYY", "05/03/2026 14:25:30"},
+                                                                 {"mnuYYYYMMDD", "2026/03/05 14:25:30"}, {"mnuYYYYDDMM", "2026/05/03 14:25:30"}}
+            For Each fmt As String In shown.Keys
+                Menu(f, fmt).PerformClick()
+                For Each other As String In shown.Keys
+                    Assert.Equal(other = fmt, Menu(f, other).Checked)
+                Next
+                WithFileDialog(AdiFile(dir, "<CALL:4>G4AB<QSO_DATE:8>20260305<TIME_ON:6>142530<EOR>"), "Open", Sub() Menu(f, "mnuOpenLog").PerformClick())
+                Assert.Equal(shown(fmt), Cell(f, 0, 0))
+                WithFileDialog(dir & fmt & ".adi", "Save", Sub() Menu(f, "mnuSaveLog").PerformClick())
+                Assert.Contains("<QSO_DATE:8>20260305<TIME_ON:6>142530<CALL:4>G4AB<EOR>", IO.File.ReadAllText(dir & fmt & ".adi"))
+            Next
+            ' A typed 12-hour time is written as 24-hour; a date without / . or - is refused.
+            Menu(f, "mnuMMDDYYYY").PerformClick()
+            SelectRow(f, "grdLog", 0)
+            Menu(f, "mnuLogEdit").PerformClick()
+            Item(Of TextBox)(f, "txtLogEditDate").Text = "3/5/2026 2:05:09 PM"
+            Item(Of Button)(f, "btnLogEditOK").PerformClick()
+            WithFileDialog(dir & "pm.adi", "Save", Sub() Menu(f, "mnuSaveLog").PerformClick())
+            Assert.Contains("<QSO_DATE:8>20260305<TIME_ON:6>140509<CALL:4>G4AB<", IO.File.ReadAllText(dir & "pm.adi"))
+            Menu(f, "mnuLogEdit").PerformClick()
+            Item(Of TextBox)(f, "txtLogEditDate").Text = "20260305 1425"
+            Item(Of Button)(f, "btnLogEditOK").PerformClick()
+            Prompts.Clear()
+            WithFileDialog(dir & "bad.adi", "Save", Sub() Menu(f, "mnuSaveLog").PerformClick())
+            Assert.Contains("Unknown Date Format", String.Join(" ", Prompts))
+            Assert.DoesNotContain("<CALL:", IO.File.ReadAllText(dir & "bad.adi"))
+        Finally
+            CloseForm(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DecimalCommaMenuSetsTheOffsetSeparator()
+        Dim dir As String = TempDir()
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Dim f As CTR = StartWithWindows()
+        Try
+            ' A user whose Windows writes 0,6 picks Decimal Comma.
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+            Menu(f, "mnuDecimalComma").PerformClick()
+            Assert.False(Menu(f, "mnuDecimalPeriod").Checked)
+            Assert.Equal("Decimal = ,", Menu(f, "mnuDecimalEquals").Text)
+            OpenList(f, ListFile(dir, RepA))
+            Assert.Equal("0,600", Rows(f, "freqList")(0).Split("|"c)(5))
+            Menu(f, "mnuListEdit").PerformClick()
+            Item(Of TextBox)(f, "txtListOffset").Text = "-1.5"
+            Item(Of TextBox)(f, "txtListRxFreq").Text = "146,94"
+            Item(Of Button)(f, "btnListEditOk").PerformClick()
+            Assert.Equal("1|Rep A|146.94|FM|-|1,5", String.Join("|", Rows(f, "freqList")(0).Split("|"c), 0, 6))
+            ' The file always has a period.
+            WithFileDialog(dir & "saved.csv", "Save", Sub() Menu(f, "mnuSaveList").PerformClick())
+            Assert.Contains("Rep A,146.94,FM,-,1.5,", IO.File.ReadAllText(dir & "saved.csv"))
+            ' Back to the period.
+            Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.InvariantCulture
+            Menu(f, "mnuDecimalPeriod").PerformClick()
+            Assert.False(Menu(f, "mnuDecimalComma").Checked)
+            Assert.Equal("Decimal = .", Menu(f, "mnuDecimalEquals").Text)
+            OpenList(f, dir & "saved.csv")
+            Assert.Equal("1.5", Rows(f, "freqList")(0).Split("|"c)(5))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+            CloseForm(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DemoKeepsThreeListRowsAndThreeLogEntries()
+        Dim dir As String = TempDir()
+        Dim f As CTR = StartWithWindows()
+        Try
+            OpenList(f, ListFile(dir, RepA, Wwv, "C,3.5,CW,,,,,Freq,", "D,7.0,CW,,,,,Freq,"))
+            Assert.Equal(3, Rows(f, "freqList").Length)
+            Assert.Contains("limited to 3 frequencies", String.Join(" ", Prompts))
+            Prompts.Clear()
+            Menu(f, "mnuListAdd").PerformClick()
+            Assert.Contains("limited to 3 frequencies", String.Join(" ", Prompts))
+            Assert.Equal(3, Rows(f, "freqList").Length)
+            Assert.False(Item(Of Panel)(f, "pnlEditList").Visible)
+            Prompts.Clear()
+            WithFileDialog(AdiFile(dir, "<CALL:2>K1<EOR>", "<CALL:2>K2<EOR>", "<CALL:2>K3<EOR>", "<CALL:2>K4<EOR>"), "Open", Sub() Menu(f, "mnuOpenLog").PerformClick())
+            Assert.Equal(New String() {"K1", "K2", "K3"}, {Cell(f, 0, 1), Cell(f, 1, 1), Cell(f, 2, 1)})
+            Assert.Equal(3, Rows(f, "logList").Length)
+            Assert.Contains("limited to 3 entries in the log", String.Join(" ", Prompts))
+            Prompts.Clear()
+            Menu(f, "mnuLogAdd").PerformClick()
+            Assert.Contains("limited to 3 log entries", String.Join(" ", Prompts))
+            Assert.Equal(3, Rows(f, "logList").Length)
+        Finally
+            CloseForm(f)
+        End Try
+    End Sub
+
 End Class
