@@ -266,6 +266,41 @@ Public Class FilesTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ControlButtonsSaveEditAndLogTheTunedFrequency()
+        Dim f As CTR = StartWithWindows()
+        Using radio As New StandInRadio("icom", "--freq 7074000")
+            Try
+                OpenList(f, ListFile(TempDir(), Wwv))
+                Menu(f, "mnuNewLog").PerformClick()
+                SelectRow(f, "grdLog", 0)
+                GoOnline(f, radio, f.inIcom)
+                Assert.True(WaitFor(Function() Item(Of TextBox)(f, "txtFreq").Text.Contains("7.074") And Item(Of ComboBox)(f, "cboMode").Text = "USB"))
+                ' SAVE: a new row with the radio's frequency and mode, named in the editor.
+                Item(Of Button)(f, "btnCtrlSave").PerformClick()
+                Assert.Equal("SAVE", Item(Of TextBox)(f, "txtEditReturn").Text)
+                Item(Of TextBox)(f, "txtListName").Text = "FT8"
+                Item(Of Button)(f, "btnListEditOk").PerformClick()
+                Dim row() As String = Rows(f, "freqList")(1).Split("|"c)
+                Assert.Equal(New String() {"2", "FT8", "7.074.000", "USB"}, {row(0), row(1), row(2).Trim(), row(3)})
+                ' EDIT opens the current row.
+                Item(Of Button)(f, "btnCtrlEdit").PerformClick()
+                Assert.Equal("FT8", Item(Of TextBox)(f, "txtListName").Text)
+                Item(Of Button)(f, "btnListEditCancel").PerformClick()
+                Assert.Equal(2, Rows(f, "freqList").Length)
+                ' LOG: a contact on the tuned frequency, band and mode.
+                Item(Of Button)(f, "btnCtrlLog").PerformClick()
+                Assert.True(Item(Of Panel)(f, "pnlEditLog").Visible)
+                Assert.True(Item(Of Button)(f, "btnLogEditHold").Visible)
+                Item(Of TextBox)(f, "txtLogEditCall").Text = "JA1XYZ"
+                Item(Of Button)(f, "btnLogEditOK").PerformClick()
+                Assert.Equal(New String() {"JA1XYZ", "7.074.000", "SSB", "40 m"}, {Cell(f, 0, 1), Cell(f, 0, 2).Trim(), Cell(f, 0, 3), Cell(f, 0, 12)})
+            Finally
+                Finish(f)
+            End Try
+        End Using
+    End Sub
+
     ' ---- Station log ----
 
     Private Function AdiFile(ByVal dir As String, ByVal ParamArray records() As String) As String
