@@ -14,7 +14,8 @@
 '   --level S        signal level everywhere, S-meter units 0-15 (default 0: quiet, squelch shut)
 '   --busy HZ=S      a frequency that carries a signal of level S (0-15); give it once for each
 '                    busy frequency (no ":" or "," here: socat's EXEC address takes those)
-'   --tcp PORT       serve on 127.0.0.1:PORT instead of stdin/stdout
+'   --tcp PORT       serve on 127.0.0.1:PORT instead of stdin/stdout; there ESC ESC "ATH1" and
+'                    ESC ESC "ATH0" (CTR-PC's hardware PTT in network mode) key and unkey it
 '   -v               also log each command understood and the state it leaves to stderr
 
 Public Module Radio
@@ -39,6 +40,7 @@ Public Module Radio
     Private offsetHz As Long
     Private ReadOnly outLock As New Object
     Private output As IO.Stream
+    Private overTcp As Boolean
 
     Public Function Main(ByVal args() As String) As Integer
         Dim tcpPort As Integer = 0
@@ -74,6 +76,7 @@ Public Module Radio
         If tcpPort > 0 Then
             Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, tcpPort)
             listener.Start()
+            overTcp = True
             Note("listening on 127.0.0.1:" & tcpPort)
             Do
                 Using client As Net.Sockets.TcpClient = listener.AcceptTcpClient()
@@ -103,6 +106,7 @@ Public Module Radio
             For k As Integer = 0 To n - 1
                 pending.Add(buf(k))
             Next
+            If overTcp Then TakeLinePtt(pending)
             Select Case family
                 Case "icom" : ParseIcom(pending)
                 Case "yaesu" : ParseYaesu(pending)
@@ -112,6 +116,21 @@ Public Module Radio
     End Sub
 
 #Region "Shared helpers"
+
+    ' Over TCP the PTT line is the text ESC ESC "ATH1" (on) or ESC ESC "ATH0" (off), sent whole
+    ' between CAT commands; it is taken out before the family's parser sees the bytes.
+    Private Sub TakeLinePtt(ByVal p As List(Of Byte))
+        Dim k As Integer = 0
+        Do While k + 5 < p.Count
+            If p(k) = 27 AndAlso p(k + 1) = 27 AndAlso p(k + 2) = Asc("A") AndAlso p(k + 3) = Asc("T") AndAlso p(k + 4) = Asc("H") AndAlso (p(k + 5) = Asc("0") Or p(k + 5) = Asc("1")) Then
+                ptt = p(k + 5) = Asc("1")
+                p.RemoveRange(k, 6)
+                Said("PTT line")
+            Else
+                k += 1
+            End If
+        Loop
+    End Sub
 
     Private Sub Reply(ByVal data() As Byte)
         SyncLock outLock
