@@ -573,6 +573,7 @@ Partial Public Class CTR
         inSMtrThreshold = 6
         mnuSMtrSet.Text = "S-Mtr>=" & inSMtrThreshold
 
+        inPTTTimeoutMax = 120000
         inPollSpeed = 350
         ' Integer division halves the poll speed: 350 \ 2 = 175 mS for both the poll and the
         ' timeout timers.
