@@ -162,7 +162,7 @@ Partial Public Class CTR
                     ' Lines are taken from the first LF on. The first becomes stCallName and the
                     ' next three fill stQTH(1) to stQTH(3); stQTH(0) is not used. A missing LF
                     ' ends the loop with the remaining text in the current slot.
-                    Dim ptr As Integer = InStr(stData, vbLf)
+                    Dim ptr As Integer = InStr(stData, vbLf) + 1
                     Dim struMailLabel As Integer
                     For struMailLabel = 0 To 3
 
