@@ -586,7 +586,7 @@ Partial Public Class CTR
         Me.pnlCallLookUp.Controls.Add(Me.lblCallName)
         Me.pnlCallLookUp.Location = New System.Drawing.Point(249, 95)
         Me.pnlCallLookUp.Name = "pnlCallLookUp"
-        Me.pnlCallLookUp.Size = New System.Drawing.Size(257, 44)
+        Me.pnlCallLookUp.Size = New System.Drawing.Size(257, 80)
         Me.pnlCallLookUp.BackColor = System.Drawing.Color.LightYellow
         Me.pnlCallLookUp.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.pnlCallLookUp.Visible = False
@@ -596,7 +596,7 @@ Partial Public Class CTR
         Me.lblCallName.Font = New System.Drawing.Font("Tahoma", 8.25!)
         Me.lblCallName.Location = New System.Drawing.Point(2, 2)
         Me.lblCallName.Name = "lblCallName"
-        Me.lblCallName.Size = New System.Drawing.Size(232, 38)
+        Me.lblCallName.Size = New System.Drawing.Size(232, 74)
         Me.lblCallName.Text = ""
         '
         'btnCallLookupExit
