@@ -1,10 +1,8 @@
-Imports System.Reflection
-
 ' Helpers for the files tests: answers the program's own file dialogs (Mono's FileDialog), reads
 ' the list and log tables, selects grid rows.
 Public Module FilesHarness
 
-    Private Const Any As BindingFlags = BindingFlags.Static Or BindingFlags.NonPublic Or BindingFlags.Public
+    Private Const Any As Reflection.BindingFlags = Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public
 
     ''' <summary>Runs action; the first file dialog it shows gets path typed into its file name box
     ''' and button ("Save", "Open" or "Cancel") clicked, other prompts are answered by Harness.
@@ -12,20 +10,23 @@ Public Module FilesHarness
     ''' dialog closed before that ends the process, so the answer waits a little.</summary>
     Public Sub WithFileDialog(ByVal path As String, ByVal button As String, ByVal action As Action)
         Dim harnessTimer As Timer = CType(GetType(Harness).GetProperty("answerTimer", Any).GetValue(Nothing), Timer)
-        Dim harnessTick As MethodInfo = GetType(Harness).GetMethod("answerTimer_Tick", Any)
+        Dim harnessTick As Reflection.MethodInfo = GetType(Harness).GetMethod("answerTimer_Tick", Any)
         Dim seen As Date = Date.MaxValue
         Dim done As Boolean = False
         Dim mine As New Timer With {.Interval = 50}
         AddHandler mine.Tick,
             Sub()
                 Dim dlg As Form = Nothing
-                For Each frm As Form In Application.OpenForms
-                    If Not done AndAlso frm.Visible AndAlso frm.Modal AndAlso Boxes(frm).Count > 0 Then dlg = frm
+                For Each frm As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
+                    If frm.Visible AndAlso frm.Modal Then
+                        If Boxes(frm).Count > 0 Then dlg = frm
+                    End If
                 Next
                 If dlg Is Nothing Then
                     harnessTick.Invoke(Nothing, New Object() {Nothing, EventArgs.Empty})
                     Return
                 End If
+                If done Then Return
                 If seen = Date.MaxValue Then seen = Date.Now
                 If Date.Now < seen.AddMilliseconds(600) Then Return
                 done = True
@@ -37,16 +38,40 @@ Public Module FilesHarness
                     If b.Text.Replace("&", "") = button Then b.PerformClick() : Exit For
                 Next
             End Sub
+        ' Mono's own notice that the folder its dialog remembers is gone can come up while the
+        ' answer is being typed, so a second timer clicks it away.
+        Dim guard As New Timer With {.Interval = 50}
+        AddHandler guard.Tick,
+            Sub()
+                For Each frm As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
+                    If frm.Visible AndAlso frm.Modal AndAlso Notice(frm).Contains("does not exist") Then
+                        For Each b As Button In Buttons(frm)
+                            If b.Text = "OK" Then b.PerformClick() : Return
+                        Next
+                    End If
+                Next
+            End Sub
+        ' The dialog falls back to the desktop folder when the folder it remembers is gone, and
+        ' stops on a notice when that is missing too.
+        IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory))
         harnessTimer.Stop()
         mine.Start()
+        guard.Start()
         Try
             action()
         Finally
             mine.Dispose()
+            guard.Dispose()
             harnessTimer.Start()
         End Try
         Pump(300)
     End Sub
+
+    Private Function Notice(ByVal box As Form) As String
+        Dim msg As Reflection.FieldInfo = box.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public)
+        If msg Is Nothing Then Return ""
+        Return CStr(msg.GetValue(box))
+    End Function
 
     ' The file name box is the dialog's only editable combo box (file type is a drop-down list).
     Private Function Boxes(ByVal parent As Control) As List(Of ComboBox)
@@ -67,7 +92,8 @@ Public Module FilesHarness
         Return found
     End Function
 
-    ''' <summary>A fresh folder for one test's files.</summary>
+    ''' <summary>A fresh folder for one test's files. It is left in place: Mono's file dialog
+    ''' remembers the last folder and stops on a notice when that folder is gone.</summary>
     Public Function TempDir() As String
         Dim d As String = IO.Path.Combine(IO.Path.GetTempPath(), "ctrpc-files-" & Guid.NewGuid().ToString("N").Substring(0, 8)) & "/"
         IO.Directory.CreateDirectory(d)
@@ -90,7 +116,7 @@ Public Module FilesHarness
     ''' or log load does; the flag is cleared here first.</summary>
     Public Sub SelectRow(ByVal f As CTR_PC.CTR, ByVal grid As String, ByVal row As Integer)
         Dim g As DataGrid = Item(Of DataGrid)(f, grid)
-        GetType(DataGrid).GetField("setting_current_cell", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(g, False)
+        GetType(DataGrid).GetField("setting_current_cell", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(g, False)
         g.CurrentRowIndex = row
     End Sub
 
