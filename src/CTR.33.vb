@@ -732,8 +732,9 @@ SkipKeyerOnlineStart:
         Dim Cmd() As Byte = {nul, 0}
         Dim mode As Integer
         If boKeyerOnline Then
-            ' Uses the same cboKeyMode index as SetKeyMode. With no selection, mode stays 0.
-            Select Case cboKeyMode.SelectedIndex
+            ' The pins follow the keyer output list (cboKeyOutput), not cboKeyMode's paddle mode
+            ' as this once read. With no selection, mode stays 0.
+            Select Case cboKeyOutput.SelectedIndex
                 Case 0      'Paddle A
                     mode = 5
                 Case 1      'Paddle B'

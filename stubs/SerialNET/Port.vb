@@ -1,6 +1,8 @@
 ' Stand-in for the third-party SerialNET serial library, which can't be had here: only the members
 ' that CTR-PC uses, handing on to System.IO.Ports.SerialPort. COM port n opens the device named by
 ' the environment variable SERIALNET_COM<n>, else /dev/ttyS<n-1>, so a socat pty can stand in.
+' Mono's SerialPort.Open fails on a pty (it sets DTR with an ioctl that a pty refuses), so a device
+' named by SERIALNET_COM<n> outside /dev/tty* is opened as a plain descriptor through libc.
 Imports System.IO.Ports
 Imports System.Threading
 
@@ -31,6 +33,7 @@ Namespace SerialNET
 
         Private Shared ReadOnly latin1 As Text.Encoding = Text.Encoding.GetEncoding(28591)
         Private sp As SerialPort
+        Private pty As Integer = -1
         Private dtrState, rtsState As Boolean
 
         Public Property ComPort As Integer = 1
@@ -72,11 +75,22 @@ Namespace SerialNET
         ' True opens the port (and throws when it can't); False closes it.
         Public Property Enabled As Boolean
             Get
-                Return sp IsNot Nothing
+                Return sp IsNot Nothing OrElse pty >= 0
             End Get
             Set(ByVal value As Boolean)
-                If value = (sp IsNot Nothing) Then Return
-                If value Then
+                If value = Enabled Then Return
+                If value AndAlso Not DevicePath(ComPort).StartsWith("/dev/tty") Then
+                    Dim fd As Integer = sys_open(DevicePath(ComPort), O_RDWR Or O_NOCTTY Or O_NONBLOCK)
+                    If fd < 0 Then Throw New IO.IOException("Cannot open " & DevicePath(ComPort))
+                    pty = fd
+                    Dim reader As New Thread(AddressOf PtyReadLoop)
+                    reader.IsBackground = True
+                    reader.Start(fd)
+                ElseIf Not value AndAlso pty >= 0 Then
+                    Dim fd As Integer = pty
+                    pty = -1
+                    sys_close(fd)
+                ElseIf value Then
                     Dim p As New SerialPort(DevicePath(ComPort), BaudRate, CType(Parity, IO.Ports.Parity), ByteSize, CType(StopBits, IO.Ports.StopBits))
                     p.Handshake = CType(Handshake, IO.Ports.Handshake)
                     p.ReadTimeout = 50
@@ -120,12 +134,50 @@ Namespace SerialNET
             Loop
         End Sub
 
+        Private Sub PtyReadLoop(ByVal state As Object)
+            Dim fd As Integer = CInt(state)
+            Dim buf(4095) As Byte
+            Do While pty = fd
+                Dim pfd As New PollFd With {.fd = fd, .events = POLLIN}
+                If sys_poll(pfd, 1, 50) <= 0 Then Continue Do
+                Dim n As Integer = CInt(sys_read(fd, buf, New IntPtr(buf.Length)))
+                If pty <> fd Then Return
+                If n > 0 Then
+                    Dim got(n - 1) As Byte
+                    Array.Copy(buf, got, n)
+                    RaiseEvent OnRead(latin1.GetString(got))
+                ElseIf (pfd.revents And POLLHUP) <> 0 Then
+                    pty = -1
+                    sys_close(fd)
+                    RaiseEvent OnForceClose(1)
+                    Return
+                End If
+            Loop
+        End Sub
+
         Public Sub Write(ByVal data As String)
             Dim bytes() As Byte = StringToByteArray(data)
+            If pty >= 0 Then
+                Dim tries As Integer = 0
+                Do While bytes.Length > 0 AndAlso tries < 1000
+                    Dim n As Integer = CInt(sys_write(pty, bytes, New IntPtr(bytes.Length)))
+                    If n > 0 Then
+                        bytes = bytes.Skip(n).ToArray()
+                    Else
+                        tries += 1
+                        Thread.Sleep(1)
+                    End If
+                Loop
+                Return
+            End If
             sp.Write(bytes, 0, bytes.Length)
         End Sub
 
         Public Sub Purge(ByVal rxBuffer As Boolean, ByVal txBuffer As Boolean)
+            If pty >= 0 Then
+                sys_tcflush(pty, If(rxBuffer, If(txBuffer, 2, 0), If(txBuffer, 1, 0)))
+                Return
+            End If
             If rxBuffer Then sp.DiscardInBuffer()
             If txBuffer Then sp.DiscardOutBuffer()
         End Sub
@@ -141,6 +193,23 @@ Namespace SerialNET
         Public Shared Function ByteArrayToString(ByVal data() As Byte) As String
             Return latin1.GetString(data)
         End Function
+
+        Private Const O_RDWR As Integer = 2, O_NOCTTY As Integer = &H100, O_NONBLOCK As Integer = &H800
+        Private Const POLLIN As Short = 1, POLLHUP As Short = &H10
+
+        <Runtime.InteropServices.StructLayout(Runtime.InteropServices.LayoutKind.Sequential)>
+        Private Structure PollFd
+            Public fd As Integer
+            Public events As Short
+            Public revents As Short
+        End Structure
+
+        Private Declare Function sys_open Lib "libc" Alias "open" (ByVal path As String, ByVal flags As Integer) As Integer
+        Private Declare Function sys_close Lib "libc" Alias "close" (ByVal fd As Integer) As Integer
+        Private Declare Function sys_read Lib "libc" Alias "read" (ByVal fd As Integer, ByVal buf() As Byte, ByVal count As IntPtr) As IntPtr
+        Private Declare Function sys_write Lib "libc" Alias "write" (ByVal fd As Integer, ByVal buf() As Byte, ByVal count As IntPtr) As IntPtr
+        Private Declare Function sys_poll Lib "libc" Alias "poll" (ByRef pfd As PollFd, ByVal n As UInteger, ByVal timeout As Integer) As Integer
+        Private Declare Function sys_tcflush Lib "libc" Alias "tcflush" (ByVal fd As Integer, ByVal queue As Integer) As Integer
 
     End Class
 
