@@ -731,7 +731,8 @@ Exit_hscLogEditSelect_ValueChanged:
                         MyStream = File.OpenText(.FileName)
                         tmp = MyStream.ReadToEnd()
                         If Trim(tmp) <> "" Then
-                            Tx2Keyer(Trim(tmp))
+                            ' Line breaks go as spaces: CR and LF bytes are keyer commands, not text.
+                            Tx2Keyer(Trim(Replace(Replace(tmp, vbCr, ""), vbLf, " ")))
                         End If
                     Catch
                         MsgBox("Error transmitting " & .FileName & " to WinKey.", MsgBoxStyle.OKOnly, "Error")

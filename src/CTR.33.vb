@@ -16,7 +16,7 @@ Partial Public Class CTR
         Dim tbSelR As Integer
 
         Cmd(0) = nul
-        n = msg.Length
+        n = Len(msg)    'a stored message never set is Nothing, which msg.Length threw on
         msg = UCase(msg)
         If msg.Length = 0 Then Exit Sub
         If Not boKeyerOnline Then
@@ -304,6 +304,12 @@ Partial Public Class CTR
     End Sub
 
     Private Sub btnKeyOptionsOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnKeyOptionsOK.Click
+        ' Set hands the panel's settings to the keyer (these send only while it is on-line); before,
+        ' they reached it only at the next ConfigWinKey.
+        SetKeyMode()
+        SetKeyOutput()
+        SetKeySideTone()
+        SetKeyFarnsSp()
         With pnlKeyOptions
             .Visible = False
             .SendToBack()

@@ -51,6 +51,10 @@ Public Module Harness
                 For Each box As TextBox In Controls(Of TextBox)(dlg)
                     box.Text = answer.Substring(1)
                 Next
+                ' A file dialog's name box is an editable ComboBox.
+                For Each box As ComboBox In Controls(Of ComboBox)(dlg)
+                    If box.DropDownStyle = ComboBoxStyle.DropDown Then box.Text = answer.Substring(1)
+                Next
                 answer = "OK"
             End If
             For Each b As Button In Controls(Of Button)(dlg)
@@ -59,6 +63,11 @@ Public Module Harness
                     Return
                 End If
             Next
+            ' A dialog with no OK button (a file dialog's is Open or Save) takes its accept button.
+            If answer = "OK" AndAlso dlg.AcceptButton IsNot Nothing Then
+                dlg.AcceptButton.PerformClick()
+                Return
+            End If
             dlg.Close()
             Return
         Next

@@ -71,6 +71,7 @@ Public Class KeyerRig
             f.boKeyerOnline = True
             Item(Of Button)(f, "btnKeyerOnline").PerformClick()
         End If
+        If f.KeyerSerialPort.Enabled Then CallPrivate(f, "CloseKeyerComPort")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

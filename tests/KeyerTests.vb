@@ -53,4 +53,293 @@ Public Class KeyerTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub OnlineThroughTheBluetoothPortSetsUpTheModuleFirst()
+        Dim f As CTR = StartForm()
+        Dim rig As New KeyerRig("--bluetooth")
+        Try
+            Item(Of CheckBox)(f, "chkKeyerBTPort").Checked = True
+            rig.GoOnline(f)
+            Dim log As String = rig.Log
+            Assert.Contains("bluetooth: command mode" & vbLf & "bluetooth: ATSW20,5,0,1,0" & vbLf &
+                "bluetooth: ATSW24,2,0,0,0" & vbLf & "bluetooth: ATMD" & vbLf & "bluetooth: data mode" & vbLf &
+                "host close: reset" & vbLf, log)
+            Assert.Contains("speed 50 wpm" & vbLf, log)
+            Assert.DoesNotContain("unknown", log)
+        Finally
+            rig.GoOffline(f)
+            rig.Dispose()
+            CloseForm(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheSettingsPanelSetsTheKeyerAndIsKeptInTheSettingsFile()
+        Dim f As CTR = StartForm()
+        Dim rig As New KeyerRig()
+        Try
+            rig.GoOnline(f)
+            Item(Of MenuItem)(f, "mnuKeySettings").PerformClick()
+            Assert.True(Item(Of Panel)(f, "pnlKeyOptions").Visible)
+            Item(Of ComboBox)(f, "cboKeyMode").SelectedItem = "Ultimatic"
+            Item(Of ComboBox)(f, "cboKeyOutput").SelectedItem = "P3=Off, P5=Key"
+            Item(Of ComboBox)(f, "cboKeySideTone").SelectedItem = "1000 Hz"
+            Item(Of ComboBox)(f, "cboKeyFarnsSpd").SelectedItem = "20"
+            Item(Of CheckBox)(f, "chkKeySwap").Checked = True
+            Item(Of CheckBox)(f, "chkKeyAutoSpace").Checked = True
+            Item(Of CheckBox)(f, "chkKeyCTSpacing").Checked = True
+            Dim before As Integer = rig.Log.Length
+            Item(Of Button)(f, "btnKeyOptionsOK").PerformClick()
+            Assert.False(Item(Of Panel)(f, "pnlKeyOptions").Visible)
+            Assert.True(WaitFor(Function() rig.Log.Contains("farnsworth 20 wpm")), rig.Log)
+            Assert.Equal(
+                "mode 6F: ultimatic, paddles swapped, echo sent, echo paddle, autospace, CT spacing" & vbLf &
+                "pins 08: P3=Off, P5=Key" & vbLf &
+                "sidetone 1000 Hz" & vbLf &
+                "farnsworth 20 wpm" & vbLf, rig.Log.Substring(before))
+
+            CallPrivate(f, "SaveIniFile")
+            rig.GoOffline(f)
+            CloseForm(f)
+            f = StartForm(freshIni:=False)
+            Assert.Equal("Ultimatic", Item(Of ComboBox)(f, "cboKeyMode").Text)
+            Assert.Equal("P3=Off, P5=Key", Item(Of ComboBox)(f, "cboKeyOutput").Text)
+            Assert.Equal("1000 Hz", Item(Of ComboBox)(f, "cboKeySideTone").Text)
+            Assert.Equal("20", Item(Of ComboBox)(f, "cboKeyFarnsSpd").Text)
+            Assert.Equal("50", Item(Of ComboBox)(f, "cboKeyWPM").Text)
+            Assert.Equal("COM7", Item(Of ComboBox)(f, "cboKeyerComPort").Text)
+            Assert.True(Item(Of CheckBox)(f, "chkKeySwap").Checked)
+            Assert.True(Item(Of CheckBox)(f, "chkKeyAutoSpace").Checked)
+            Assert.True(Item(Of CheckBox)(f, "chkKeyCTSpacing").Checked)
+        Finally
+            rig.GoOffline(f)
+            rig.Dispose()
+            CloseForm(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub EachMessageButtonSendsItsMessage()
+        Dim f As CTR = StartForm()
+        Dim rig As New KeyerRig()
+        Try
+            rig.GoOnline(f)
+            f.stKeyM1 = "E" : f.stKeyM2 = "I" : f.stKeyM3 = "T" : f.stKeyM4 = "A" : f.stKeyM5 = "N"
+            f.stKeyM6 = "M" : f.stKeyCQ1 = "S" : f.stKeyCQ2 = "U" : f.stKeyCT1 = "R" : f.stKeyCT2 = "W"
+            f.stKeyTnx = "D" : f.stKeyRST = "K" : f.stKeyQTH = "G" : f.stKeyName = "O" : f.stKeyBrag = "H"
+            f.stKeyBk2U = "V"
+            Item(Of TextBox)(f, "txtcall").Text = "B"
+            Item(Of TextBox)(f, "txtLogEditSTX").Text = "F"
+            Answers.Enqueue("=x")                   ' Call asks for the far station's call first
+            For Each b As String In {"M1", "M2", "M3", "M4", "M5", "M6", "CQ1", "CQ2", "CT1", "CT2", "Strt", "RST",
+                                     "QTH", "Name", "Brag", "Bk2U", "Call", "Call", "Me", "STX", "Rpt"}
+                Item(Of Button)(f, "btnKey" & b).PerformClick()
+            Next
+            Dim all As String = "EITANMSURWDKGOHV X  DE B  F  F "
+            Assert.True(WaitFor(Function() rig.Sent() = all, 15000), rig.Sent())
+            Assert.Equal("X", f.stDXCall)
+        Finally
+            rig.GoOffline(f)
+            rig.Dispose()
+            CloseForm(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub StoredMessagesAreEditedFromTheMenuOrTheButtonsAndKept()
+        Dim f As CTR = StartForm()
+        Try
+            Item(Of TabControl)(f, "tabCtrl").SelectedIndex = 1
+            Dim menus() As String = {"M1", "M2", "M3", "M4", "M5", "M6", "CQ1", "CQ2", "CT1", "CT2", "Tnx", "RST", "QTH", "Name", "Brag", "Bk2U"}
+            For Each m As String In menus
+                Answers.Enqueue("=" & m & " text")
+                Item(Of MenuItem)(f, "mnuKey" & m).PerformClick()
+            Next
+            Item(Of MenuItem)(f, "mnuKeyQTH").PerformClick()       ' Cancel keeps the message
+            Item(Of CheckBox)(f, "chkKeyEdit").Checked = True
+            Answers.Enqueue("=CQ CQ DE N0TEST")
+            Item(Of Button)(f, "btnKeyCQ1").PerformClick()         ' in edit mode a button edits
+            Answers.Enqueue("=TU 73")
+            Item(Of Button)(f, "btnKeyStrt").PerformClick()
+            Assert.Equal(Drawing.Color.Yellow, Item(Of Button)(f, "btnKeyM3").BackColor)
+            Assert.Equal("CQ CQ DE N0TEST", f.stKeyCQ1)
+            Assert.Equal("TU 73", f.stKeyTnx)
+            Assert.Equal("QTH text", f.stKeyQTH)
+            CallPrivate(f, "SaveIniFile")
+            CloseForm(f)
+
+            f = StartForm(freshIni:=False)
+            Dim kept() As String = {f.stKeyM1, f.stKeyM2, f.stKeyM3, f.stKeyM4, f.stKeyM5, f.stKeyM6, f.stKeyCQ1, f.stKeyCQ2,
+                                    f.stKeyCT1, f.stKeyCT2, f.stKeyTnx, f.stKeyRST, f.stKeyQTH, f.stKeyName, f.stKeyBrag, f.stKeyBk2U}
+            Assert.Equal(New String() {"M1 text", "M2 text", "M3 text", "M4 text", "M5 text", "M6 text", "CQ CQ DE N0TEST", "CQ2 text",
+                                       "CT1 text", "CT2 text", "TU 73", "RST text", "QTH text", "Name text", "Brag text", "Bk2U text"}, kept)
+        Finally
+            CloseForm(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TypedTextIsSentOnEnterAndTypingAheadIsSentToo()
+        Dim f As CTR = StartForm()
+        Dim rig As New KeyerRig()
+        Dim typist As New Timer With {.Interval = 120}
+        Try
+            rig.GoOnline(f)
+            Dim buffer As TextBox = Item(Of TextBox)(f, "txtKeyBuffer")
+            buffer.Text = "ee t"
+            AddHandler typist.Tick, Sub()
+                                        typist.Stop()
+                                        buffer.Text &= "ai"              ' typed while the rest goes out
+                                    End Sub
+            typist.Start()
+            CallPrivate(f, "txtKeyBuffer_KeyPress", buffer, New KeyPressEventArgs(ChrW(13)))
+            Assert.Equal("", buffer.Text)
+            Assert.True(WaitFor(Function() rig.Sent() = "EE T AI", 10000), rig.Sent())
+        Finally
+            typist.Dispose()
+            rig.GoOffline(f)
+            rig.Dispose()
+            CloseForm(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PauseHoldsTheTextClearDropsItAndTuneKeysDown()
+        Dim f As CTR = StartForm()
+        Dim rig As New KeyerRig()
+        Dim hand As New Timer With {.Interval = 150}
+        Try
+            rig.GoOnline(f)
+            Dim buffer As TextBox = Item(Of TextBox)(f, "txtKeyBuffer")
+            Dim pause As Button = Item(Of Button)(f, "btnKeyPause")
+            Dim press As Button = pause
+            AddHandler hand.Tick, Sub()
+                                      hand.Stop()
+                                      press.PerformClick()
+                                  End Sub
+            f.stKeyM1 = "TTTTTTTTTT"
+            hand.Start()
+            Item(Of Button)(f, "btnKeyM1").PerformClick()      ' returns when paused
+            Assert.Equal("PAUSE", pause.Text)
+            Assert.NotEqual("", buffer.Text)
+            Assert.True(WaitFor(Function() rig.Log.Contains("pause on") AndAlso rig.Log.Contains("sent: ")), rig.Log)
+            Dim held As String = rig.Sent()
+            Pump(300)
+            Assert.Equal(held, rig.Sent())                       ' nothing goes out while paused
+            pause.PerformClick()
+            Assert.Equal("Pause", pause.Text)
+            Assert.True(WaitFor(Function() rig.Sent() = "TTTTTTTTTT", 10000), rig.Sent())
+
+            press = Item(Of Button)(f, "btnKeyClear")
+            hand.Start()
+            Item(Of Button)(f, "btnKeyM1").PerformClick()      ' returns when cleared
+            Assert.Equal("", buffer.Text)
+            Assert.True(WaitFor(Function() rig.Log.Contains("clear buffer")))
+            Pump(500)
+            Assert.True(rig.Sent().Length < 20, rig.Sent())
+
+            Dim tune As Button = Item(Of Button)(f, "btnKeyTune")
+            tune.PerformClick()
+            Assert.True(WaitFor(Function() tune.Text = "TUNE"))
+            Assert.Contains("tune on: key down", rig.Log)
+            tune.PerformClick()
+            Assert.True(WaitFor(Function() tune.Text = "Tune"))
+            Assert.Contains("tune off: key up", rig.Log)
+        Finally
+            hand.Dispose()
+            rig.GoOffline(f)
+            rig.Dispose()
+            CloseForm(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheSpeedListAndTheSpeedPotSetTheSpeed()
+        Dim f As CTR = StartForm()
+        Dim rig As New KeyerRig()
+        Try
+            rig.GoOnline(f)
+            Dim wpm As ComboBox = Item(Of ComboBox)(f, "cboKeyWPM")
+            wpm.SelectedItem = "30"
+            Assert.True(WaitFor(Function() rig.Log.EndsWith("speed 30 wpm" & vbLf)), rig.Log)
+            Assert.Equal("30", Item(Of ComboBox)(f, "cboKeyFarnsSpd").Text)
+            rig.Panel("pot 24")
+            Assert.True(WaitFor(Function() wpm.Text = "24"))
+            Assert.True(WaitFor(Function() rig.Log.EndsWith("pot 24 wpm" & vbLf & "speed 24 wpm" & vbLf)), rig.Log)
+        Finally
+            rig.GoOffline(f)
+            rig.Dispose()
+            CloseForm(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub BusyAndPaddleLabelsAndTheSentTextFollowTheKeyer()
+        Dim f As CTR = StartForm()
+        Dim rig As New KeyerRig()
+        Try
+            rig.GoOnline(f)
+            Dim busy As Label = Item(Of Label)(f, "lblKeyBusy")
+            Dim paddle As Label = Item(Of Label)(f, "lblKeyPdl")
+            Dim echo As TextBox = Item(Of TextBox)(f, "txtKeyTx")
+            f.stKeyM1 = "TEST"
+            Item(Of Button)(f, "btnKeyM1").PerformClick()
+            Assert.True(WaitFor(Function() busy.Visible))
+            Assert.True(WaitFor(Function() echo.Text = "TEST" AndAlso Not busy.Visible))
+            rig.Panel("paddle ee")
+            Assert.True(WaitFor(Function() paddle.Visible))
+            Assert.True(WaitFor(Function() echo.Text = "TESTEE" AndAlso Not paddle.Visible))
+        Finally
+            rig.GoOffline(f)
+            rig.Dispose()
+            CloseForm(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ATextFileIsSentAsCW()
+        Dim f As CTR = StartForm()
+        Dim rig As New KeyerRig()
+        Dim file As String = IO.Path.GetTempFileName() & ".txt"
+        Try
+            IO.File.WriteAllText(file, "  tu es 73" & vbCrLf & "ee" & vbCrLf)
+            rig.GoOnline(f)
+            Answers.Enqueue("=" & file)
+            Item(Of MenuItem)(f, "mnuKeyTxFile").PerformClick()
+            ' The line break goes as a space, and the speed stays as it was set.
+            Assert.True(WaitFor(Function() rig.Sent() = "TU ES 73 EE", 10000), rig.Sent())
+            Assert.DoesNotContain("farnsworth 10", rig.Log)
+        Finally
+            IO.File.Delete(file)
+            rig.GoOffline(f)
+            rig.Dispose()
+            CloseForm(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheDemoStopsTheKeyerAtItsTimeLimit()
+        Dim f As CTR = StartForm()
+        Dim rig As New KeyerRig()
+        Try
+            rig.GoOnline(f)
+            ' Each command sent counts one poll interval: eight for the set-up.
+            Dim tick As Integer = Item(Of Timer)(f, "tmrPoll").Interval
+            Assert.Equal(8L * tick, CLng(GetField(f, "demoKeyerCTR")))
+            SetField(f, "demoKeyerCTR", 150000L - tick)
+            f.stKeyM1 = "ET"
+            Item(Of Button)(f, "btnKeyM1").PerformClick()
+            Assert.Contains(Prompts, Function(p) p.Contains("DEMO VERSION LIMIT"))
+            Assert.False(f.boKeyerOnline)
+            Assert.True(WaitFor(Function() rig.Sent() = "E"), rig.Sent())
+            Pump(300)
+            Assert.Equal("E", rig.Sent())
+            Assert.Equal("", Item(Of TextBox)(f, "txtKeyBuffer").Text)
+        Finally
+            rig.GoOffline(f)
+            rig.Dispose()
+            CloseForm(f)
+        End Try
+    End Sub
+
 End Class

@@ -175,7 +175,8 @@ Namespace SerialNET
 
         Public Sub Purge(ByVal rxBuffer As Boolean, ByVal txBuffer As Boolean)
             If pty >= 0 Then
-                sys_tcflush(pty, If(rxBuffer, If(txBuffer, 2, 0), If(txBuffer, 1, 0)))
+                ' What was written has gone to the pty already, so only input is dropped.
+                If rxBuffer Then sys_tcflush(pty, 0)
                 Return
             End If
             If rxBuffer Then sp.DiscardInBuffer()
