@@ -93,7 +93,7 @@ Partial Public Class CTR
                     Else
                         txtKeyBuffer.Text = txtKeyBuffer.Text & msg
                     End If
-                    tbSelL += 1
+                    tbSelL += msg.Length    'after the inserted text; +1 left the caret inside it, so the next message split it
                     With txtKeyBuffer
                         .SelectionStart = tbSelL
                     End With

@@ -47,6 +47,14 @@ Public Class KeyerRig
         Return s
     End Function
 
+    ''' <summary>Does what makes the keyer act and returns the line it logs for it.</summary>
+    Public Function Answer(ByVal send As Action) As String
+        Dim before As Integer = Log.Length
+        send()
+        Assert.True(WaitFor(Function() Log.Length > before AndAlso Log.EndsWith(vbLf)), Log)
+        Return Log.Substring(before).TrimEnd(ChrW(10))
+    End Function
+
     ''' <summary>Works the keyer's front panel: "pot N" or "paddle TEXT".</summary>
     Public Sub Panel(ByVal line As String)
         File.AppendAllText(PanelFile, line & vbLf)

@@ -342,4 +342,160 @@ Public Class KeyerTests
         End Try
     End Sub
 
+    ' The rules the jobs rest on.
+
+    <Fact>
+    Public Sub ModePinsAndSidetoneBytesFollowTheSettings()
+        Dim f As CTR = StartForm()
+        Dim rig As New KeyerRig()
+        Try
+            rig.GoOnline(f)
+            Dim mode As ComboBox = Item(Of ComboBox)(f, "cboKeyMode")
+            Dim swap As CheckBox = Item(Of CheckBox)(f, "chkKeySwap")
+            Dim auto As CheckBox = Item(Of CheckBox)(f, "chkKeyAutoSpace")
+            Dim ct As CheckBox = Item(Of CheckBox)(f, "chkKeyCTSpacing")
+            ' paddle mode index, swap, autospace, CT spacing -> the mode byte
+            For Each c In {Tuple.Create(0, False, False, False, "54"), Tuple.Create(1, False, False, False, "44"),
+                           Tuple.Create(2, False, True, False, "66"), Tuple.Create(3, True, False, True, "7D"),
+                           Tuple.Create(-1, True, True, True, "4F")}
+                mode.SelectedIndex = c.Item1
+                swap.Checked = c.Item2
+                auto.Checked = c.Item3
+                ct.Checked = c.Item4
+                Assert.StartsWith("mode " & c.Item5 & ": ", rig.Answer(Sub() CallPrivate(f, "SetKeyMode")))
+            Next
+            ' The pins follow the output list whatever the paddle mode.
+            mode.SelectedIndex = 0
+            Dim output As ComboBox = Item(Of ComboBox)(f, "cboKeyOutput")
+            For i As Integer = 0 To output.Items.Count - 1
+                output.SelectedIndex = i
+                Assert.Equal("pins " & {"05", "06", "04", "08"}(i) & ": " & CStr(output.Items(i)), rig.Answer(Sub() CallPrivate(f, "SetKeyOutput")))
+            Next
+            Dim tone As ComboBox = Item(Of ComboBox)(f, "cboKeySideTone")
+            For i As Integer = 0 To tone.Items.Count - 1
+                tone.SelectedIndex = i
+                Assert.Equal("sidetone " & CStr(tone.Items(i)), rig.Answer(Sub() CallPrivate(f, "SetKeySideTone")))
+            Next
+        Finally
+            rig.GoOffline(f)
+            rig.Dispose()
+            CloseForm(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub StatusSpeedPotAndEchoBytesAreDecoded()
+        Dim f As CTR = StartForm()
+        Try
+            Item(Of TabControl)(f, "tabCtrl").SelectedIndex = 1
+            Dim busy As Label = Item(Of Label)(f, "lblKeyBusy")
+            Dim paddle As Label = Item(Of Label)(f, "lblKeyPdl")
+            Dim tune As Button = Item(Of Button)(f, "btnKeyTune")
+            Dim wpm As ComboBox = Item(Of ComboBox)(f, "cboKeyWPM")
+            Dim echo As TextBox = Item(Of TextBox)(f, "txtKeyTx")
+            Dim read As Action(Of Integer()) = Sub(bytes)
+                                                  Dim s As String = ""
+                                                  For Each b As Integer In bytes
+                                                      s &= ChrW(b)             ' as the port hands bytes on
+                                                  Next
+                                                  CallPrivate(f, "keyerSerialPort_OnRead", s)
+                                              End Sub
+            ' Off-line nothing is read; before the keyer is open only a 00 07 reply (its speed).
+            read({&HC4})
+            Assert.False(busy.Visible)
+            f.boKeyerOnline = True
+            read({&HC4, &H8A})
+            Assert.False(busy.Visible)
+            Assert.Equal("18", wpm.Text)
+            read({0, 7, 1, 22})
+            Assert.Equal("22", wpm.Text)
+
+            f.boKeyOpen = True
+            read({&HC4})
+            Assert.True(busy.Visible)
+            read({&HD0})
+            Assert.True(busy.Visible)                 ' 10 counts as busy too
+            read({&HC2})
+            Assert.False(busy.Visible)
+            Assert.True(paddle.Visible)
+            read({&HC9})
+            Assert.Equal("TUNE", tune.Text)
+            Assert.True(f.boKeyXOff)
+            Assert.False(paddle.Visible)
+            read({&HC0})
+            Assert.Equal("Tune", tune.Text)
+            Assert.False(f.boKeyXOff)
+            read({&H8A})
+            Assert.Equal("15", wpm.Text)              ' speed pot: low six bits + 5
+            read({&HAD})
+            Assert.Equal("50", wpm.Text)
+            Assert.Equal("50", Item(Of ComboBox)(f, "cboKeyFarnsSpd").Text)
+            ' Echoed text between status bytes; control bytes are dropped; the last 32 are kept.
+            read({&HC4, AscW("C"), AscW("Q"), 5, &H80 + 15, &HC0})
+            Assert.Equal("CQ", echo.Text)
+            Assert.Equal("20", wpm.Text)
+            Assert.False(busy.Visible)
+            Dim more(39) As Integer
+            For i As Integer = 0 To 39
+                more(i) = AscW("A"c) + i Mod 26
+            Next
+            read(more)
+            Assert.Equal(32, echo.Text.Length)
+            Assert.Equal("ABCDEFGHIJKLMN", echo.Text.Substring(18))
+        Finally
+            f.boKeyerOnline = False
+            CloseForm(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub MessageTextIsUppercasedAndGoesInAtTheCaretWhilePaused()
+        Dim f As CTR = StartForm()
+        Dim rig As New KeyerRig()
+        Try
+            Item(Of TabControl)(f, "tabCtrl").SelectedIndex = 1
+            Dim buffer As TextBox = Item(Of TextBox)(f, "txtKeyBuffer")
+            f.stKeyM2 = "tu"
+            Item(Of Button)(f, "btnKeyM2").PerformClick()
+            Assert.Contains("must go on-line with the keyer", Prompts(Prompts.Count - 1))
+
+            rig.GoOnline(f)
+            Item(Of Button)(f, "btnKeyPause").PerformClick()
+            Assert.True(WaitFor(Function() rig.Log.Contains("pause on")))
+            Item(Of Button)(f, "btnKeyM1").PerformClick()       ' never set: nothing
+            Item(Of Button)(f, "btnKeyRpt").PerformClick()      ' nothing sent yet: nothing
+            Assert.Equal("", buffer.Text)
+            Item(Of Button)(f, "btnKeyM2").PerformClick()
+            Assert.Equal("TU", buffer.Text)
+            f.stKeyRST = "ur"
+            Item(Of TextBox)(f, "TxtLogEditRSTS").Text = "5nn"
+            Item(Of Button)(f, "btnKeyRST").PerformClick()      ' the report follows, twice
+            Item(Of TextBox)(f, "TxtLogEditRSTS").Text = ""
+            Item(Of Button)(f, "btnKeyRST").PerformClick()
+            Assert.Equal("TUUR 5NN  5NN UR", buffer.Text)
+            Answers.Enqueue("=k1x")
+            Item(Of Button)(f, "btnKeyCall").PerformClick()     ' asks for the call, sends nothing
+            Assert.Equal("TUUR 5NN  5NN UR", buffer.Text)
+            Item(Of Button)(f, "btnKeyCall").PerformClick()
+            Item(Of TextBox)(f, "txtcall").Text = "n0test"
+            Item(Of Button)(f, "btnKeyMe").PerformClick()
+            Assert.Equal("TUUR 5NN  5NN UR K1X  DE N0TEST ", buffer.Text)
+            buffer.SelectionStart = 0
+            Item(Of TextBox)(f, "txtLogEditSTX").Text = "7"
+            Item(Of Button)(f, "btnKeySTX").PerformClick()
+            Assert.Equal(" 7 TUUR 5NN  5NN UR K1X  DE N0TEST ", buffer.Text)
+            buffer.Select(3, 2)                                 ' a selection is replaced
+            Item(Of Button)(f, "btnKeyRpt").PerformClick()
+            Assert.Equal(" 7  7 UR 5NN  5NN UR K1X  DE N0TEST ", buffer.Text)
+            Pump(200)
+            Assert.Equal("", rig.Sent())                        ' nothing went out while paused
+            Item(Of Button)(f, "btnKeyClear").PerformClick()
+            Assert.Equal("", buffer.Text)
+        Finally
+            rig.GoOffline(f)
+            rig.Dispose()
+            CloseForm(f)
+        End Try
+    End Sub
+
 End Class
