@@ -12,6 +12,8 @@ Public Module Harness
     ''' <summary>The text of every prompt answered, in order.</summary>
     Public ReadOnly Prompts As New List(Of String)
     Private WithEvents answerTimer As Timer
+    Private shown As Form
+    Private shownSince As Date
     Private mainForm As Form
 
     Public ReadOnly Property RootPath As String
@@ -44,6 +46,14 @@ Public Module Harness
     Private Sub answerTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles answerTimer.Tick
         For Each dlg As Form In Application.OpenForms
             If dlg Is mainForm OrElse Not dlg.Visible OrElse Not dlg.Modal Then Continue For
+            ' Mono's file dialog fills its list on a worker thread that fails if the dialog has
+            ' closed first: wait for the list (or 5 s).
+            If dlg IsNot shown Then
+                shown = dlg
+                shownSince = Date.Now
+            End If
+            Dim lists As List(Of ListView) = Controls(Of ListView)(dlg)
+            If lists.Count > 0 AndAlso lists(0).Items.Count = 0 AndAlso Date.Now < shownSince.AddSeconds(5) Then Return
             Dim text As String = AllText(dlg)
             Prompts.Add(text)
             Dim answer As String = If(Answers.Count > 0, Answers.Dequeue(), "")

@@ -300,7 +300,10 @@ Public Class KeyerTests
     Public Sub ATextFileIsSentAsCW()
         Dim f As CTR = StartForm()
         Dim rig As New KeyerRig()
-        Dim file As String = IO.Path.GetTempFileName() & ".txt"
+        ' In a folder of its own, which the file dialog lists (and remembers) quickly.
+        Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "ctrpc-keyer-cw-" & Process.GetCurrentProcess().Id)
+        Dim file As String = IO.Path.Combine(folder, "cw.txt")
+        IO.Directory.CreateDirectory(folder)
         Try
             IO.File.WriteAllText(file, "  tu es 73" & vbCrLf & "ee" & vbCrLf)
             rig.GoOnline(f)
@@ -310,7 +313,7 @@ Public Class KeyerTests
             Assert.True(WaitFor(Function() rig.Sent() = "TU ES 73 EE", 10000), rig.Sent())
             Assert.DoesNotContain("farnsworth 10", rig.Log)
         Finally
-            IO.File.Delete(file)
+            IO.Directory.Delete(folder, True)
             rig.GoOffline(f)
             rig.Dispose()
             CloseForm(f)
