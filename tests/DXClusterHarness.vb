@@ -1,0 +1,153 @@
+Imports System.Diagnostics
+Imports System.Linq
+Imports System.Net
+Imports System.Net.Sockets
+
+' Starts the DX cluster stand-in (stubs/DXCluster) on a free port of 127.0.0.1 and plays a second
+' station on it that posts spots.
+Public Class DXClusterStandIn
+    Implements IDisposable
+
+    Public ReadOnly Port As Integer
+    Private ReadOnly proc As Process
+    Private poster As TcpClient
+
+    Public Sub New()
+        Port = FreePort()
+        Dim exe As String = IO.Path.GetFullPath(RootPath & "../../../../stubs/DXCluster/bin/Debug/net48/DXCluster.exe")
+        proc = Process.Start(New ProcessStartInfo("mono", """" & exe & """ " & Port) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim until As Date = Date.Now.AddSeconds(10)
+        Do
+            Try
+                Using c As New TcpClient("127.0.0.1", Port)
+                End Using
+                Exit Do
+            Catch ex As SocketException
+                If Date.Now > until Then Throw
+                Threading.Thread.Sleep(100)
+            End Try
+        Loop
+    End Sub
+
+    Public Shared Function FreePort() As Integer
+        Dim probe As New TcpListener(IPAddress.Loopback, 0)
+        probe.Start()
+        FreePort = CType(probe.LocalEndpoint, IPEndPoint).Port
+        probe.Stop()
+    End Function
+
+    Public ReadOnly Property Address As String
+        Get
+            Return "127.0.0.1:" & Port
+        End Get
+    End Property
+
+    ''' <summary>Sends lines as a second station, K9POST (its call sign goes first, once).</summary>
+    Public Sub Post(ByVal ParamArray lines() As String)
+        If poster Is Nothing Then
+            poster = New TcpClient("127.0.0.1", Port)
+            lines = New String() {"K9POST"}.Concat(lines).ToArray()
+        End If
+        For Each line As String In lines
+            Dim b() As Byte = Text.Encoding.ASCII.GetBytes(line & vbCrLf)
+            poster.GetStream().Write(b, 0, b.Length)
+            Threading.Thread.Sleep(50)
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If poster IsNot Nothing Then poster.Close()
+        Try
+            proc.Kill()
+        Catch
+        End Try
+        proc.WaitForExit(2000)
+        proc.Dispose()
+    End Sub
+
+End Class
+
+Public Module DXClusterHarness
+
+    ''' <summary>The DX window's lines (lstLog).</summary>
+    Public Function DXLines(ByVal f As CTR_PC.CTR) As List(Of String)
+        Dim l As New List(Of String)
+        For Each o As Object In Item(Of ListBox)(f, "lstLog").Items
+            l.Add(CStr(o))
+        Next
+        Return l
+    End Function
+
+    Public Function HasLine(ByVal f As CTR_PC.CTR, ByVal start As String) As Boolean
+        Return DXLines(f).Exists(Function(s) s.StartsWith(start))
+    End Function
+
+    ''' <summary>As a user: shows the DX window, adds the stand-in's address to the list with the
+    ''' right-click menu, connects and sends a call sign with the Send button.</summary>
+    Public Sub ConnectAs(ByVal f As CTR_PC.CTR, ByVal dx As DXClusterStandIn, Optional ByVal callSign As String = "N0TEST")
+        If Not Item(Of MenuItem)(f, "mnuShowDX").Checked Then Item(Of MenuItem)(f, "mnuShowDX").PerformClick()
+        Answers.Enqueue("=" & dx.Address)
+        Item(Of MenuItem)(f, "mnuDXClstrAddAdrs").PerformClick()
+        Item(Of Button)(f, "btnDXClstrConn").PerformClick()
+        Assert.True(WaitFor(Function() HasLine(f, "DX cluster stand-in")))
+        Item(Of TextBox)(f, "txtDXClstrTxData").Text = callSign
+        Item(Of Button)(f, "btnDXClstrTx").PerformClick()
+        Assert.True(WaitFor(Function() HasLine(f, "Hello " & callSign)))
+    End Sub
+
+    ''' <summary>Ticks the filter boxes of these bands only (the filter panel's buttons and boxes).</summary>
+    Public Sub FilterBands(ByVal f As CTR_PC.CTR, ByVal ParamArray bands() As String)
+        If Not Item(Of Panel)(f, "pnlDXFilter").Visible Then Item(Of Button)(f, "btnDXFilter").PerformClick()
+        Item(Of Button)(f, "btnDXClearAll").PerformClick()
+        For Each b As String In bands
+            Item(Of CheckBox)(f, "chkDX" & b).Checked = True
+        Next
+        Item(Of Button)(f, "btnDXFilterExit").PerformClick()
+    End Sub
+
+    ''' <summary>Posts a spot as the second station and waits until the DX window shows it.</summary>
+    Public Function PostSpot(ByVal f As CTR_PC.CTR, ByVal dx As DXClusterStandIn, ByVal kHz As String, ByVal dxCall As String, Optional ByVal comment As String = "") As String
+        dx.Post(Trim("DX " & kHz & " " & dxCall & " " & comment))
+        Assert.True(WaitFor(Function() DXLines(f).Exists(Function(s) s.StartsWith("DX de K9POST:") And s.Contains(dxCall))))
+        Return DXLines(f).FindLast(Function(s) s.StartsWith("DX de K9POST:") And s.Contains(dxCall))
+    End Function
+
+End Module
+
+''' <summary>A serial port that goes nowhere (a socat pty whose output is dropped): enough for the
+''' form to go on-line when no radio is needed, only the form's own tuning state.</summary>
+Public Class PtySink
+    Implements IDisposable
+
+    Private ReadOnly link As String = IO.Path.Combine(IO.Path.GetTempPath(), "ctr-dxradio-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly proc As Process
+
+    Public Sub New()
+        proc = Process.Start(New ProcessStartInfo("socat", "-u pty,link=" & link & ",raw,echo=0 OPEN:/dev/null") With {.UseShellExecute = False})
+        Dim until As Date = Date.Now.AddSeconds(5)
+        Do Until IO.File.Exists(link) Or Date.Now > until
+            Threading.Thread.Sleep(50)
+        Loop
+    End Sub
+
+    Public Sub GoOnLine(ByVal f As CTR_PC.CTR)
+        Environment.SetEnvironmentVariable("SERIALNET_COM" & f.SerialPort.ComPort, link)
+        Item(Of Button)(f, "btnOnLine").PerformClick()
+        Assert.True(Item(Of Button)(f, "btnOnLine").Text = "Radio On-line", String.Join(" / ", Prompts) & IO.File.Exists(link))
+        Assert.Equal("Radio On-line", Item(Of Button)(f, "btnOnLine").Text)
+    End Sub
+
+    Public Sub GoOffLine(ByVal f As CTR_PC.CTR)
+        If Item(Of Button)(f, "btnOnLine").Text = "Radio On-line" Then Item(Of Button)(f, "btnOnLine").PerformClick()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Try
+            proc.Kill()
+        Catch
+        End Try
+        proc.WaitForExit(2000)
+        proc.Dispose()
+    End Sub
+
+End Class
