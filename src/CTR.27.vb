@@ -163,7 +163,7 @@ Partial Public Class CTR
     End Sub
 
     Private Sub cboDXClstrTxData_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboDXClstrTxData.SelectedIndexChanged
-        txtDXClstrTxData.Text = cboDXClstrTxData.GetItemText(cboDXClstrTxData.SelectedItem)
+        txtDXClstrTxData.Text = Convert.ToString(cboDXClstrTxData.SelectedItem)
     End Sub
 
     Private Sub mnuSaveDX2Log_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSaveDX2Log.Click

@@ -95,6 +95,12 @@ Public Module DXClusterHarness
         Assert.True(WaitFor(Function() HasLine(f, "Hello " & callSign)))
     End Sub
 
+    ''' <summary>Clicks a check box as the user does (Mono raises CheckStateChanged for a click,
+    ''' not for a Checked set in code).</summary>
+    Public Sub ClickBox(ByVal box As CheckBox)
+        GetType(CheckBox).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(box, New Object() {EventArgs.Empty})
+    End Sub
+
     ''' <summary>Ticks the filter boxes of these bands only (the filter panel's buttons and boxes).</summary>
     Public Sub FilterBands(ByVal f As CTR_PC.CTR, ByVal ParamArray bands() As String)
         If Not Item(Of Panel)(f, "pnlDXFilter").Visible Then Item(Of Button)(f, "btnDXFilter").PerformClick()
@@ -114,26 +120,23 @@ Public Module DXClusterHarness
 
 End Module
 
-''' <summary>A serial port that goes nowhere (a socat pty whose output is dropped): enough for the
-''' form to go on-line when no radio is needed, only the form's own tuning state.</summary>
-Public Class PtySink
+''' <summary>A radio that takes what it is sent and answers nothing: a TCP port on 127.0.0.1 that
+''' the form reaches through its network radio settings (Comm menu, host port). Enough for the form
+''' to go on-line when only its own tuning state is looked at, not the radio's.</summary>
+Public Class RadioSink
     Implements IDisposable
 
-    Private ReadOnly link As String = IO.Path.Combine(IO.Path.GetTempPath(), "ctr-dxradio-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly proc As Process
+    Private ReadOnly listener As New TcpListener(IPAddress.Loopback, 0)
 
     Public Sub New()
-        proc = Process.Start(New ProcessStartInfo("socat", "-u pty,link=" & link & ",raw,echo=0 OPEN:/dev/null") With {.UseShellExecute = False})
-        Dim until As Date = Date.Now.AddSeconds(5)
-        Do Until IO.File.Exists(link) Or Date.Now > until
-            Threading.Thread.Sleep(50)
-        Loop
+        listener.Start()
     End Sub
 
     Public Sub GoOnLine(ByVal f As CTR_PC.CTR)
-        Environment.SetEnvironmentVariable("SERIALNET_COM" & f.SerialPort.ComPort, link)
+        Item(Of MenuItem)(f, "mnuHostPort").PerformClick()
+        Item(Of TextBox)(f, "txtFreqInput").Text = CStr(CType(listener.LocalEndpoint, IPEndPoint).Port)
+        Item(Of Button)(f, "btnOK").PerformClick()
         Item(Of Button)(f, "btnOnLine").PerformClick()
-        Assert.True(Item(Of Button)(f, "btnOnLine").Text = "Radio On-line", String.Join(" / ", Prompts) & IO.File.Exists(link))
         Assert.Equal("Radio On-line", Item(Of Button)(f, "btnOnLine").Text)
     End Sub
 
@@ -142,12 +145,7 @@ Public Class PtySink
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Try
-            proc.Kill()
-        Catch
-        End Try
-        proc.WaitForExit(2000)
-        proc.Dispose()
+        listener.Stop()
     End Sub
 
 End Class

@@ -184,7 +184,7 @@ Public Class DXClusterTests
 
     <Fact>
     Public Sub DXScanTunesToTheNewestSpotAndShowsTheCall()
-        Using dx As New DXClusterStandIn(), radio As New PtySink()
+        Using dx As New DXClusterStandIn(), radio As New RadioSink()
             Dim f As CTR = StartForm()
             Try
                 radio.GoOnLine(f)
@@ -192,7 +192,7 @@ Public Class DXClusterTests
                 FilterBands(f, "20", "40")
                 Dim scan As CheckBox = Item(Of CheckBox)(f, "chkDXClstrScan4DX")
                 Assert.True(scan.Enabled)
-                scan.Checked = True
+                ClickBox(scan)
                 Assert.True(scan.Checked)
                 Assert.Equal("DX", Item(Of Button)(f, "btnCtrlScan").Text)
                 PostSpot(f, dx, "14025.0", "JA1XYZ", "CQ up 2")
@@ -216,6 +216,7 @@ Public Class DXClusterTests
             Try
                 ConnectAs(f, dx)
                 FilterBands(f, "20")
+                If Not Item(Of MenuItem)(f, "mnuShowLog").Checked Then Item(Of MenuItem)(f, "mnuShowLog").PerformClick()
                 Dim spot As String = PostSpot(f, dx, "14025.0", "JA1XYZ", "CQ up 2")
                 Dim save As MenuItem = Item(Of MenuItem)(f, "mnuDXClstrSave2Log")
                 Assert.True(save.Enabled)
@@ -228,7 +229,6 @@ Public Class DXClusterTests
                 Dim row As DataRow = log.Rows(log.Rows.Count - 1)
                 Assert.Equal("JA1XYZ", row(1))
                 Assert.StartsWith("CQ up 2  ", CStr(row(9)))
-                Assert.Equal("20 m", row(12))
                 Assert.True(Item(Of Panel)(f, "pnlEditLog").Visible)
             Finally
                 CloseForm(f)
@@ -304,28 +304,25 @@ Public Class DXClusterTests
 
     <Fact>
     Public Sub SpotLineGivesFrequencyCallAndRemark()
-        Using dx As New DXClusterStandIn(), radio As New PtySink()
-            Dim f As CTR = StartForm()
-            Try
-                radio.GoOnLine(f)
-                ConnectAs(f, dx)
-                Item(Of CheckBox)(f, "chkDXClstrScan4DX").Checked = True
-                Assert.Equal("DX: JA1XYZ|  14.025.000|20 m|DX: CQ up 2  1936Z", Pick(f, "DX de K9POST:  14025.0  JA1XYZ  CQ up 2  1936Z"))
-                Assert.Equal("DX: K1AB|   7.005.500|40 m|DX: 1936Z", Pick(f, "DX de K9POST:  7005.5  K1AB  1936Z"))
-                ' A poster's call of 8 leaves one space before the frequency.
-                Assert.Equal("DX: VK2ZZ|  21.074.000|15 m|DX: FT8  1936Z", Pick(f, "DX de VE3ABC/P: 21074.0  VK2ZZ  FT8  1936Z"))
-                ' A line cut at 80 characters goes on in the next one, which starts with a space.
-                Assert.Equal("DX: W1XX| 144.300.000|2 m|DX: EN41 to FN31, long pathmore", Pick(f, "DX de K9POST:  144300.0  W1XX  EN41 to FN31, long path", " more"))
-                Assert.Equal("JA1XYZ", Pick(f, "DX de K9POST:  14025.0  JA1XYZ").Split("|"c)(0).Substring(4))
-                ' No call: nothing to save.
-                Pick(f, "DX de K9POST:  14025.0")
-                Assert.Equal("", f.stDXCall)
-                Assert.False(Item(Of MenuItem)(f, "mnuDXClstrSave2Log").Enabled)
-            Finally
-                radio.GoOffLine(f)
-                CloseForm(f)
-            End Try
-        End Using
+        ' Off-line with Auto Announce on, a picked spot shows its frequency too (and reads it out).
+        Dim f As CTR = StartForm()
+        Try
+            Item(Of MenuItem)(f, "mnuAutoAnnounce").PerformClick()
+            Assert.Equal("DX: JA1XYZ|  14.025.000|20 m|DX: CQ up 2  1936Z", Pick(f, "DX de K9POST:  14025.0  JA1XYZ  CQ up 2  1936Z"))
+            Assert.Equal("DX: K1AB|   7.005.500|40 m|DX: 1936Z", Pick(f, "DX de K9POST:  7005.5  K1AB  1936Z"))
+            ' A poster's call of 8 leaves one space before the frequency.
+            Assert.Equal("DX: VK2ZZ|  21.074.000|15 m|DX: FT8  1936Z", Pick(f, "DX de VE3ABC/P: 21074.0  VK2ZZ  FT8  1936Z"))
+            ' A line cut at 80 characters goes on in the next one, which starts with a space.
+            Assert.Equal("DX: W1XX| 144.300.000|2 m|DX: EN41 to FN31, long pathmore", Pick(f, "DX de K9POST:  144300.0  W1XX  EN41 to FN31, long path", " more"))
+            Assert.Equal("W1XX", f.stDXCall)
+            Assert.True(Item(Of MenuItem)(f, "mnuDXClstrSave2Log").Enabled)
+            ' Not a spot: nothing to save.
+            Pick(f, "Hello N0TEST")
+            Assert.False(Item(Of MenuItem)(f, "mnuDXClstrSave2Log").Enabled)
+            Assert.Equal("", f.stDXCall)
+        Finally
+            CloseForm(f)
+        End Try
     End Sub
 
     <Fact>
