@@ -306,7 +306,7 @@ LookupDXCallOut:
             socDX.Send(byTx, byTx.Length, SocketFlags.None)
             socDX.Send(stCR, stCR.Length, SocketFlags.None)
             lstLog.Items.Add("Tx: " & txt)
-            Call Save2DXLog(stBuffer, True)
+            Call Save2DXLog("Tx: " & txt, True)
             Application.DoEvents()
         End If
 

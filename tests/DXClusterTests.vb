@@ -253,9 +253,13 @@ Public Class DXClusterTests
                 Assert.StartsWith(">> CTR-DX Cluster Log", saved(1))
                 Assert.Equal(DXLines(f).ToArray(), saved.Skip(4).ToArray())
 
-                ' Received lines are appended while the log is being saved.
+                ' Lines sent and received are appended while the log is being saved.
                 Dim second As String = PostSpot(f, dx, "7005.0", "K1AB")
                 Assert.True(WaitFor(Function() IO.File.ReadAllLines(file).Contains(second)))
+                Item(Of TextBox)(f, "txtDXClstrTxData").Text = "HELP"
+                Item(Of Button)(f, "btnDXClstrTx").PerformClick()
+                Assert.True(WaitFor(Function() HasLine(f, "Commands: DX")))
+                Assert.Equal(DXLines(f).ToArray(), IO.File.ReadAllLines(file).Skip(4).ToArray())
 
                 Item(Of Button)(f, "btnDXClstrConn").PerformClick()
                 Item(Of ListBox)(f, "lstLog").Items.Clear()
