@@ -262,7 +262,6 @@ Public Class DXClusterTests
                 Assert.Equal(DXLines(f).ToArray(), IO.File.ReadAllLines(file).Skip(4).ToArray())
 
                 Item(Of Button)(f, "btnDXClstrConn").PerformClick()
-                Item(Of ListBox)(f, "lstLog").Items.Clear()
                 Answers.Enqueue("Open")
                 Item(Of MenuItem)(f, "mnuLoadDXLog").PerformClick()
                 Assert.Equal(IO.File.ReadAllLines(file), DXLines(f).ToArray())

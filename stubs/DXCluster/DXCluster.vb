@@ -41,6 +41,7 @@ Module DXCluster
         Console.WriteLine("DX cluster stand-in listening on 127.0.0.1:" & port)
         Do
             Dim c As New Client With {.Sock = listener.AcceptTcpClient()}
+            c.Sock.NoDelay = True
             c.Stream = c.Sock.GetStream()
             Dim t As New Thread(Sub() Serve(c)) With {.IsBackground = True}
             t.Start()
