@@ -119,33 +119,3 @@ Public Module DXClusterHarness
     End Function
 
 End Module
-
-''' <summary>A radio that takes what it is sent and answers nothing: a TCP port on 127.0.0.1 that
-''' the form reaches through its network radio settings (Comm menu, host port). Enough for the form
-''' to go on-line when only its own tuning state is looked at, not the radio's.</summary>
-Public Class RadioSink
-    Implements IDisposable
-
-    Private ReadOnly listener As New TcpListener(IPAddress.Loopback, 0)
-
-    Public Sub New()
-        listener.Start()
-    End Sub
-
-    Public Sub GoOnLine(ByVal f As CTR_PC.CTR)
-        Item(Of MenuItem)(f, "mnuHostPort").PerformClick()
-        Item(Of TextBox)(f, "txtFreqInput").Text = CStr(CType(listener.LocalEndpoint, IPEndPoint).Port)
-        Item(Of Button)(f, "btnOK").PerformClick()
-        Item(Of Button)(f, "btnOnLine").PerformClick()
-        Assert.Equal("Radio On-line", Item(Of Button)(f, "btnOnLine").Text)
-    End Sub
-
-    Public Sub GoOffLine(ByVal f As CTR_PC.CTR)
-        If Item(Of Button)(f, "btnOnLine").Text = "Radio On-line" Then Item(Of Button)(f, "btnOnLine").PerformClick()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        listener.Stop()
-    End Sub
-
-End Class

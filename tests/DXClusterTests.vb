@@ -183,11 +183,11 @@ Public Class DXClusterTests
     End Sub
 
     <Fact>
-    Public Sub DXScanTunesToTheNewestSpotAndShowsTheCall()
-        Using dx As New DXClusterStandIn(), radio As New RadioSink()
+    Public Sub DXScanTunesTheRadioToTheNewestSpotAndShowsTheCall()
+        Using dx As New DXClusterStandIn(), radio As New StandInRadio("kenwood", "--freq 7040000")
             Dim f As CTR = StartForm()
             Try
-                radio.GoOnLine(f)
+                GoOnline(f, radio, f.inKen)
                 ConnectAs(f, dx)
                 FilterBands(f, "20", "40")
                 Dim scan As CheckBox = Item(Of CheckBox)(f, "chkDXClstrScan4DX")
@@ -201,10 +201,10 @@ Public Class DXClusterTests
                 Assert.Equal("20 m", Item(Of ComboBox)(f, "cboBand").Text)
                 Assert.StartsWith("DX: CQ up 2  ", Item(Of Label)(f, "lblNotes").Text)
                 ' The poll timer sends the spot's frequency to the radio.
-                Assert.True(WaitFor(Function() Item(Of TextBox)(f, "txtFreq").Text = "  14.025.000"))
+                AssertRadio(radio, "freq=14025000")
+                AssertShown(f, "txtFreq", "  14.025.000")
             Finally
-                radio.GoOffLine(f)
-                CloseForm(f)
+                Finish(f)
             End Try
         End Using
     End Sub
