@@ -113,6 +113,7 @@ Public Class DXClusterTests
             Assert.Contains("Delete DX 14025.0 JA1XYZ CQ?", Prompts.Last())
             Assert.Equal(n, lines.Items.Count)
             Assert.Equal(0, lines.SelectedIndex)
+            Assert.Equal("YES", Item(Of TextBox)(f, "txtDXClstrTxData").Text)
         Finally
             CloseForm(f)
         End Try
@@ -337,7 +338,13 @@ Public Class DXClusterTests
                 Dim deliver = Function(kHz As String) As Boolean
                                   Dim n As Integer = DXLines(f).Count
                                   dx.Post("DX " & kHz & " K1AB")
-                                  Threading.Thread.Sleep(250)
+                                  ' The spot alone in the socket, then read as the timer does.
+                                  Dim sock As Net.Sockets.Socket = CType(GetField(f, "socDX"), Net.Sockets.Socket)
+                                  Dim until As Date = Date.Now.AddSeconds(3)
+                                  Do While sock.Available = 0 And Date.Now < until
+                                      Threading.Thread.Sleep(10)
+                                  Loop
+                                  Threading.Thread.Sleep(50)
                                   CallPrivate(f, "DXSocTxRx", "")
                                   Return DXLines(f).Count > n
                               End Function
