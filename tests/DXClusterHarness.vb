@@ -16,6 +16,7 @@ Public Class DXClusterStandIn
         Port = FreePort()
         Dim exe As String = IO.Path.GetFullPath(RootPath & "../../../../stubs/DXCluster/bin/Debug/net48/DXCluster.exe")
         proc = Process.Start(New ProcessStartInfo("mono", """" & exe & """ " & Port) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        proc.BeginOutputReadLine()
         Dim until As Date = Date.Now.AddSeconds(10)
         Do
             Try
