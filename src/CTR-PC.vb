@@ -156,6 +156,9 @@ Partial Public Class CTR
             .Item(0, 8) = "Freq"
             .Item(0, 9) = ""
             .Visible = True
+            ' Under Mono a DataGrid takes CurrentRowIndex only once it has a handle, which the grid
+            ' of a hidden list window has not yet, so the handle is made here.
+            Dim hGrid As IntPtr = .Handle
 
         End With
 

@@ -103,6 +103,8 @@ Public Module RadioHarness
         If f.boOnLine Then Item(Of Button)(f, "btnOnLine").PerformClick()
         Pump(100)
         CloseForm(f)
+        ' A test that failed half-way may leave the port open: close it before the pty goes.
+        If f.SerialPort.Enabled Then f.SerialPort.Enabled = False
     End Sub
 
     ''' <summary>Types a frequency on the keypad as a user does: click the frequency box, the keys,

@@ -100,4 +100,40 @@ Public Class RadioTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub VfoAAndBSwapAndCopyAndLockHoldsTheControls()
+        Using radio As New StandInRadio("yaesu", "--freq 145500000")
+            Dim f As CTR = StartForm()
+            Try
+                GoOnline(f, radio, f.inYaesu, f.inYaesu817)
+                Dim vfo As Button = Item(Of Button)(f, "btnVFO")
+                Dim ab As Button = Item(Of Button)(f, "btnAB")
+                AssertShown(f, "txtFreq", " 145.500.000")
+                ' VFO B starts on its own stored frequency (the first band's, 5 MHz).
+                vfo.PerformClick()
+                AssertRadio(radio, "freq=5000000")
+                Assert.Equal("VFO-B", vfo.Text)
+                TypeFrequency(f, "145.3")
+                AssertRadio(radio, "freq=145300000")
+                AssertShown(f, "txtFreq", " 145.300.000")
+                vfo.PerformClick()
+                AssertRadio(radio, "freq=145500000")
+                Assert.Equal("VFO-A", vfo.Text)
+                ' On A the copy button reads B=A: B takes A's frequency and mode.
+                Assert.Equal("B=A", ab.Text)
+                ab.PerformClick()
+                vfo.PerformClick()
+                AssertRadio(radio, "freq=145500000")
+                Assert.Equal("VFO-B", vfo.Text)
+                ' Lock holds the tuning controls (and On-line) until it is clicked again.
+                Item(Of Button)(f, "btnLock").PerformClick()
+                Assert.False(vfo.Enabled Or Item(Of HScrollBar)(f, "hscCoarse").Enabled Or Item(Of Button)(f, "btnOnLine").Enabled)
+                Item(Of Button)(f, "btnLock").PerformClick()
+                Assert.True(vfo.Enabled And Item(Of HScrollBar)(f, "hscCoarse").Enabled)
+            Finally
+                Finish(f)
+            End Try
+        End Using
+    End Sub
+
 End Class
