@@ -110,14 +110,20 @@ Public Module RadioHarness
     ''' <summary>Types a frequency on the keypad as a user does: click the frequency box, the keys,
     ''' then OK.</summary>
     Public Sub TypeFrequency(ByVal f As CTR_PC.CTR, ByVal digits As String)
-        CallPrivate(f, "txtFreq_GotFocus", f, EventArgs.Empty)
+        TypeOnKeypad(f, "txtFreq_GotFocus", digits)
+    End Sub
+
+    ''' <summary>Opens the keypad by the box's GotFocus handler (as a click on the box does), clears
+    ''' it, clicks the keys for the text ("0"-"9", ".", "-") and OK.</summary>
+    Public Sub TypeOnKeypad(ByVal f As CTR_PC.CTR, ByVal gotFocus As String, ByVal keys As String)
+        CallPrivate(f, gotFocus, f, EventArgs.Empty)
         Item(Of Button)(f, "btnClr").PerformClick()
-        For Each c As Char In digits
-            If c = "."c Then
-                Item(Of Button)(f, "btnDot").PerformClick()
-            Else
-                Item(Of Button)(f, "btn" & c).PerformClick()
-            End If
+        For Each c As Char In keys
+            Select Case c
+                Case "."c : Item(Of Button)(f, "btnDot").PerformClick()
+                Case "-"c : Item(Of Button)(f, "btnMinus").PerformClick()
+                Case Else : Item(Of Button)(f, "btn" & c).PerformClick()
+            End Select
         Next
         Item(Of Button)(f, "btnOK").PerformClick()
     End Sub

@@ -136,4 +136,67 @@ Public Class RadioTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub YaesuFmToneTypeDcsAndOffsetReachTheRadio()
+        Using radio As New StandInRadio("yaesu", "--freq 145500000")
+            Dim f As CTR = StartForm()
+            Try
+                GoOnline(f, radio, f.inYaesu, f.inYaesu817)
+                Item(Of ComboBox)(f, "cboMode").SelectedIndex = 5
+                AssertRadio(radio, "mode=8")
+                Assert.True(WaitFor(Function() Item(Of ComboBox)(f, "cboToneType").Visible))
+                Item(Of ComboBox)(f, "cboToneType").SelectedIndex = 1
+                AssertRadio(radio, "tone=tone")
+                Item(Of ComboBox)(f, "cboTone").SelectedIndex = 9
+                AssertRadio(radio, "tone=tone 88.5")
+                Item(Of ComboBox)(f, "cboToneType").SelectedIndex = 3
+                Item(Of ComboBox)(f, "cboDCS").SelectedIndex = 1
+                AssertRadio(radio, "tone=dcs", "dcs=023")
+                TypeOnKeypad(f, "txtTxOffset_GotFocus", "0.6")
+                AssertRadio(radio, "shift=plus", "offset=600000")
+                TypeOnKeypad(f, "txtTxOffset_GotFocus", "-1.6")
+                AssertRadio(radio, "shift=minus", "offset=1600000")
+            Finally
+                Finish(f)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub IcomAndKenwoodFmToneAndOffsetReachTheRadio()
+        Using radio As New StandInRadio("icom", "--freq 145500000")
+            Dim f As CTR = StartForm()
+            Try
+                GoOnline(f, radio, f.inIcom, 36)
+                Item(Of ComboBox)(f, "cboMode").SelectedIndex = 5
+                AssertRadio(radio, "mode=5")
+                Item(Of ComboBox)(f, "cboToneType").SelectedIndex = 2
+                Item(Of ComboBox)(f, "cboTone").SelectedIndex = 9
+                AssertRadio(radio, "tone=tsql 88.5")
+                TypeOnKeypad(f, "txtTxOffset_GotFocus", "0.6")
+                AssertRadio(radio, "shift=plus", "offset=600000")
+                ' DCS is not sent to an Icom: the program says so and goes back to no tone.
+                Answers.Enqueue("OK")
+                Item(Of ComboBox)(f, "cboToneType").SelectedIndex = 3
+                Assert.Contains("DCS coding not currently supported", Prompts(Prompts.Count - 1))
+                Assert.Equal(0, Item(Of ComboBox)(f, "cboToneType").SelectedIndex)
+            Finally
+                Finish(f)
+            End Try
+        End Using
+        Using radio As New StandInRadio("kenwood", "--freq 145500000")
+            Dim f As CTR = StartForm()
+            Try
+                GoOnline(f, radio, f.inKen)
+                Item(Of ComboBox)(f, "cboMode").SelectedIndex = 4
+                AssertRadio(radio, "mode=4")
+                Item(Of ComboBox)(f, "cboToneType").SelectedIndex = 1
+                Item(Of ComboBox)(f, "cboTone").SelectedIndex = 8
+                AssertRadio(radio, "tone=tone", "tone#=8")
+            Finally
+                Finish(f)
+            End Try
+        End Using
+    End Sub
+
 End Class

@@ -273,8 +273,8 @@ Public Module Radio
                 End If
                 If data Is Nothing Then Unknown("CI-V VFO", f, 0, f.Count)
                 Return
-            Case &HD ' repeater offset, BCD Hz, least significant first
-                If data.Count >= 3 Then offsetHz = ReadBcd(data, 0, data.Count, False) : Said("set offset") Else Unknown("CI-V offset", f, 0, f.Count)
+            Case &HD ' repeater offset: BCD in 10 Hz units, least significant first (as CTR-PC packs it)
+                If data.Count >= 3 Then offsetHz = ReadBcd(data, 0, data.Count, False) * 10 : Said("set offset") Else Unknown("CI-V offset", f, 0, f.Count)
                 Return
             Case &HF ' duplex: 10 simplex, 11 minus, 12 plus
                 Select Case If(data.Count = 1, data(0), 0)
