@@ -199,4 +199,50 @@ Public Class RadioTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub PttBySoftwareAndByRtsAndTheTimeOutDropsIt()
+        Using radio As New StandInRadio("kenwood", "--freq 14074000")
+            Dim f As CTR = StartForm()
+            Try
+                GoOnline(f, radio, f.inKen)
+                Dim onLine As Button = Item(Of Button)(f, "btnOnLine")
+                Dim ptt As Button = Item(Of Button)(f, "btnPTT")
+                ' The PTT kind is chosen off-line.
+                onLine.PerformClick()
+                Item(Of MenuItem)(f, "mnuSoftwarePTT").PerformClick()
+                onLine.PerformClick()
+                Assert.True(WaitFor(Function() ptt.Visible))
+                ptt.PerformClick()
+                AssertRadio(radio, "ptt=on")
+                Assert.StartsWith("PTT |120s|", ptt.Text)
+                ptt.PerformClick()
+                AssertRadio(radio, "ptt=off")
+                Assert.Equal("PTT", ptt.Text)
+                ' Time-out 10 s (the least the keypad takes): PTT drops by itself.
+                Item(Of MenuItem)(f, "mnuPTTTimeout").PerformClick()
+                Item(Of Button)(f, "btnClr").PerformClick()
+                Item(Of Button)(f, "btn1").PerformClick()
+                Item(Of Button)(f, "btn0").PerformClick()
+                Item(Of Button)(f, "btnOK").PerformClick()
+                Assert.Equal(10000, f.inPTTTimeoutMax)
+                ptt.PerformClick()
+                AssertRadio(radio, "ptt=on")
+                Assert.True(WaitFor(Function() ptt.Text = "PTT", 10000), ptt.Text)
+                AssertRadio(radio, "ptt=off")
+                ' Hardware PTT is the port's RTS line (a pty has none: the port keeps the state).
+                onLine.PerformClick()
+                Item(Of MenuItem)(f, "mnuHardwarePTT").PerformClick()
+                onLine.PerformClick()
+                Assert.True(WaitFor(Function() ptt.Visible))
+                ptt.PerformClick()
+                Assert.True(f.SerialPort.RTS)
+                Assert.StartsWith("PTT |", ptt.Text)
+                ptt.PerformClick()
+                Assert.False(f.SerialPort.RTS)
+            Finally
+                Finish(f)
+            End Try
+        End Using
+    End Sub
+
 End Class
