@@ -245,4 +245,48 @@ Public Class RadioTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub FrequencyHistoryAndMemoryBarStoreAndRecall()
+        Using radio As New StandInRadio("icom", "--freq 14074000")
+            Dim f As CTR = StartForm()
+            Try
+                GoOnline(f, radio, f.inIcom, 36)
+                Dim history As ComboBox = Item(Of ComboBox)(f, "cboHistory")
+                ' The frequency shown goes into the history after a while (about 2 s here).
+                Assert.True(WaitFor(Function() CStr(history.Items(0)).StartsWith("  14.074.000")))
+                TypeFrequency(f, "7.04")
+                AssertRadio(radio, "freq=7040000")
+                Assert.True(WaitFor(Function() history.Items.Count = 2))
+                Assert.StartsWith("   7.040.000", CStr(history.Items(0)))
+                Assert.StartsWith("  14.074.000", CStr(history.Items(1)))
+                ' Choosing an old entry tunes the radio back to it.
+                history.SelectedIndex = 1
+                AssertRadio(radio, "freq=14074000")
+                ' Memory bar: button 2's top-left corner stores the frequency shown (through the
+                ' keypad's OK); button 3's bottom-right corner stores one typed on the keypad.
+                Item(Of Button)(f, "btnBtnBar").PerformClick()
+                Dim bar As PictureBox = Item(Of PictureBox)(f, "picBtnBar")
+                Assert.True(bar.Visible)
+                AssertShown(f, "txtFreq", "  14.074.000")
+                CallPrivate(bar, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 40, 5, 0))
+                Item(Of Button)(f, "btnOK").PerformClick()
+                CallPrivate(bar, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 105, 30, 0))
+                Item(Of Button)(f, "btnClr").PerformClick()
+                For Each key As String In New String() {"2", "1", "dot", "2"}
+                    Item(Of Button)(f, If(key = "dot", "btnDot", "btn" & key)).PerformClick()
+                Next
+                Item(Of Button)(f, "btnOK").PerformClick()
+                AssertRadio(radio, "freq=14074000")
+                ' A plain click on a button tunes to what it holds.
+                CallPrivate(bar, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 90, 15, 0))
+                AssertRadio(radio, "freq=21200000")
+                CallPrivate(bar, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 55, 15, 0))
+                AssertRadio(radio, "freq=14074000")
+                AssertShown(f, "txtFreq", "  14.074.000")
+            Finally
+                Finish(f)
+            End Try
+        End Using
+    End Sub
+
 End Class
