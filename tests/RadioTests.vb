@@ -289,4 +289,50 @@ Public Class RadioTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub BluetoothModuleSetUpSendsTheAtStringsOfTheModuleType()
+        Using radio As New StandInRadio("yaesu", "--freq 145500000")
+            Dim f As CTR = StartForm()
+            Try
+                ' A BlueRadios module is set to the port's baud rate as the port opens; the radio
+                ' skips the AT text and still answers.
+                Item(Of ComboBox)(f, "cboBTType").SelectedIndex = 1
+                GoOnline(f, radio, f.inYaesu, f.inYaesu817)
+                AssertShown(f, "txtFreq", " 145.500.000")
+                For Each at As String In New String() {"""+++.""", """ATSW20,39,0,1,0.""", """ATSW24,2,0,0,0.""", """ATMD."""}
+                    Assert.Contains(at, radio.Log)
+                Next
+                Item(Of Button)(f, "btnOnLine").PerformClick()
+                ' Bluetooth panel: name, baud, transmit power and power use, Save to Flash.
+                Item(Of MenuItem)(f, "mnuBluetooth").PerformClick()
+                Assert.True(Item(Of Panel)(f, "pnlBluetooth").Visible)
+                Item(Of TextBox)(f, "txtBlueName").Text = "CTR1"
+                Item(Of ComboBox)(f, "cboBlueBaud").SelectedIndex = 4
+                Item(Of ComboBox)(f, "cboBlueTxPwr").SelectedIndex = 1
+                Item(Of ComboBox)(f, "cboBluePower").SelectedIndex = 2
+                Answers.Enqueue("OK")
+                Item(Of Button)(f, "btnBlueSave").PerformClick()
+                For Each at As String In New String() {"""ATSN,CTR1.""", """ATSPF,,15,+.""", """ATSW20,39,0,1,1.""", """ATSW21,4096,18,4096,18.""", """ATURST."""}
+                    Assert.Contains(at, radio.Log)
+                Next
+                Assert.Contains("Property Update Complete", Prompts(Prompts.Count - 1))
+                Assert.False(f.SerialPort.Enabled)
+                ' A Roving Networks module has its own commands; the menu then shows its new rate.
+                Item(Of ComboBox)(f, "cboBTType").SelectedIndex = 2
+                Item(Of MenuItem)(f, "mnuBluetooth").PerformClick()
+                Item(Of TextBox)(f, "txtBlueName").Text = "CTR2"
+                Item(Of ComboBox)(f, "cboBlueBaud").SelectedIndex = 3
+                Answers.Enqueue("OK")
+                Item(Of Button)(f, "btnBlueSave").PerformClick()
+                For Each at As String In New String() {"""$$$ST,255.""", """SN,CTR2.""", """SU,19.""", """R,1."""}
+                    Assert.Contains(at, radio.Log)
+                Next
+                Assert.Equal("Baud = 19200", Item(Of MenuItem)(f, "mnuBaud").Text)
+                Assert.Equal(19200, f.SerialPort.BaudRate)
+            Finally
+                Finish(f)
+            End Try
+        End Using
+    End Sub
+
 End Class

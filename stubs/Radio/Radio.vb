@@ -446,18 +446,23 @@ Public Module Radio
 #Region "Yaesu FT-817/847/857/897"
 
     ' Commands are 5 bytes, four parameters then the opcode. On the FT-847 the opcode's high
-    ' nibble picks main (0), sat RX (1) or sat TX (2); the others only use 0. A line of text
-    ' ending in CR (Bluetooth AT commands) is taken out and logged.
+    ' nibble picks main (0), sat RX (1) or sat TX (2); the others only use 0. Printable text up to
+    ' a CR (Bluetooth AT commands) is taken out and logged: a command always has a byte below
+    ' 20 hex or above 7E hex among its first five.
     Private Sub ParseYaesu(ByVal p As List(Of Byte))
         Do
-            If p.Count >= 2 AndAlso ((p(0) = Asc("+") And p(1) = Asc("+")) Or (p(0) = Asc("A") And p(1) = Asc("T"))) Then
-                Dim cr As Integer = p.IndexOf(13)
-                If cr < 0 Then
-                    If p.Count < 64 Then Return
-                    cr = p.Count - 1
-                End If
-                Unknown("not a Yaesu command", p, 0, cr + 1)
-                p.RemoveRange(0, cr + 1)
+            Dim k As Integer = 0
+            Do While k < p.Count AndAlso p(k) >= &H20 AndAlso p(k) <= &H7E
+                k += 1
+            Loop
+            If k < p.Count AndAlso p(k) = 13 AndAlso k > 0 Then
+                Unknown("not a Yaesu command", p, 0, k + 1)
+                p.RemoveRange(0, k + 1)
+                Continue Do
+            ElseIf k >= 5 Then
+                If k = p.Count And k < 64 Then Return
+                Unknown("not a Yaesu command", p, 0, k)
+                p.RemoveRange(0, k)
                 Continue Do
             End If
             If p.Count < 5 Then Return
