@@ -335,4 +335,27 @@ Public Class RadioTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub RadioDiagnosticsListWhatGoesToAndComesFromTheRadio()
+        Using radio As New StandInRadio("icom", "--freq 7040000 --busy 7040000=9")
+            Dim f As CTR = StartForm()
+            Try
+                GoOnline(f, radio, f.inIcom, 36)
+                Item(Of MenuItem)(f, "mnuRadioDiagnostics").PerformClick()
+                Dim log As ListBox = Item(Of ListBox)(f, "lstLog")
+                Dim has As Func(Of String, Boolean) = Function(t) WaitFor(Function() log.Items.Cast(Of Object)().Any(Function(o) CStr(o) = t))
+                Assert.True(has("Tx: FE FE 70 E0 03 FD "))
+                Assert.True(has("Rx FREQ: FE FE E0 70 03 00 00 04 07 00 FD "))
+                Assert.True(has("Tx: FE FE 70 E0 15 02 FD "))
+                Assert.True(has("Rx SMTR: FE FE E0 70 15 02 01 21 FD "))
+                Item(Of MenuItem)(f, "mnuRadioDiagnostics").PerformClick()
+                Dim n As Integer = log.Items.Count
+                Pump(600)
+                Assert.Equal(n, log.Items.Count)
+            Finally
+                Finish(f)
+            End Try
+        End Using
+    End Sub
+
 End Class
