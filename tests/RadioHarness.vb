@@ -69,6 +69,80 @@ Public Class StandInRadio
 
 End Class
 
+''' <summary>Stands in for the voice read-out's folder: each WAV file of the program's folder
+''' becomes a named pipe in a folder of its own that hands out the file's bytes, so the order in
+''' which the program opens them to play is seen. Point the form's stRootPath at Dir.</summary>
+Public Class WavTap
+    Implements IDisposable
+
+    Public ReadOnly Dir As String
+    Private ReadOnly played As New List(Of String)
+    Private ReadOnly pipes As New List(Of String)
+    Private stopping As Boolean
+
+    ' Flags: 1 O_WRONLY, 800 hex O_NONBLOCK.
+    Private Declare Function open Lib "libc" (ByVal path As String, ByVal flags As Integer) As Integer
+    Private Declare Function close Lib "libc" (ByVal fd As Integer) As Integer
+    Private Declare Function write Lib "libc" (ByVal fd As Integer, ByVal buf() As Byte, ByVal count As IntPtr) As IntPtr
+
+    Public Sub New()
+        Dir = IO.Path.Combine(IO.Path.GetTempPath(), "ctrpc-wav-" & Process.GetCurrentProcess().Id) & "/"
+        IO.Directory.CreateDirectory(Dir)
+        For Each wav As String In IO.Directory.GetFiles(RootPath, "*.wav")
+            Dim pipe As String = Dir & IO.Path.GetFileName(wav)
+            If Not IO.File.Exists(pipe) Then Process.Start("mkfifo", """" & pipe & """").WaitForExit()
+            pipes.Add(pipe)
+            Dim data() As Byte = IO.File.ReadAllBytes(wav)
+            Dim t As New Threading.Thread(Sub() Serve(pipe, data))
+            t.IsBackground = True
+            t.Start()
+        Next
+    End Sub
+
+    ' Plain open(2)/write(2): Mono's FileStream would refuse the pipe while the player has it
+    ' open (its own sharing rules).
+    Private Sub Serve(ByVal pipe As String, ByVal data() As Byte)
+        Do
+            ' Opening for writing waits until the program opens the pipe to read it.
+            Dim fd As Integer = open(pipe, 1)
+            If fd < 0 Or stopping Then
+                If fd >= 0 Then close(fd)
+                Return
+            End If
+            SyncLock played
+                played.Add(IO.Path.GetFileNameWithoutExtension(pipe))
+            End SyncLock
+            write(fd, data, New IntPtr(data.Length))
+            close(fd)
+            ' Lets the player read to the end and let go (each file plays far longer than this).
+            Threading.Thread.Sleep(30)
+        Loop
+    End Sub
+
+    ''' <summary>The files played so far, by name without ".wav", in order; then forgets them.</summary>
+    Public Function Take() As String
+        SyncLock played
+            Dim s As String = String.Join(" ", played)
+            played.Clear()
+            Return s
+        End SyncLock
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        stopping = True
+        ' Opening each pipe to read frees its waiting writer, which then sees the stop.
+        For Each pipe As String In pipes
+            Dim fd As Integer = open(pipe, &H800)
+            If fd >= 0 Then close(fd)
+        Next
+        Try
+            IO.Directory.Delete(Dir, True)
+        Catch
+        End Try
+    End Sub
+
+End Class
+
 Public Module RadioHarness
 
     ''' <summary>Chooses the radio (and model, if given) in the main window, sets Comm > COM port

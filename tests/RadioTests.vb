@@ -358,4 +358,31 @@ Public Class RadioTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub VoiceReadOutPlaysTheFrequencyAndModeInOrder()
+        Using radio As New StandInRadio("kenwood", "--freq 14074000"), wav As New WavTap()
+            Dim f As CTR = StartForm()
+            Try
+                GoOnline(f, radio, f.inKen)
+                AssertShown(f, "cboMode", "USB")
+                f.stRootPath = wav.Dir
+                wav.Take()
+                Item(Of Button)(f, "btnPlayWav").PerformClick()
+                Assert.Equal("1 4 Point 0 7 4 Pause USB", wav.Take())
+                ' Auto-announce reads out a new frequency once the display has settled on it.
+                Item(Of MenuItem)(f, "mnuAutoAnnounce").PerformClick()
+                TypeFrequency(f, "7.04")
+                Assert.True(WaitFor(Function() wav.Take() = "7 Point 0 4 Pause USB"))
+                ' Announce-call spells the call of a DX spot chosen in the DX list.
+                Item(Of MenuItem)(f, "mnuAnnounceCall").PerformClick()
+                Dim log As ListBox = Item(Of ListBox)(f, "lstLog")
+                log.Items.Add("DX de N0XX:  14025.0  K1ABC  CQ")
+                log.SelectedIndex = log.Items.Count - 1
+                Assert.Equal("Pause K 1 A B C Pause", wav.Take())
+            Finally
+                Finish(f)
+            End Try
+        End Using
+    End Sub
+
 End Class
