@@ -191,12 +191,11 @@ Partial Public Class CTR
                     End If
                 ElseIf tempFreqType = Chr(&H3) Then
                     ' The frequency bytes are read from position 10 downward. A 10-character reply
-                    ' has no MHz byte, so MHz is blanked and inOffset moves every later read one
-                    ' position left.
+                    ' (four bytes, IC-731/735) has no hundreds-of-MHz byte, so that pair is blanked
+                    ' and the other four are read where they are.
                     If tempFreq.Length > 9 Then
                         If tempFreq.Length = 10 Then
                             tempMHz = "  "
-                            inOffset = -1
                         Else
                             tempMHz = Hex(Asc(Mid(tempFreq, 10 + inOffset, 1)))
                             If Len(tempMHz) < 2 Then

@@ -5,11 +5,11 @@ Public Class RadioTests
 
     <Fact>
     Public Sub IcomFrequencyModeAndSMeterFollowTheRadioAndOffLineClosesThePort()
-        Using radio As New StandInRadio("icom", "--freq 7040000 --busy 7040000=9")
+        Using radio As New StandInRadio("icom", "--freq 145980000 --busy 145980000=9")
             Dim f As CTR = StartForm()
             Try
                 GoOnline(f, radio, f.inIcom, 36)
-                Assert.True(WaitFor(Function() Item(Of TextBox)(f, "txtFreq").Text = "   7.040.000"), Item(Of TextBox)(f, "txtFreq").Text & vbLf & radio.Log & vbLf & String.Join(vbLf, Prompts))
+                Assert.True(WaitFor(Function() Item(Of TextBox)(f, "txtFreq").Text = " 145.980.000"), Item(Of TextBox)(f, "txtFreq").Text & vbLf & radio.Log & vbLf & String.Join(vbLf, Prompts))
                 Assert.True(WaitFor(Function() Item(Of Label)(f, "lblSMtr").Text = "S9"), radio.Log)
                 Assert.True(WaitFor(Function() Item(Of ComboBox)(f, "cboMode").Text = "USB"), Item(Of ComboBox)(f, "cboMode").Text)
             Finally
@@ -383,6 +383,177 @@ Public Class RadioTests
                 Finish(f)
             End Try
         End Using
+    End Sub
+
+    ' The rules below are fed to the reply decoder as the serial reader hands them on.
+    Private Shared Sub Reply(ByVal f As CTR, ByVal rxType As String, ByVal ParamArray bytes() As Integer)
+        Dim s As String = ""
+        For Each b As Integer In bytes
+            s &= If(Item(Of ComboBox)(f, "cboRadio").SelectedIndex = f.inYaesu, b.ToString("X2"), Chr(b))
+        Next
+        f.stRxBuff = s
+        f.stRxType = rxType
+        CallPrivate(f, "DecodeRxData1")
+    End Sub
+
+    Private Shared Sub ReplyText(ByVal f As CTR, ByVal rxType As String, ByVal text As String)
+        f.stRxBuff = text
+        f.stRxType = rxType
+        CallPrivate(f, "DecodeRxData1")
+    End Sub
+
+    <Fact>
+    Public Sub IcomBcdFrequencyAndModeDecoding()
+        Dim f As CTR = StartForm()
+        Try
+            Item(Of ComboBox)(f, "cboRadio").SelectedIndex = f.inIcom
+            Dim freq As TextBox = Item(Of TextBox)(f, "txtFreq")
+            ' Five BCD bytes, least significant first; a leading zero digit is blanked.
+            Reply(f, "", &HFE, &HFE, &HE0, &H70, 3, &H0, &H0, &H52, &H46, &H1, &HFD)
+            Assert.Equal(" 146.520.000", freq.Text)
+            Reply(f, "", &HFE, &HFE, &HE0, &H70, 3, &H56, &H34, &H12, &H96, &H12, &HFD)
+            Assert.Equal("1296.123.456", freq.Text)
+            Reply(f, "", &HFE, &HFE, &HE0, &H70, 3, &H90, &H78, &H56, &H3, &H0, &HFD)
+            Assert.Equal("   3.567.890", freq.Text)
+            ' Four bytes (IC-731/735): no hundreds-of-MHz byte.
+            Reply(f, "", &HFE, &HFE, &HE0, &H70, 3, &H0, &H50, &H14, &H7, &HFD)
+            Assert.Equal("   7.145.000", freq.Text)
+            ' A frame too short for a frequency leaves the display alone.
+            Reply(f, "", &HFE, &HFE, &HE0, &H70, 3, &H0, &HFD)
+            Assert.Equal("   7.145.000", freq.Text)
+            ' Mode byte of a 04 reply, filter byte after it.
+            Dim modes() As String = {"LSB", "USB", "AM", "CW", "RTTY", "FM", "FM", "CWr", "RTTYr"}
+            For m As Integer = 0 To 8
+                Reply(f, "", &HFE, &HFE, &HE0, &H70, 4, m, 1, &HFD)
+                Assert.Equal(modes(m), Item(Of ComboBox)(f, "cboMode").Text)
+            Next
+            ' An unknown mode keeps the last one.
+            Reply(f, "", &HFE, &HFE, &HE0, &H70, 4, &H17, 1, &HFD)
+            Assert.Equal("RTTYr", Item(Of ComboBox)(f, "cboMode").Text)
+        Finally
+            CloseForm(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub KenwoodIfFrameAndFaReplyDecoding()
+        Dim f As CTR = StartForm()
+        Try
+            Item(Of ComboBox)(f, "cboRadio").SelectedIndex = f.inKen
+            Dim freq As TextBox = Item(Of TextBox)(f, "txtFreq")
+            ' IF: 11 frequency digits from position 3, the mode digit at position 30, 38 long.
+            ReplyText(f, "FREQ", "IF00014074560" & "0000+00000000000" & "3" & "0000000;")
+            Assert.Equal("  14.074.560", freq.Text)
+            Assert.Equal("CW", Item(Of ComboBox)(f, "cboMode").Text)
+            ReplyText(f, "FREQ", "IF00432100000" & "0000+00000000000" & "4" & "0000000;")
+            Assert.Equal(" 432.100.000", freq.Text)
+            Assert.Equal("FM", Item(Of ComboBox)(f, "cboMode").Text)
+            ' 7 reads as the list's CWr, the entry whose index sends 7.
+            Dim modes() As String = {"LSB", "USB", "CW", "FM", "AM", "FSK", "CWr"}
+            For m As Integer = 1 To 7
+                ReplyText(f, "FREQ", "IF00007040000" & "0000+00000000000" & m & "0000000;")
+                Assert.Equal(modes(m - 1), Item(Of ComboBox)(f, "cboMode").Text)
+            Next
+            ' The FA reply after a set carries the frequency only; the mode stays.
+            ReplyText(f, "FREQ", "FA00001838000;")
+            Assert.Equal("   1.838.000", freq.Text)
+            Assert.Equal("CWr", Item(Of ComboBox)(f, "cboMode").Text)
+            ' Too short to hold a frequency: ignored.
+            ReplyText(f, "FREQ", "FA0000183;")
+            Assert.Equal("   1.838.000", freq.Text)
+            ' ID: three digits name the model.
+            ReplyText(f, "MODEL", "ID019;")
+            Assert.Equal("CTR: TS-2000", Item(Of Label)(f, "lblName").Text)
+            ReplyText(f, "MODEL", "ID005;")
+            Assert.Equal("CTR: TS-005", Item(Of Label)(f, "lblName").Text)
+        Finally
+            CloseForm(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub YaesuFrequencyAndModeBytesBothWays()
+        Using radio As New StandInRadio("yaesu", "--freq 7040000")
+            Dim f As CTR = StartForm()
+            Try
+                Item(Of ComboBox)(f, "cboRadio").SelectedIndex = f.inYaesu
+                Item(Of ComboBox)(f, "cboModel").SelectedIndex = f.inYaesu817
+                Dim freq As TextBox = Item(Of TextBox)(f, "txtFreq")
+                ' Four BCD bytes in 10 Hz, most significant first, then the mode byte.
+                Reply(f, "FREQ", &H1, &H40, &H74, &H56, &H1)
+                Assert.Equal("  14.074.560", freq.Text)
+                Assert.Equal("USB", Item(Of ComboBox)(f, "cboMode").Text)
+                Reply(f, "FREQ", &H43, &H21, &H0, &H0, &H88)
+                Assert.Equal(" 432.100.000", freq.Text)
+                Assert.Equal("FM", Item(Of ComboBox)(f, "cboMode").Text)
+                Assert.True(Item(Of Label)(f, "lblNarrow").Visible)
+                Dim codes() As Integer = {0, 1, 2, 3, 4, 6, 8, &HA, &HC}
+                Dim modes() As String = {"LSB", "USB", "CW", "CWr", "AM", "FM", "FM", "Dig", "Pkt"}
+                For i As Integer = 0 To codes.Length - 1
+                    Reply(f, "FREQ", &H0, &H70, &H40, &H0, codes(i))
+                    Assert.Equal(modes(i), Item(Of ComboBox)(f, "cboMode").Text)
+                    Assert.False(Item(Of Label)(f, "lblNarrow").Visible)
+                Next
+                ' A reply of the wrong length is not a frequency.
+                Reply(f, "FREQ", &H14, &H50, &H0, &H1)
+                Assert.Equal("   7.040.000", freq.Text)
+                ' The other way: the set command's bytes as the radio reads them.
+                GoOnline(f, radio, f.inYaesu, f.inYaesu817)
+                TypeFrequency(f, "432.12345")
+                AssertRadio(radio, "freq=432123450")
+                TypeFrequency(f, "0.475")
+                AssertRadio(radio, "freq=475000")
+                Item(Of ComboBox)(f, "cboMode").SelectedIndex = 6
+                AssertRadio(radio, "mode=A")
+            Finally
+                Finish(f)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SMeterScalesOfEachFamily()
+        Dim f As CTR = StartForm()
+        Try
+            Dim meter As ProgressBar = Item(Of ProgressBar)(f, "prgSMtr")
+            Dim label As Label = Item(Of Label)(f, "lblSMtr")
+            ' Icom: hundreds in the first byte, BCD tens and ones in the second (0-255).
+            Item(Of ComboBox)(f, "cboRadio").SelectedIndex = f.inIcom
+            Dim icom(,) As Integer = {{0, &H0, 0}, {0, &H17, 0}, {0, &H18, 1}, {1, &H20, 8}, {1, &H21, 9}, {2, &H40, 14}, {2, &H41, 15}, {2, &H55, 15}}
+            For i As Integer = 0 To icom.GetUpperBound(0)
+                Reply(f, "", &HFE, &HFE, &HE0, &H70, &H15, 2, icom(i, 0), icom(i, 1), &HFD)
+                Assert.Equal(icom(i, 2), meter.Value)
+            Next
+            Assert.Equal("S9+60", label.Text)
+            Assert.Equal(Drawing.Color.Red, label.BackColor)
+            ' A squelch frame is not a meter reading.
+            Reply(f, "", &HFE, &HFE, &HE0, &H70, &H15, 1, 1, &HFD)
+            Assert.Equal(15, meter.Value)
+            ' Kenwood and Elecraft: 0-30, halved; the TS-2000 answers SM0 with one digit more.
+            Item(Of ComboBox)(f, "cboRadio").SelectedIndex = f.inKen
+            ReplyText(f, "SMTR", "SM0018;")
+            Assert.Equal(9, meter.Value)
+            Assert.Equal("S9", label.Text)
+            Assert.Equal(Drawing.Color.LightGray, label.BackColor)
+            ReplyText(f, "SMTR", "SM00030;")
+            Assert.Equal(15, meter.Value)
+            ReplyText(f, "SMTR", "SM0018")
+            Assert.Equal(15, meter.Value)
+            ' Yaesu FT-817 group: the low four bits; FT-847: the low five, halved.
+            Item(Of ComboBox)(f, "cboRadio").SelectedIndex = f.inYaesu
+            Item(Of ComboBox)(f, "cboModel").SelectedIndex = f.inYaesu817
+            Reply(f, "SMTR", &H87)
+            Assert.Equal(7, meter.Value)
+            Assert.Equal("S7", label.Text)
+            Reply(f, "SMTR", &H1C)
+            Assert.Equal(12, meter.Value)
+            Assert.Equal("S9+30", label.Text)
+            Item(Of ComboBox)(f, "cboModel").SelectedIndex = f.inYaesu847
+            Reply(f, "SMTR", &H1F)
+            Assert.Equal(15, meter.Value)
+        Finally
+            CloseForm(f)
+        End Try
     End Sub
 
 End Class

@@ -11,6 +11,7 @@
 ' Radio.exe icom|kenwood|elecraft|yaesu [options]
 '   --freq HZ        starting frequency (default 14074000)
 '   --id N           Kenwood/Elecraft ID number (default 19 for kenwood, 17 for elecraft)
+'   --civ4           Icom: answer the frequency in four bytes (IC-731/735) instead of five
 '   --level S        signal level everywhere, S-meter units 0-15 (default 0: quiet, squelch shut)
 '   --busy HZ=S      a frequency that carries a signal of level S (0-15); give it once for each
 '                    busy frequency (no ":" or "," here: socat's EXEC address takes those)
@@ -25,6 +26,7 @@ Public Module Radio
     Private ReadOnly busy As New Dictionary(Of Long, Integer)
     Private floorLevel As Integer
     Private kenId As Integer = -1
+    Private civBytes As Integer = 5
 
     ' Radio state. VFO 0 is A (FT-847: main), 1 is B (FT-847: sat RX), 2 is FT-847 sat TX.
     Private ReadOnly freq() As Long = {14074000, 14074000, 14074000}
@@ -56,6 +58,7 @@ Public Module Radio
                         Dim p() As String = args(i).Split("="c)
                         busy(CLng(p(0))) = CInt(p(1))
                     Case "--tcp" : i += 1 : tcpPort = CInt(args(i))
+                    Case "--civ4" : civBytes = 4
                     Case "-v" : verbose = True
                     Case Else : family = args(i).ToLowerInvariant()
                 End Select
@@ -65,7 +68,7 @@ Public Module Radio
             family = ""
         End Try
         If family <> "icom" And family <> "kenwood" And family <> "elecraft" And family <> "yaesu" Then
-            Console.Error.WriteLine("usage: Radio.exe icom|kenwood|elecraft|yaesu [--freq HZ] [--id N] [--level S] [--busy HZ=S]... [--tcp PORT] [-v]")
+            Console.Error.WriteLine("usage: Radio.exe icom|kenwood|elecraft|yaesu [--freq HZ] [--id N] [--civ4] [--level S] [--busy HZ=S]... [--tcp PORT] [-v]")
             Return 2
         End If
         If kenId < 0 Then kenId = If(family = "elecraft", 17, 19)
@@ -246,7 +249,7 @@ Public Module Radio
         Dim answer As New List(Of Byte)
         Select Case cmd
             Case &H3 ' read frequency
-                If data.Count = 0 Then answer.AddRange(BcdLE(freq(vfo) Mod 10000000000L, 5))
+                If data.Count = 0 Then answer.AddRange(BcdLE(freq(vfo) Mod CLng(10 ^ (2 * civBytes)), civBytes))
             Case &H4 ' read mode and filter
                 If data.Count = 0 Then answer.Add(CByte(mode(vfo))) : answer.Add(1)
             Case &H5 ' set frequency (4 or 5 BCD bytes); answered with the frequency set
