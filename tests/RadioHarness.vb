@@ -146,9 +146,9 @@ End Class
 Public Module RadioHarness
 
     ''' <summary>Chooses the radio (and model, if given) in the main window, sets Comm > COM port
-    ''' (answering its prompt) to a port that the stand-in's pty is named for, 9600 baud, and
-    ''' clicks On-line; waits until the first frequency is shown.</summary>
-    Public Sub GoOnline(ByVal f As CTR_PC.CTR, ByVal radio As StandInRadio, ByVal family As Integer, Optional ByVal model As Integer = -1, Optional ByVal comPort As Integer = 5)
+    ''' (answering its prompt) to a port that the stand-in's pty is named for, 9600 baud, the poll
+    ''' speed if given, and clicks On-line; waits until the first frequency is shown.</summary>
+    Public Sub GoOnline(ByVal f As CTR_PC.CTR, ByVal radio As StandInRadio, ByVal family As Integer, Optional ByVal model As Integer = -1, Optional ByVal comPort As Integer = 5, Optional ByVal pollSpeed As Integer = 0)
         Item(Of ComboBox)(f, "cboRadio").SelectedIndex = family
         If model >= 0 Then Item(Of ComboBox)(f, "cboModel").SelectedIndex = model
         Environment.SetEnvironmentVariable("SERIALNET_COM" & comPort, radio.Link)
@@ -156,6 +156,15 @@ Public Module RadioHarness
         Item(Of MenuItem)(f, "mnuSetCOMPort").PerformClick()
         Pump(100)
         Item(Of MenuItem)(f, "mnu9600").PerformClick()
+        If pollSpeed > 0 Then
+            ' Comm > Poll Speed opens the keypad.
+            Item(Of MenuItem)(f, "mnuPollSpeed").PerformClick()
+            Item(Of Button)(f, "btnClr").PerformClick()
+            For Each c As Char In CStr(pollSpeed)
+                Item(Of Button)(f, "btn" & c).PerformClick()
+            Next
+            Item(Of Button)(f, "btnOK").PerformClick()
+        End If
         Item(Of Button)(f, "btnOnLine").PerformClick()
         Assert.True(WaitFor(Function() Item(Of TextBox)(f, "txtFreq").Text.Trim() <> ""), "no frequency shown; stand-in said: " & radio.Log)
     End Sub
@@ -164,6 +173,11 @@ Public Module RadioHarness
     Public Sub AssertRadio(ByVal radio As StandInRadio, ByVal ParamArray parts() As String)
         Assert.True(WaitFor(Function() Array.TrueForAll(parts, Function(p) (radio.State & " ").Contains(" " & p & " ") Or radio.State.Contains("[" & p & " ")), 3000), _
                     "expected " & String.Join(" ", parts) & ", stand-in said:" & vbLf & radio.Log)
+    End Sub
+
+    ''' <summary>Waits until the stand-in has logged the text.</summary>
+    Public Sub AssertLogged(ByVal radio As StandInRadio, ByVal text As String)
+        Assert.True(WaitFor(Function() radio.Log.Contains(text), 3000), "expected """ & text & """, stand-in said:" & vbLf & radio.Log)
     End Sub
 
     ''' <summary>Waits until the form shows text in the named control.</summary>

@@ -8,14 +8,19 @@ Public Class RadioTests
         Using radio As New StandInRadio("icom", "--freq 145980000 --busy 145980000=9")
             Dim f As CTR = StartForm()
             Try
-                GoOnline(f, radio, f.inIcom, 36)
-                Assert.True(WaitFor(Function() Item(Of TextBox)(f, "txtFreq").Text = " 145.980.000"), Item(Of TextBox)(f, "txtFreq").Text & vbLf & radio.Log & vbLf & String.Join(vbLf, Prompts))
-                Assert.True(WaitFor(Function() Item(Of Label)(f, "lblSMtr").Text = "S9"), radio.Log)
-                Assert.True(WaitFor(Function() Item(Of ComboBox)(f, "cboMode").Text = "USB"), Item(Of ComboBox)(f, "cboMode").Text)
+                GoOnline(f, radio, f.inIcom, 36, pollSpeed:=200)
+                Assert.Equal(100, Item(Of Timer)(f, "tmrPoll").Interval)
+                Assert.Equal("CTR: Icom 7000", Item(Of Label)(f, "lblName").Text)
+                AssertShown(f, "txtFreq", " 145.980.000")
+                AssertShown(f, "lblSMtr", "S9")
+                AssertShown(f, "cboMode", "USB")
+                Assert.Equal("On-line: COM5 at 9600 baud", Item(Of Label)(f, "lblNotes").Text)
+                Item(Of Button)(f, "btnOnLine").PerformClick()
+                Assert.False(f.SerialPort.Enabled)
+                Assert.Equal("Radio Off-line", Item(Of Button)(f, "btnOnLine").Text)
             Finally
                 Finish(f)
             End Try
-            Assert.False(f.SerialPort.Enabled)
         End Using
     End Sub
 
@@ -300,7 +305,7 @@ Public Class RadioTests
                 GoOnline(f, radio, f.inYaesu, f.inYaesu817)
                 AssertShown(f, "txtFreq", " 145.500.000")
                 For Each at As String In New String() {"""+++.""", """ATSW20,39,0,1,0.""", """ATSW24,2,0,0,0.""", """ATMD."""}
-                    Assert.Contains(at, radio.Log)
+                    AssertLogged(radio, at)
                 Next
                 Item(Of Button)(f, "btnOnLine").PerformClick()
                 ' Bluetooth panel: name, baud, transmit power and power use, Save to Flash.
@@ -313,7 +318,7 @@ Public Class RadioTests
                 Answers.Enqueue("OK")
                 Item(Of Button)(f, "btnBlueSave").PerformClick()
                 For Each at As String In New String() {"""ATSN,CTR1.""", """ATSPF,,15,+.""", """ATSW20,39,0,1,1.""", """ATSW21,4096,18,4096,18.""", """ATURST."""}
-                    Assert.Contains(at, radio.Log)
+                    AssertLogged(radio, at)
                 Next
                 Assert.Contains("Property Update Complete", Prompts(Prompts.Count - 1))
                 Assert.False(f.SerialPort.Enabled)
@@ -325,7 +330,7 @@ Public Class RadioTests
                 Answers.Enqueue("OK")
                 Item(Of Button)(f, "btnBlueSave").PerformClick()
                 For Each at As String In New String() {"""$$$ST,255.""", """SN,CTR2.""", """SU,19.""", """R,1."""}
-                    Assert.Contains(at, radio.Log)
+                    AssertLogged(radio, at)
                 Next
                 Assert.Equal("Baud = 19200", Item(Of MenuItem)(f, "mnuBaud").Text)
                 Assert.Equal(19200, f.SerialPort.BaudRate)
@@ -379,6 +384,35 @@ Public Class RadioTests
                 log.Items.Add("DX de N0XX:  14025.0  K1ABC  CQ")
                 log.SelectedIndex = log.Items.Count - 1
                 Assert.Equal("Pause K 1 A B C Pause", wav.Take())
+            Finally
+                Finish(f)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Ft847VfoModeReadsAndTunesTheSatelliteVfos()
+        Using radio As New StandInRadio("yaesu", "--freq 145900000")
+            Dim f As CTR = StartForm()
+            Try
+                GoOnline(f, radio, f.inYaesu, f.inYaesu847)
+                Dim chk As CheckBox = Item(Of CheckBox)(f, "chkVFOMode")
+                Dim sel As ComboBox = Item(Of ComboBox)(f, "cboVFOMode")
+                Assert.True(chk.Visible)
+                Assert.False(sel.Enabled)
+                chk.CheckState = CheckState.Checked
+                AssertLogged(radio, "satellite mode on")
+                Assert.True(sel.Enabled)
+                ' S-Rx: the sat RX VFO is read and tuned (opcodes 13 and 11 hex), Main stays put.
+                sel.SelectedIndex = 1
+                TypeFrequency(f, "435.8")
+                AssertRadio(radio, "vfo=B", "freq=435800000")
+                AssertShown(f, "txtFreq", " 435.800.000")
+                sel.SelectedIndex = 0
+                AssertShown(f, "txtFreq", " 145.900.000")
+                chk.CheckState = CheckState.Unchecked
+                AssertLogged(radio, "satellite mode off")
+                Assert.False(sel.Enabled)
             Finally
                 Finish(f)
             End Try
