@@ -65,6 +65,10 @@ Public Class StandInRadio
         Catch
         End Try
         socat.Dispose()
+        Try
+            IO.File.Delete(Link)
+        Catch
+        End Try
     End Sub
 
 End Class
