@@ -30,9 +30,9 @@ Public Class RadioTests
             Dim f As CTR = StartForm()
             Try
                 GoOnline(f, radio, f.inKen)
-                Assert.True(WaitFor(Function() Item(Of TextBox)(f, "txtFreq").Text = "   7.040.000"), Item(Of TextBox)(f, "txtFreq").Text & vbLf & radio.Log)
-                Assert.True(WaitFor(Function() Item(Of Label)(f, "lblSMtr").Text = "S9+30"), Item(Of Label)(f, "lblSMtr").Text & vbLf & radio.Log)
-                Assert.True(WaitFor(Function() Item(Of ComboBox)(f, "cboMode").Text = "USB"), Item(Of ComboBox)(f, "cboMode").Text)
+                AssertShown(f, "txtFreq", "   7.040.000")
+                AssertShown(f, "lblSMtr", "S9+30")
+                AssertShown(f, "cboMode", "USB")
                 Assert.Equal("CTR: TS-2000", Item(Of Label)(f, "lblName").Text)
             Finally
                 Finish(f)
@@ -46,9 +46,9 @@ Public Class RadioTests
             Dim f As CTR = StartForm()
             Try
                 GoOnline(f, radio, f.inElecraft)
-                Assert.True(WaitFor(Function() Item(Of TextBox)(f, "txtFreq").Text = "   3.573.000"), Item(Of TextBox)(f, "txtFreq").Text & vbLf & radio.Log)
-                Assert.True(WaitFor(Function() Item(Of Label)(f, "lblSMtr").Text = "S5"), Item(Of Label)(f, "lblSMtr").Text & vbLf & radio.Log)
-                Assert.True(WaitFor(Function() Item(Of ComboBox)(f, "cboMode").Text = "USB"), Item(Of ComboBox)(f, "cboMode").Text)
+                AssertShown(f, "txtFreq", "   3.573.000")
+                AssertShown(f, "lblSMtr", "S5")
+                AssertShown(f, "cboMode", "USB")
             Finally
                 Finish(f)
             End Try
@@ -61,9 +61,9 @@ Public Class RadioTests
             Dim f As CTR = StartForm()
             Try
                 GoOnline(f, radio, f.inYaesu, f.inYaesu817)
-                Assert.True(WaitFor(Function() Item(Of TextBox)(f, "txtFreq").Text = " 145.500.000"), Item(Of TextBox)(f, "txtFreq").Text & vbLf & radio.Log)
-                Assert.True(WaitFor(Function() Item(Of Label)(f, "lblSMtr").Text = "S7"), Item(Of Label)(f, "lblSMtr").Text & vbLf & radio.Log)
-                Assert.True(WaitFor(Function() Item(Of ComboBox)(f, "cboMode").Text = "USB"), Item(Of ComboBox)(f, "cboMode").Text)
+                AssertShown(f, "txtFreq", " 145.500.000")
+                AssertShown(f, "lblSMtr", "S7")
+                AssertShown(f, "cboMode", "USB")
             Finally
                 Finish(f)
             End Try
