@@ -65,6 +65,84 @@ Public Class StandInRadio
         Catch
         End Try
         socat.Dispose()
+        Try
+            IO.File.Delete(Link)
+        Catch
+        End Try
+    End Sub
+
+End Class
+
+''' <summary>Stands in for the voice read-out's folder: each WAV file of the program's folder
+''' becomes a named pipe in a folder of its own that hands out the file's bytes, so the order in
+''' which the program opens them to play is seen. Point the form's stRootPath at Dir.</summary>
+Public Class WavTap
+    Implements IDisposable
+
+    Public ReadOnly Dir As String
+    Private ReadOnly played As New List(Of String)
+    Private ReadOnly pipes As New List(Of String)
+    Private stopping As Boolean
+
+    ' Flags: 1 O_WRONLY, 800 hex O_NONBLOCK.
+    Private Declare Function open Lib "libc" (ByVal path As String, ByVal flags As Integer) As Integer
+    Private Declare Function close Lib "libc" (ByVal fd As Integer) As Integer
+    Private Declare Function write Lib "libc" (ByVal fd As Integer, ByVal buf() As Byte, ByVal count As IntPtr) As IntPtr
+
+    Public Sub New()
+        Dir = IO.Path.Combine(IO.Path.GetTempPath(), "ctrpc-wav-" & Process.GetCurrentProcess().Id) & "/"
+        IO.Directory.CreateDirectory(Dir)
+        For Each wav As String In IO.Directory.GetFiles(RootPath, "*.wav")
+            Dim pipe As String = Dir & IO.Path.GetFileName(wav)
+            If Not IO.File.Exists(pipe) Then Process.Start("mkfifo", """" & pipe & """").WaitForExit()
+            pipes.Add(pipe)
+            Dim data() As Byte = IO.File.ReadAllBytes(wav)
+            Dim t As New Threading.Thread(Sub() Serve(pipe, data))
+            t.IsBackground = True
+            t.Start()
+        Next
+    End Sub
+
+    ' Plain open(2)/write(2): Mono's FileStream would refuse the pipe while the player has it
+    ' open (its own sharing rules).
+    Private Sub Serve(ByVal pipe As String, ByVal data() As Byte)
+        Do
+            ' Opening for writing waits until the program opens the pipe to read it.
+            Dim fd As Integer = open(pipe, 1)
+            If fd < 0 Or stopping Then
+                If fd >= 0 Then close(fd)
+                Return
+            End If
+            SyncLock played
+                played.Add(IO.Path.GetFileNameWithoutExtension(pipe))
+            End SyncLock
+            write(fd, data, New IntPtr(data.Length))
+            close(fd)
+            ' Lets the player read to the end and let go (each file plays far longer than this).
+            Threading.Thread.Sleep(30)
+        Loop
+    End Sub
+
+    ''' <summary>The files played so far, by name without ".wav", in order; then forgets them.</summary>
+    Public Function Take() As String
+        SyncLock played
+            Dim s As String = String.Join(" ", played)
+            played.Clear()
+            Return s
+        End SyncLock
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        stopping = True
+        ' Opening each pipe to read frees its waiting writer, which then sees the stop.
+        For Each pipe As String In pipes
+            Dim fd As Integer = open(pipe, &H800)
+            If fd >= 0 Then close(fd)
+        Next
+        Try
+            IO.Directory.Delete(Dir, True)
+        Catch
+        End Try
     End Sub
 
 End Class
@@ -72,9 +150,9 @@ End Class
 Public Module RadioHarness
 
     ''' <summary>Chooses the radio (and model, if given) in the main window, sets Comm > COM port
-    ''' (answering its prompt) to a port that the stand-in's pty is named for, 9600 baud, and
-    ''' clicks On-line; waits until the first frequency is shown.</summary>
-    Public Sub GoOnline(ByVal f As CTR_PC.CTR, ByVal radio As StandInRadio, ByVal family As Integer, Optional ByVal model As Integer = -1, Optional ByVal comPort As Integer = 5)
+    ''' (answering its prompt) to a port that the stand-in's pty is named for, 9600 baud, the poll
+    ''' speed if given, and clicks On-line; waits until the first frequency is shown.</summary>
+    Public Sub GoOnline(ByVal f As CTR_PC.CTR, ByVal radio As StandInRadio, ByVal family As Integer, Optional ByVal model As Integer = -1, Optional ByVal comPort As Integer = 5, Optional ByVal pollSpeed As Integer = 0)
         Item(Of ComboBox)(f, "cboRadio").SelectedIndex = family
         If model >= 0 Then Item(Of ComboBox)(f, "cboModel").SelectedIndex = model
         Environment.SetEnvironmentVariable("SERIALNET_COM" & comPort, radio.Link)
@@ -82,6 +160,15 @@ Public Module RadioHarness
         Item(Of MenuItem)(f, "mnuSetCOMPort").PerformClick()
         Pump(100)
         Item(Of MenuItem)(f, "mnu9600").PerformClick()
+        If pollSpeed > 0 Then
+            ' Comm > Poll Speed opens the keypad.
+            Item(Of MenuItem)(f, "mnuPollSpeed").PerformClick()
+            Item(Of Button)(f, "btnClr").PerformClick()
+            For Each c As Char In CStr(pollSpeed)
+                Item(Of Button)(f, "btn" & c).PerformClick()
+            Next
+            Item(Of Button)(f, "btnOK").PerformClick()
+        End If
         Item(Of Button)(f, "btnOnLine").PerformClick()
         Assert.True(WaitFor(Function() Item(Of TextBox)(f, "txtFreq").Text.Trim() <> ""), "no frequency shown; stand-in said: " & radio.Log)
     End Sub
@@ -90,6 +177,11 @@ Public Module RadioHarness
     Public Sub AssertRadio(ByVal radio As StandInRadio, ByVal ParamArray parts() As String)
         Assert.True(WaitFor(Function() Array.TrueForAll(parts, Function(p) (radio.State & " ").Contains(" " & p & " ") Or radio.State.Contains("[" & p & " ")), 3000), _
                     "expected " & String.Join(" ", parts) & ", stand-in said:" & vbLf & radio.Log)
+    End Sub
+
+    ''' <summary>Waits until the stand-in has logged the text.</summary>
+    Public Sub AssertLogged(ByVal radio As StandInRadio, ByVal text As String)
+        Assert.True(WaitFor(Function() radio.Log.Contains(text), 3000), "expected """ & text & """, stand-in said:" & vbLf & radio.Log)
     End Sub
 
     ''' <summary>Waits until the form shows text in the named control.</summary>
@@ -103,19 +195,27 @@ Public Module RadioHarness
         If f.boOnLine Then Item(Of Button)(f, "btnOnLine").PerformClick()
         Pump(100)
         CloseForm(f)
+        ' A test that failed half-way may leave the port open: close it before the pty goes.
+        If f.SerialPort.Enabled Then f.SerialPort.Enabled = False
     End Sub
 
     ''' <summary>Types a frequency on the keypad as a user does: click the frequency box, the keys,
     ''' then OK.</summary>
     Public Sub TypeFrequency(ByVal f As CTR_PC.CTR, ByVal digits As String)
-        CallPrivate(f, "txtFreq_GotFocus", f, EventArgs.Empty)
+        TypeOnKeypad(f, "txtFreq_GotFocus", digits)
+    End Sub
+
+    ''' <summary>Opens the keypad by the box's GotFocus handler (as a click on the box does), clears
+    ''' it, clicks the keys for the text ("0"-"9", ".", "-") and OK.</summary>
+    Public Sub TypeOnKeypad(ByVal f As CTR_PC.CTR, ByVal gotFocus As String, ByVal keys As String)
+        CallPrivate(f, gotFocus, f, EventArgs.Empty)
         Item(Of Button)(f, "btnClr").PerformClick()
-        For Each c As Char In digits
-            If c = "."c Then
-                Item(Of Button)(f, "btnDot").PerformClick()
-            Else
-                Item(Of Button)(f, "btn" & c).PerformClick()
-            End If
+        For Each c As Char In keys
+            Select Case c
+                Case "."c : Item(Of Button)(f, "btnDot").PerformClick()
+                Case "-"c : Item(Of Button)(f, "btnMinus").PerformClick()
+                Case Else : Item(Of Button)(f, "btn" & c).PerformClick()
+            End Select
         Next
         Item(Of Button)(f, "btnOK").PerformClick()
     End Sub
