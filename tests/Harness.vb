@@ -12,6 +12,8 @@ Public Module Harness
     ''' <summary>The text of every prompt answered, in order.</summary>
     Public ReadOnly Prompts As New List(Of String)
     Private WithEvents answerTimer As Timer
+    Private shown As Form
+    Private shownSince As Date
     Private mainForm As Form
 
     Public ReadOnly Property RootPath As String
@@ -44,12 +46,24 @@ Public Module Harness
     Private Sub answerTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles answerTimer.Tick
         For Each dlg As Form In Application.OpenForms
             If dlg Is mainForm OrElse Not dlg.Visible OrElse Not dlg.Modal Then Continue For
+            ' Mono's file dialog fills its list on a worker thread that fails if the dialog has
+            ' closed first: wait for the list (or 5 s).
+            If dlg IsNot shown Then
+                shown = dlg
+                shownSince = Date.Now
+            End If
+            Dim lists As List(Of ListView) = Controls(Of ListView)(dlg)
+            If lists.Count > 0 AndAlso lists(0).Items.Count = 0 AndAlso Date.Now < shownSince.AddSeconds(5) Then Return
             Dim text As String = AllText(dlg)
             Prompts.Add(text)
             Dim answer As String = If(Answers.Count > 0, Answers.Dequeue(), "")
             If answer.StartsWith("=") Then
                 For Each box As TextBox In Controls(Of TextBox)(dlg)
                     box.Text = answer.Substring(1)
+                Next
+                ' A file dialog's name box is an editable ComboBox.
+                For Each box As ComboBox In Controls(Of ComboBox)(dlg)
+                    If box.DropDownStyle = ComboBoxStyle.DropDown Then box.Text = answer.Substring(1)
                 Next
                 answer = "OK"
             End If
@@ -59,6 +73,11 @@ Public Module Harness
                     Return
                 End If
             Next
+            ' A dialog with no OK button (a file dialog's is Open or Save) takes its accept button.
+            If answer = "OK" AndAlso dlg.AcceptButton IsNot Nothing Then
+                dlg.AcceptButton.PerformClick()
+                Return
+            End If
             dlg.Close()
             Return
         Next
