@@ -47,6 +47,31 @@ Public Class ScanTests
         Item(Of ComboBox)(f, "cboScanType").SelectedIndex = scanType
     End Sub
 
+    ''' <summary>Fills the frequency list (shown) with these rows (name, frequency, mode), as a list
+    ''' file would. (Not through File > New List: under Mono, clearing the table while the grid
+    ''' shows it leaves the grid's current row stuck.)</summary>
+    Private Sub FillList(ByVal f As CTR, ByVal ParamArray rows()() As String)
+        Dim table As DataTable = CType(GetField(f, "freqList"), DataTable)
+        Dim grid As DataGrid = Item(Of DataGrid)(f, "grdList")
+        If Not Item(Of GroupBox)(f, "gbxList").Visible Then Item(Of Button)(f, "btnShowList").PerformClick()
+        For r As Integer = 0 To rows.Length - 1
+            If r >= table.Rows.Count Then table.Rows.Add(table.NewRow())
+            grid(r, 0) = CStr(r + 1)
+            grid(r, 1) = rows(r)(0)
+            grid(r, 2) = rows(r)(1)
+            grid(r, 3) = rows(r)(2)
+        Next
+        grid.CurrentRowIndex = 0
+    End Sub
+
+    ''' <summary>The frequencies tuned from the first time the radio was sent to the given one.</summary>
+    Private Function TunedFrom(ByVal radio As StandInRadio, ByVal first As Long) As List(Of Long)
+        Dim all As List(Of Long) = Tuned(radio)
+        Dim at As Integer = all.IndexOf(first)
+        If at < 0 Then Return New List(Of Long)
+        Return all.GetRange(at, all.Count - at)
+    End Function
+
     <Fact>
     Public Sub BandScanStepsTheRadioUpTheBandAndTheButtonStopsIt()
         Using radio As New StandInRadio("icom", "--freq 14074000")
@@ -70,6 +95,96 @@ Public Class ScanTests
                 Dim last As Long = Highest(Tuned(radio))
                 Pump(600)
                 Assert.Equal(last, Highest(Tuned(radio)))
+            Finally
+                Finish(f)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RangeScanStepsBetweenTheLimitsSetInItsEditPanelAndStartsAgainAtTheStart()
+        Using radio As New StandInRadio("icom", "--freq 14074000")
+            Dim f As CTR = StartForm()
+            Try
+                OnLine(f, radio, f.inIcom, 36, "14.074.000")
+                Prepare(f, f.inScanRangeEdit)
+                Assert.True(Item(Of Panel)(f, "pnlScanRange").Visible)
+                Assert.Equal(f.inScanRange, Item(Of ComboBox)(f, "cboScanType").SelectedIndex)
+                CallPrivate(f, "txtScanStart_GotFocus", f, EventArgs.Empty)
+                KeyIn(f, "14.1")
+                CallPrivate(f, "txtScanEnd_GotFocus", f, EventArgs.Empty)
+                KeyIn(f, "14.103")
+                Assert.Equal("  14.100.000", Item(Of TextBox)(f, "txtScanStart").Text)
+                Assert.Equal("  14.103.000", Item(Of TextBox)(f, "txtScanEnd").Text)
+                Item(Of Button)(f, "btnScanRangeOK").PerformClick()
+                Assert.False(Item(Of Panel)(f, "pnlScanRange").Visible)
+                Item(Of Button)(f, "btnCtrlScan").PerformClick()
+                Assert.Equal("Scan: 14.100.-14.103.", Item(Of Label)(f, "lblNotes").Text)
+                Assert.True(WaitFor(Function() TunedFrom(radio, 14101000L).Count >= 6), radio.Log)
+                Dim steps As List(Of Long) = TunedFrom(radio, 14101000L)
+                Assert.Equal(New Long() {14101000L, 14102000L, 14103000L, 14100000L, 14101000L, 14102000L}, steps.GetRange(0, 6).ToArray())
+                Item(Of Button)(f, "btnCtrlScan").PerformClick()
+            Finally
+                Finish(f)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HistoryScanTunesTheRadioToEachHistoryEntryInTurn()
+        Using radio As New StandInRadio("icom", "--freq 14074000")
+            Dim f As CTR = StartForm()
+            Try
+                OnLine(f, radio, f.inIcom, 36, "14.074.000")
+                ' Polling puts the frequency shown into the history; three of them here.
+                For Each shown As String In New String() {"   7.050.000", "  14.200.000", "  21.300.000"}
+                    CallPrivate(f, "ChkCBOHistory", shown)
+                Next
+                Dim history As ComboBox = Item(Of ComboBox)(f, "cboHistory")
+                Assert.True(history.Items.Count >= 3)
+                Prepare(f, f.inScanHistory)
+                Item(Of Button)(f, "btnCtrlScan").PerformClick()
+                Assert.True(WaitFor(Function() TunedFrom(radio, 21300000L).Count >= 4), radio.Log)
+                Assert.Equal(New Long() {21300000L, 14200000L, 7050000L}, TunedFrom(radio, 21300000L).GetRange(0, 3).ToArray())
+                Item(Of Button)(f, "btnCtrlScan").PerformClick()
+            Finally
+                Finish(f)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ListScanSendsEachRowOfTheFrequencyListToTheRadioInTurn()
+        Using radio As New StandInRadio("kenwood", "--freq 14074000")
+            Dim f As CTR = StartForm()
+            Try
+                OnLine(f, radio, f.inKen, -1, "14.074.000")
+                FillList(f, New String() {"Net", "   7.060.000", "LSB"}, New String() {"Beacon", "  14.100.000", "CW"}, New String() {"FM", "  29.600.000", "FM"})
+                Prepare(f, f.inScanList)
+                Item(Of Button)(f, "btnCtrlScan").PerformClick()
+                Assert.True(WaitFor(Function() TunedFrom(radio, 14100000L).Count >= 3), radio.Log)
+                Assert.Equal(New Long() {14100000L, 29600000L, 7060000L}, TunedFrom(radio, 14100000L).GetRange(0, 3).ToArray())
+                Assert.Contains("mode=3", radio.Log)
+                Item(Of Button)(f, "btnCtrlScan").PerformClick()
+            Finally
+                Finish(f)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PriorityScanVisitsOnlyTheStarredRows()
+        Using radio As New StandInRadio("icom", "--freq 14074000")
+            Dim f As CTR = StartForm()
+            Try
+                OnLine(f, radio, f.inIcom, 36, "14.074.000")
+                FillList(f, New String() {"* Net", "   7.060.000", "LSB"}, New String() {"Beacon", "  14.100.000", "CW"}, New String() {"* FM", "  29.600.000", "FM"})
+                Prepare(f, f.inScanListPriority)
+                Item(Of Button)(f, "btnCtrlScan").PerformClick()
+                Assert.True(WaitFor(Function() TunedFrom(radio, 29600000L).Count >= 4), radio.Log)
+                Assert.Equal(New Long() {29600000L, 7060000L, 29600000L, 7060000L}, TunedFrom(radio, 29600000L).GetRange(0, 4).ToArray())
+                Assert.DoesNotContain(14100000L, Tuned(radio))
+                Item(Of Button)(f, "btnCtrlScan").PerformClick()
             Finally
                 Finish(f)
             End Try
