@@ -723,8 +723,8 @@ Partial Public Class CTR
 
         CalcScopeOffsetFreq(offsetFreq)
 
-        ' MousePosition is in screen coordinates. The click offset is measured from screen X 120.
-        mouseXPos = MousePosition.X - 120
+        ' MousePosition is in screen coordinates. The click offset is measured from column 120.
+        mouseXPos = picScope.PointToClient(MousePosition).X - 120
 
         If btnZoom.Text = "z" Then
             factor = cboSliderRes.SelectedIndex * 4 + 1
