@@ -191,4 +191,82 @@ Public Class ScanTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ScopeSweepsAroundTheCentreDrawsTheLevelsHoldsZoomsAndAClickTunesTheRadio()
+        Using radio As New StandInRadio("icom", "--freq 14074000 --busy 14076000=9")
+            Dim f As CTR = StartForm()
+            Try
+                ' 1 kHz a step; the scope's columns are 3 to a step (unzoomed).
+                Item(Of ComboBox)(f, "cboSliderRes").SelectedIndex = 2
+                Prepare(f, f.inScanScope, 400)
+                OnLine(f, radio, f.inIcom, 36, "14.074.000")
+                Dim scan As Button = Item(Of Button)(f, "btnCtrlScan")
+                Dim pic As PictureBox = Item(Of PictureBox)(f, "picScope")
+                Dim bars As ArrayList = CType(GetField(f, "arScope"), ArrayList)
+                scan.PerformClick()
+                Assert.Equal("SCOPE", scan.Text)
+                Assert.True(Item(Of Panel)(f, "pnlScope").Visible)
+                Assert.Equal(14074000L, CLng(GetField(f, "lgScopeCenterFreq")))
+                ' Column 120 is the centre; 126 to 128 are 14.076.000, where the signal is (S9).
+                Assert.True(WaitFor(Function() CInt(bars(133)) > 0), radio.Log)
+                Assert.Equal(New Object() {1, 1, 1, 10, 10, 10, 1}, bars.GetRange(123, 7).ToArray())
+                Assert.Contains(14076000L, Tuned(radio))
+                Dim shot As New Drawing.Bitmap(pic.Width, pic.Height)
+                pic.DrawToBitmap(shot, New Drawing.Rectangle(0, 0, pic.Width, pic.Height))
+                Assert.Equal(Drawing.Color.Blue.ToArgb(), shot.GetPixel(127, 30).ToArgb())
+                Assert.NotEqual(Drawing.Color.Blue.ToArgb(), shot.GetPixel(124, 30).ToArgb())
+
+                Item(Of Button)(f, "btnScopeHold").PerformClick()
+                Assert.Equal("^", Item(Of Button)(f, "btnScopeHold").Text)
+                pic.DrawToBitmap(shot, New Drawing.Rectangle(0, 0, pic.Width, pic.Height))
+                Assert.Equal(Drawing.Color.Red.ToArgb(), shot.GetPixel(127, 30).ToArgb())
+
+                ' A click on the signal's bar makes it the centre and tunes the radio there.
+                Cursor.Position = pic.PointToScreen(New Drawing.Point(127, 30))
+                CallPrivate(f, "picScope_Click", pic, EventArgs.Empty)
+                Assert.Equal(14076000L, CLng(GetField(f, "lgScopeCenterFreq")))
+                Assert.Equal("  14.076.000", Item(Of TextBox)(f, "txtFreq").Text)
+                Assert.True(WaitFor(Function() radio.State.Contains("freq=14076000 ")), radio.State)
+                Assert.True(WaitFor(Function() scan.Text = "Pause"))
+
+                Item(Of Button)(f, "btnZoom").PerformClick()
+                Assert.Equal("z", Item(Of Button)(f, "btnZoom").Text)
+                Assert.Equal(120, CInt(GetField(f, "inScopeCntr")))
+
+                scan.PerformClick()
+                Assert.Equal("Scan", scan.Text)
+                Assert.False(Item(Of Panel)(f, "pnlScope").Visible)
+                Assert.True(WaitFor(Function() radio.State.Contains("freq=14076000 ")), radio.State)
+            Finally
+                Finish(f)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BeaconScanTunesTheBandsBeaconFrequencyInCWAndNamesTheBeaconOnAir()
+        Using radio As New StandInRadio("icom", "--freq 14074000")
+            Dim f As CTR = StartForm()
+            Try
+                OnLine(f, radio, f.inIcom, 36, "14.074.000")
+                Prepare(f, f.inScanBeacon)
+                Dim scan As Button = Item(Of Button)(f, "btnCtrlScan")
+                scan.PerformClick()
+                Assert.Equal("BECN", scan.Text)
+                Assert.True(WaitFor(Function() radio.State.Contains("freq=14100000 mode=3 ")), radio.Log)
+                Assert.True(WaitFor(Function() Item(Of TextBox)(f, "txtFreq").Text = "  14.100.000"), Item(Of TextBox)(f, "txtFreq").Text)
+                Pump(1000)
+                Assert.Equal("BECN", scan.Text)
+                Dim name As String = Item(Of Label)(f, "lblName").Text
+                Dim calls As ArrayList = CType(GetField(f, "beaconCall"), ArrayList)
+                Assert.True(calls.Contains(name.Split(" "c)(0)), name)
+                Assert.Matches("^NCDXF/IARU BEACON [0-2]:[0-5]0$", Item(Of Label)(f, "lblNotes").Text)
+                scan.PerformClick()
+                Assert.Equal("Scan", scan.Text)
+            Finally
+                Finish(f)
+            End Try
+        End Using
+    End Sub
+
 End Class
