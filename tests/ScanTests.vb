@@ -269,4 +269,40 @@ Public Class ScanTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub DXClusterScanTunesTheRadioToTheSpotThatComesIn()
+        ' The DX-cluster stand-in (issue 7) is not on this branch: the test listens on 127.0.0.1
+        ' itself, as a node that takes the connection and sends one spot line.
+        Dim node As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        node.Start()
+        Dim port As Integer = CType(node.LocalEndpoint, Net.IPEndPoint).Port
+        Dim peer As Net.Sockets.TcpClient = Nothing
+        Using radio As New StandInRadio("icom", "--freq 14074000")
+            Dim f As CTR = StartForm()
+            Try
+                Answers.Enqueue("=127.0.0.1:" & port)
+                Item(Of MenuItem)(f, "mnuDXClstrAddAdrs").PerformClick()
+                Item(Of CheckBox)(f, "chkDX20").Checked = True
+                OnLine(f, radio, f.inIcom, 36, "14.074.000")
+                Prepare(f, f.inScanDXClstr)
+                Dim scan As Button = Item(Of Button)(f, "btnCtrlScan")
+                scan.PerformClick()
+                Assert.Equal("DX", scan.Text)
+                Assert.True(Item(Of Timer)(f, "tmrSocDX").Enabled)
+                Assert.True(Item(Of CheckBox)(f, "chkDXClstrScan4DX").Checked)
+                peer = node.AcceptTcpClient()
+                Dim spot() As Byte = Text.Encoding.ASCII.GetBytes("DX de W1AW:      14025.0  JA1ABC       CQ CQ                   1200Z" & vbCrLf)
+                peer.GetStream().Write(spot, 0, spot.Length)
+                Assert.True(WaitFor(Function() Tuned(radio).Contains(14025000L)), radio.Log)
+                Assert.Equal("DX: JA1ABC", Item(Of Label)(f, "lblName").Text)
+                scan.PerformClick()
+                Assert.Equal("Scan", scan.Text)
+            Finally
+                Finish(f)
+                If peer IsNot Nothing Then peer.Close()
+                node.Stop()
+            End Try
+        End Using
+    End Sub
+
 End Class
