@@ -24,6 +24,11 @@ Public Class ScanTests
         Return top
     End Function
 
+    ''' <summary>What a failed wait shows: the scan button, the note, what the radio was tuned to.</summary>
+    Private Function Seen(ByVal f As CTR, ByVal radio As StandInRadio) As String
+        Return "button=" & Item(Of Button)(f, "btnCtrlScan").Text & " note=" & Item(Of Label)(f, "lblNotes").Text & " tuned=" & String.Join(",", Tuned(radio)) & " " & radio.State
+    End Function
+
     ''' <summary>Clears the keypad, keys in the digits and presses OK, as a user does.</summary>
     Private Sub KeyIn(ByVal f As CTR, ByVal digits As String)
         Item(Of Button)(f, "btnClr").PerformClick()
@@ -209,6 +214,11 @@ Public Class ScanTests
                 Assert.Equal(14074000L, CLng(GetField(f, "lgScopeCenterFreq")))
                 ' Column 120 is the centre; 126 to 128 are 14.076.000, where the signal is (S9).
                 Assert.True(WaitFor(Function() CInt(bars(133)) > 0), radio.Log)
+                Dim dump As String = ""
+                For i As Integer = 100 To 235
+                    dump &= i & ":" & CStr(bars(i)) & " "
+                Next
+                Assert.True(CInt(bars(126)) = 10, dump & String.Join(",", Tuned(radio)))
                 Assert.Equal(New Object() {1, 1, 1, 10, 10, 10, 1}, bars.GetRange(123, 7).ToArray())
                 Assert.Contains(14076000L, Tuned(radio))
                 Dim shot As New Drawing.Bitmap(pic.Width, pic.Height)
@@ -303,6 +313,205 @@ Public Class ScanTests
                 node.Stop()
             End Try
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub ScanMenuPauseOnUnsquelchResumesAfterTheScanPauseSavesTheActivityAndHoldStays()
+        Using radio As New StandInRadio("icom", "--freq 14074000 --busy 14076000=5")
+            Dim f As CTR = StartForm()
+            Try
+                OnLine(f, radio, f.inIcom, 36, "14.074.000")
+                Prepare(f, f.inScanBand)
+                Item(Of MenuItem)(f, "mnuScanPause").PerformClick()
+                KeyIn(f, "600")
+                Assert.Equal("Scan Pause=600 mS", Item(Of MenuItem)(f, "mnuScanPause").Text)
+                Item(Of MenuItem)(f, "mnuUnSqPause").PerformClick()
+                Assert.True(Item(Of MenuItem)(f, "mnuUnSqPause").Checked)
+                Assert.Equal("Pause on Unsquelch", Item(Of MenuItem)(f, "mnuUnSq").Text)
+                Item(Of MenuItem)(f, "mnuSaveScanActivity").PerformClick()
+                Assert.True(Item(Of MenuItem)(f, "mnuSaveScanActivity").Checked)
+                ' The list window is open, to see what the scan saves.
+                Item(Of Button)(f, "btnShowList").PerformClick()
+                Dim rows As Integer = CType(GetField(f, "freqList"), DataTable).Rows.Count
+
+                Dim scan As Button = Item(Of Button)(f, "btnCtrlScan")
+                scan.PerformClick()
+                Assert.True(WaitFor(Function() scan.Text = "Pause"), Seen(f, radio))
+                Assert.True(radio.State.Contains("freq=14076000 "), radio.State)
+                Assert.True(WaitFor(Function() Tuned(radio).Contains(14077000L)), Seen(f, radio))
+                Dim table As DataTable = CType(GetField(f, "freqList"), DataTable)
+                Assert.Equal(rows + 1, table.Rows.Count)
+                Assert.Equal("  14.076.000", CStr(table.Rows(rows)(2)))
+
+                ' Hold: back on the busy frequency, the scan stays there while the signal lasts.
+                Item(Of MenuItem)(f, "mnuUnSqHold").PerformClick()
+                Assert.False(Item(Of MenuItem)(f, "mnuUnSqPause").Checked)
+                Assert.Equal("Hold on Unsquelch", Item(Of MenuItem)(f, "mnuUnSq").Text)
+                TypeFrequency(f, "14.075")
+                Assert.True(WaitFor(Function() scan.Text = "Hold"), Seen(f, radio))
+                Pump(1500)
+                Assert.Equal("Hold", scan.Text)
+                Assert.True(radio.State.Contains("freq=14076000 "), radio.State)
+                scan.PerformClick()
+                Assert.Equal("Scan", scan.Text)
+            Finally
+                Finish(f)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OffLineBeaconScanRunsUntilTheDemoTimeLimitThenStopsForTheRestOfTheRun()
+        Dim f As CTR = StartForm()
+        Try
+            Prepare(f, f.inScanBeacon)
+            Dim scan As Button = Item(Of Button)(f, "btnCtrlScan")
+            scan.PerformClick()
+            Assert.Equal("BECN", scan.Text)
+            Assert.True(Item(Of Timer)(f, "tmrPoll").Enabled)
+            ' Off-line the band is the start-up one, below 20 m, so the scan takes 10 m's beacons.
+            Assert.Equal("  28.200.000", Item(Of TextBox)(f, "txtFreqScroll").Text)
+            Assert.Equal("CW", Item(Of ComboBox)(f, "cboMode").Text)
+            Assert.True(WaitFor(Function() Item(Of Label)(f, "lblNotes").Text.StartsWith("NCDXF/IARU BEACON ")))
+            ' The demo counts tmrPoll's interval on each off-line tick, up to 150000 ms: near the end.
+            Assert.True(CLng(GetField(f, "lnDemoBeaconTime")) > 0)
+            SetField(f, "lnDemoBeaconTime", 149000L)
+            Assert.True(WaitFor(Function() scan.Text = "Scan"))
+            Pump(200)
+            Assert.Contains(Prompts, Function(p) p.Contains("limited to 5 minutes of off-line beacon scanning"))
+            ' The time is not given back: a new start stops again at the next tick.
+            Dim shown As Integer = Prompts.Count
+            scan.PerformClick()
+            Assert.True(WaitFor(Function() scan.Text = "Scan"))
+            Assert.True(WaitFor(Function() Prompts.Count > shown))
+        Finally
+            CloseForm(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub RangeAndBandLimits()
+        Using radio As New StandInRadio("icom", "--freq 14348000")
+            Dim f As CTR = StartForm()
+            Try
+                ' Range edit: the end must be above the start; Cancel puts the old limits back.
+                Prepare(f, f.inScanRangeEdit)
+                Dim panel As Panel = Item(Of Panel)(f, "pnlScanRange")
+                CallPrivate(f, "txtScanEnd_GotFocus", f, EventArgs.Empty)
+                KeyIn(f, "6.9")
+                Item(Of Button)(f, "btnScanRangeOK").PerformClick()
+                Pump(100)
+                Assert.Contains("The Scan End freq must be greater than the Scan Start freq.", Prompts(Prompts.Count - 1))
+                Assert.True(panel.Visible)
+                CallPrivate(f, "txtScanEnd_GotFocus", f, EventArgs.Empty)
+                KeyIn(f, "7")
+                Item(Of Button)(f, "btnScanRangeOK").PerformClick()
+                Pump(100)
+                Assert.True(panel.Visible)
+                Item(Of Button)(f, "btnScanRangeCancel").PerformClick()
+                Assert.False(panel.Visible)
+                Assert.Equal("7.000.000", Item(Of TextBox)(f, "txtScanStart").Text)
+                Assert.Equal("7.100.000", Item(Of TextBox)(f, "txtScanEnd").Text)
+
+                ' Scan speed and pause take 100 to 32000 ms only.
+                Dim shown As Integer = Prompts.Count
+                Prepare(f, f.inScanBand, 99)
+                Pump(100)
+                Assert.Equal("Scan Speed=200 mS", Item(Of MenuItem)(f, "mnuScanSpeed").Text)
+                Assert.Contains("You must enter a scan speed between 100 and 32000 milliseconds.", Prompts(shown))
+                Item(Of MenuItem)(f, "mnuScanPause").PerformClick()
+                KeyIn(f, "32001")
+                Pump(100)
+                Assert.Equal(5000, f.inScanPause)
+                Assert.Contains("You must enter pause value between 100 and 32000 milliseconds.", Prompts(Prompts.Count - 1))
+
+                ' Band scan: past the top of the band (20 m: 14.349.000 at 1 kHz a step) it goes
+                ' on from the bottom.
+                OnLine(f, radio, f.inIcom, 36, "14.348.000")
+                Item(Of Button)(f, "btnCtrlScan").PerformClick()
+                Assert.True(WaitFor(Function() Tuned(radio).Count >= 3), Seen(f, radio))
+                Assert.Equal(New Long() {14349000L, 14000000L, 14001000L}, Tuned(radio).GetRange(0, 3).ToArray())
+                Item(Of Button)(f, "btnCtrlScan").PerformClick()
+            Finally
+                Finish(f)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SMeterThresholdAndUnsquelchStopTheScan()
+        ' Kenwood: the S-meter (0-30, read as half) against the threshold, with Stop on S-Mtr.
+        Using radio As New StandInRadio("kenwood", "--freq 14074000 --busy 14076000=5 --busy 14078000=9")
+            Dim f As CTR = StartForm()
+            Try
+                OnLine(f, radio, f.inKen, -1, "14.074.000")
+                Prepare(f, f.inScanBand)
+                Answers.Enqueue("=0")
+                Answers.Enqueue("OK")
+                Answers.Enqueue("=7")
+                Item(Of MenuItem)(f, "mnuSMtrSet").PerformClick()
+                Assert.Contains(Prompts, Function(p) p.Contains("You must enter an S-Meter value between 1 and 255."))
+                Assert.Equal(7, f.inSMtrThreshold)
+                Assert.Equal("S-Mtr>=7", Item(Of MenuItem)(f, "mnuSMtrSet").Text)
+                Item(Of MenuItem)(f, "mnuSMtrStop").PerformClick()
+                Assert.Equal("Stop on S-Mtr>=7", Item(Of MenuItem)(f, "mnuSMtr").Text)
+                Dim scan As Button = Item(Of Button)(f, "btnCtrlScan")
+                scan.PerformClick()
+                Assert.True(WaitFor(Function() scan.Text = "Scan"), Seen(f, radio))
+                Assert.Equal("Stop on S-Mtr>=7", Item(Of Label)(f, "lblNotes").Text)
+                Pump(500)
+                ' S5 at 14.076.000 is under the threshold; S9 at 14.078.000 stops it there.
+                Assert.Equal(New Long() {14075000L, 14076000L, 14077000L, 14078000L}, Tuned(radio).GetRange(0, 4).ToArray())
+                Assert.Equal(14078000L, Highest(Tuned(radio)))
+            Finally
+                Finish(f)
+            End Try
+        End Using
+        ' Icom: its squelch reading (15 01), with Stop on Unsquelch; any signal opens it.
+        Using radio As New StandInRadio("icom", "--freq 14074000 --busy 14077000=1")
+            Dim f As CTR = StartForm()
+            Try
+                OnLine(f, radio, f.inIcom, 36, "14.074.000")
+                Prepare(f, f.inScanBand)
+                Item(Of MenuItem)(f, "mnuUnSqStop").PerformClick()
+                Assert.False(Item(Of MenuItem)(f, "mnuSMtrStop").Checked)
+                Dim scan As Button = Item(Of Button)(f, "btnCtrlScan")
+                scan.PerformClick()
+                Assert.True(WaitFor(Function() scan.Text = "Scan"), Seen(f, radio))
+                Assert.Equal("Stop on Unsquelch", Item(Of Label)(f, "lblNotes").Text)
+                Pump(500)
+                Assert.Equal(New Long() {14075000L, 14076000L, 14077000L}, Tuned(radio).GetRange(0, 3).ToArray())
+                Assert.Equal(14077000L, Highest(Tuned(radio)))
+            Finally
+                Finish(f)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ScopeColumnsMapToFrequenciesAroundTheCentre()
+        Dim f As CTR = StartForm()
+        Try
+            Dim res As ComboBox = Item(Of ComboBox)(f, "cboSliderRes")
+            Dim zoom As Button = Item(Of Button)(f, "btnZoom")
+            SetField(f, "lgScopeCenterFreq", 14074000L)
+            ' (step index, zoomed, counter) -> frequency the scope tunes for that column.
+            For Each c As Object() In New Object()() {
+                    New Object() {2, False, 120, "  14.074.000"}, New Object() {2, False, 126, "  14.076.000"},
+                    New Object() {2, False, 128, "  14.076.000"}, New Object() {2, False, 119, "  14.074.000"},
+                    New Object() {2, False, 116, "  14.073.000"}, New Object() {2, False, 13, "  14.039.000"},
+                    New Object() {2, False, 229, "  14.110.000"}, New Object() {2, True, 138, "  14.076.000"},
+                    New Object() {2, True, 137, "  14.075.000"}, New Object() {8, False, 129, "  14.084.000"},
+                    New Object() {8, True, 150, "  14.084.000"}, New Object() {0, False, 121, "  14.074.010"}}
+                res.SelectedIndex = CInt(c(0))
+                If (zoom.Text = "z") <> CBool(c(1)) Then CallPrivate(f, "btnZoom_Click", zoom, EventArgs.Empty)
+                SetField(f, "inScopeCntr", CInt(c(2)))
+                CallPrivate(f, "TxScopeFreq")
+                Assert.Equal("Scope: " & Trim(CStr(c(3))), Item(Of Label)(f, "lblName").Text)
+            Next
+        Finally
+            CloseForm(f)
+        End Try
     End Sub
 
 End Class
