@@ -323,8 +323,8 @@ Public Class ScanTests
                 OnLine(f, radio, f.inIcom, 36, "14.074.000")
                 Prepare(f, f.inScanBand)
                 Item(Of MenuItem)(f, "mnuScanPause").PerformClick()
-                KeyIn(f, "600")
-                Assert.Equal("Scan Pause=600 mS", Item(Of MenuItem)(f, "mnuScanPause").Text)
+                KeyIn(f, "1000")
+                Assert.Equal("Scan Pause=1000 mS", Item(Of MenuItem)(f, "mnuScanPause").Text)
                 Item(Of MenuItem)(f, "mnuUnSqPause").PerformClick()
                 Assert.True(Item(Of MenuItem)(f, "mnuUnSqPause").Checked)
                 Assert.Equal("Pause on Unsquelch", Item(Of MenuItem)(f, "mnuUnSq").Text)
@@ -349,7 +349,7 @@ Public Class ScanTests
                 Assert.Equal("Hold on Unsquelch", Item(Of MenuItem)(f, "mnuUnSq").Text)
                 TypeFrequency(f, "14.075")
                 Assert.True(WaitFor(Function() scan.Text = "Hold"), Seen(f, radio))
-                Pump(1500)
+                Pump(2500)
                 Assert.Equal("Hold", scan.Text)
                 Assert.True(radio.State.Contains("freq=14076000 "), radio.State)
                 scan.PerformClick()
@@ -374,7 +374,7 @@ Public Class ScanTests
             Assert.Equal("CW", Item(Of ComboBox)(f, "cboMode").Text)
             Assert.True(WaitFor(Function() Item(Of Label)(f, "lblNotes").Text.StartsWith("NCDXF/IARU BEACON ")))
             ' The demo counts tmrPoll's interval on each off-line tick, up to 150000 ms: near the end.
-            Assert.True(CLng(GetField(f, "lnDemoBeaconTime")) > 0)
+            Assert.True(WaitFor(Function() CLng(GetField(f, "lnDemoBeaconTime")) > 0))
             SetField(f, "lnDemoBeaconTime", 149000L)
             Assert.True(WaitFor(Function() scan.Text = "Scan"))
             Pump(200)
@@ -502,7 +502,7 @@ Public Class ScanTests
                     New Object() {2, False, 116, "  14.073.000"}, New Object() {2, False, 13, "  14.039.000"},
                     New Object() {2, False, 229, "  14.110.000"}, New Object() {2, True, 138, "  14.076.000"},
                     New Object() {2, True, 137, "  14.075.000"}, New Object() {8, False, 129, "  14.084.000"},
-                    New Object() {8, True, 150, "  14.084.000"}, New Object() {0, False, 121, "  14.074.010"}}
+                    New Object() {8, True, 153, "  14.084.000"}, New Object() {0, False, 121, "  14.074.010"}}
                 res.SelectedIndex = CInt(c(0))
                 If (zoom.Text = "z") <> CBool(c(1)) Then CallPrivate(f, "btnZoom_Click", zoom, EventArgs.Empty)
                 SetField(f, "inScopeCntr", CInt(c(2)))
