@@ -593,7 +593,7 @@ Partial Public Class CTR
                 End With
             Catch
             End Try
-        Else
+        ElseIf pnlScope.Visible Then
             freqString = Convert.ToString(lgScopeCenterFreq)
             ' A frequency with fewer than 7 digits gets a leading "." before it is formatted. For
             ' example, "145000" becomes ".145000".
