@@ -203,8 +203,11 @@ Public Class ScanTests
             Try
                 ' 1 kHz a step; the scope's columns are 3 to a step (unzoomed).
                 Item(Of ComboBox)(f, "cboSliderRes").SelectedIndex = 2
-                Prepare(f, f.inScanScope, 400)
                 OnLine(f, radio, f.inIcom, 36, "14.074.000")
+                ' Choosing Scope leaves the radio where it is.
+                Prepare(f, f.inScanScope, 400)
+                Pump(300)
+                Assert.Equal(0, Tuned(radio).Count)
                 Dim scan As Button = Item(Of Button)(f, "btnCtrlScan")
                 Dim pic As PictureBox = Item(Of PictureBox)(f, "picScope")
                 Dim bars As ArrayList = CType(GetField(f, "arScope"), ArrayList)
