@@ -86,24 +86,44 @@ Public Module RadioHarness
         Assert.True(WaitFor(Function() Item(Of TextBox)(f, "txtFreq").Text.Trim() <> ""), "no frequency shown; stand-in said: " & radio.Log)
     End Sub
 
+    ''' <summary>Waits until the stand-in's last logged state holds each "name=value" given.</summary>
+    Public Sub AssertRadio(ByVal radio As StandInRadio, ByVal ParamArray parts() As String)
+        Assert.True(WaitFor(Function() Array.TrueForAll(parts, Function(p) (radio.State & " ").Contains(" " & p & " ") Or radio.State.Contains("[" & p & " ")), 3000), _
+                    "expected " & String.Join(" ", parts) & ", stand-in said:" & vbLf & radio.Log)
+    End Sub
+
+    ''' <summary>Waits until the form shows text in the named control.</summary>
+    Public Sub AssertShown(ByVal f As CTR_PC.CTR, ByVal name As String, ByVal text As String)
+        Dim c As Control = Item(Of Control)(f, name)
+        Assert.True(WaitFor(Function() c.Text = text, 3000), name & " shows """ & c.Text & """, not """ & text & """")
+    End Sub
+
     ''' <summary>Clicks Off-line if the form is on-line, then closes it.</summary>
     Public Sub Finish(ByVal f As CTR_PC.CTR)
         If f.boOnLine Then Item(Of Button)(f, "btnOnLine").PerformClick()
         Pump(100)
         CloseForm(f)
+        ' A test that failed half-way may leave the port open: close it before the pty goes.
+        If f.SerialPort.Enabled Then f.SerialPort.Enabled = False
     End Sub
 
     ''' <summary>Types a frequency on the keypad as a user does: click the frequency box, the keys,
     ''' then OK.</summary>
     Public Sub TypeFrequency(ByVal f As CTR_PC.CTR, ByVal digits As String)
-        CallPrivate(f, "txtFreq_GotFocus", f, EventArgs.Empty)
+        TypeOnKeypad(f, "txtFreq_GotFocus", digits)
+    End Sub
+
+    ''' <summary>Opens the keypad by the box's GotFocus handler (as a click on the box does), clears
+    ''' it, clicks the keys for the text ("0"-"9", ".", "-") and OK.</summary>
+    Public Sub TypeOnKeypad(ByVal f As CTR_PC.CTR, ByVal gotFocus As String, ByVal keys As String)
+        CallPrivate(f, gotFocus, f, EventArgs.Empty)
         Item(Of Button)(f, "btnClr").PerformClick()
-        For Each c As Char In digits
-            If c = "."c Then
-                Item(Of Button)(f, "btnDot").PerformClick()
-            Else
-                Item(Of Button)(f, "btn" & c).PerformClick()
-            End If
+        For Each c As Char In keys
+            Select Case c
+                Case "."c : Item(Of Button)(f, "btnDot").PerformClick()
+                Case "-"c : Item(Of Button)(f, "btnMinus").PerformClick()
+                Case Else : Item(Of Button)(f, "btn" & c).PerformClick()
+            End Select
         Next
         Item(Of Button)(f, "btnOK").PerformClick()
     End Sub
