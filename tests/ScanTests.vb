@@ -324,10 +324,10 @@ Public Class ScanTests
             Dim f As CTR = StartForm()
             Try
                 OnLine(f, radio, f.inIcom, 36, "14.074.000")
-                Prepare(f, f.inScanBand)
+                Prepare(f, f.inScanBand, 300)
                 Item(Of MenuItem)(f, "mnuScanPause").PerformClick()
-                KeyIn(f, "1000")
-                Assert.Equal("Scan Pause=1000 mS", Item(Of MenuItem)(f, "mnuScanPause").Text)
+                KeyIn(f, "1500")
+                Assert.Equal("Scan Pause=1500 mS", Item(Of MenuItem)(f, "mnuScanPause").Text)
                 Item(Of MenuItem)(f, "mnuUnSqPause").PerformClick()
                 Assert.True(Item(Of MenuItem)(f, "mnuUnSqPause").Checked)
                 Assert.Equal("Pause on Unsquelch", Item(Of MenuItem)(f, "mnuUnSq").Text)
@@ -448,7 +448,7 @@ Public Class ScanTests
             Dim f As CTR = StartForm()
             Try
                 OnLine(f, radio, f.inKen, -1, "14.074.000")
-                Prepare(f, f.inScanBand)
+                Prepare(f, f.inScanBand, 400)
                 Answers.Enqueue("=0")
                 Answers.Enqueue("OK")
                 Answers.Enqueue("=7")
@@ -475,7 +475,7 @@ Public Class ScanTests
             Dim f As CTR = StartForm()
             Try
                 OnLine(f, radio, f.inIcom, 36, "14.074.000")
-                Prepare(f, f.inScanBand)
+                Prepare(f, f.inScanBand, 400)
                 Item(Of MenuItem)(f, "mnuUnSqStop").PerformClick()
                 Assert.False(Item(Of MenuItem)(f, "mnuSMtrStop").Checked)
                 Dim scan As Button = Item(Of Button)(f, "btnCtrlScan")
