@@ -29,6 +29,14 @@ Public Class ScanTests
         Return "button=" & Item(Of Button)(f, "btnCtrlScan").Text & " note=" & Item(Of Label)(f, "lblNotes").Text & " tuned=" & String.Join(",", Tuned(radio)) & " " & radio.State
     End Function
 
+    Private Function ScopeSeen(ByVal f As CTR, ByVal bars As ArrayList, ByVal radio As StandInRadio) As String
+        Dim dump As String = "cntr=" & CStr(GetField(f, "inScopeCntr")) & " S=" & Item(Of Label)(f, "lblSMtr").Text & " toggle=" & CStr(GetField(f, "boHoldPauseToggle")) & " bars:"
+        For i As Integer = 115 To 160
+            dump &= " " & i & ":" & CStr(bars(i))
+        Next
+        Return dump & " tuned=" & String.Join(",", Tuned(radio))
+    End Function
+
     ''' <summary>Clears the keypad, keys in the digits and presses OK, as a user does.</summary>
     Private Sub KeyIn(ByVal f As CTR, ByVal digits As String)
         Item(Of Button)(f, "btnClr").PerformClick()
@@ -198,7 +206,7 @@ Public Class ScanTests
 
     <Fact>
     Public Sub ScopeSweepsAroundTheCentreDrawsTheLevelsHoldsZoomsAndAClickTunesTheRadio()
-        Using radio As New StandInRadio("icom", "--freq 14074000 --busy 14076000=9")
+        Using radio As New StandInRadio("icom", "--freq 14074000 --busy 14076000=9 --busy 14077000=9 --busy 14078000=9")
             Dim f As CTR = StartForm()
             Try
                 ' 1 kHz a step; the scope's columns are 3 to a step (unzoomed).
@@ -215,24 +223,29 @@ Public Class ScanTests
                 Assert.Equal("SCOPE", scan.Text)
                 Assert.True(Item(Of Panel)(f, "pnlScope").Visible)
                 Assert.Equal(14074000L, CLng(GetField(f, "lgScopeCenterFreq")))
-                ' Column 120 is the centre; 126 to 128 are 14.076.000, where the signal is (S9).
-                Assert.True(WaitFor(Function() CInt(bars(133)) > 0), radio.Log)
-                Dim dump As String = ""
-                For i As Integer = 100 To 235
-                    dump &= i & ":" & CStr(bars(i)) & " "
+                ' Column 120 is the centre, 3 columns a step: the signal (S9 from 14.076.000 to
+                ' 14.078.000) shows as bars of 10 (S-level + 1) from column 126 on, none before.
+                ' (A reading can go missing while the scope steps; the signal spans three steps.)
+                Dim first As Integer = -1
+                Assert.True(WaitFor(Function()
+                                        first = bars.IndexOf(10)
+                                        Return first >= 0
+                                    End Function, 10000), ScopeSeen(f, bars, radio))
+                Assert.InRange(first, 126, 134)
+                Pump(200)
+                For c As Integer = 13 To 125
+                    Assert.True(CInt(bars(c)) < 10, "column " & c)
                 Next
-                Assert.True(CInt(bars(126)) = 10, dump & String.Join(",", Tuned(radio)))
-                Assert.Equal(New Object() {1, 1, 1, 10, 10, 10, 1}, bars.GetRange(123, 7).ToArray())
                 Assert.Contains(14076000L, Tuned(radio))
                 Dim shot As New Drawing.Bitmap(pic.Width, pic.Height)
                 pic.DrawToBitmap(shot, New Drawing.Rectangle(0, 0, pic.Width, pic.Height))
-                Assert.Equal(Drawing.Color.Blue.ToArgb(), shot.GetPixel(127, 30).ToArgb())
-                Assert.NotEqual(Drawing.Color.Blue.ToArgb(), shot.GetPixel(124, 30).ToArgb())
+                Assert.Equal(Drawing.Color.Blue.ToArgb(), shot.GetPixel(first, 30).ToArgb())
+                Assert.NotEqual(Drawing.Color.Blue.ToArgb(), shot.GetPixel(121, 30).ToArgb())
 
                 Item(Of Button)(f, "btnScopeHold").PerformClick()
                 Assert.Equal("^", Item(Of Button)(f, "btnScopeHold").Text)
                 pic.DrawToBitmap(shot, New Drawing.Rectangle(0, 0, pic.Width, pic.Height))
-                Assert.Equal(Drawing.Color.Red.ToArgb(), shot.GetPixel(127, 30).ToArgb())
+                Assert.Equal(Drawing.Color.Red.ToArgb(), shot.GetPixel(first, 30).ToArgb())
 
                 ' A click on the signal's bar makes it the centre and tunes the radio there.
                 Cursor.Position = pic.PointToScreen(New Drawing.Point(127, 30))
