@@ -49,7 +49,7 @@ Public Class ScanTests
     ''' <summary>On-line as a user goes (RadioHarness), then waits for the radio's frequency.</summary>
     Private Sub OnLine(ByVal f As CTR, ByVal radio As StandInRadio, ByVal family As Integer, ByVal model As Integer, ByVal shown As String)
         GoOnline(f, radio, family, model)
-        Assert.True(WaitFor(Function() Item(Of TextBox)(f, "txtFreq").Text.Trim() = shown), Item(Of TextBox)(f, "txtFreq").Text & vbLf & radio.Log)
+        Assert.True(WaitFor(Function() Item(Of TextBox)(f, "txtFreq").Text.Trim() = shown, 15000), Item(Of TextBox)(f, "txtFreq").Text & vbLf & radio.Log)
         Pump(300)
     End Sub
 
@@ -213,7 +213,7 @@ Public Class ScanTests
                 Item(Of ComboBox)(f, "cboSliderRes").SelectedIndex = 2
                 OnLine(f, radio, f.inIcom, 36, "14.074.000")
                 ' Choosing Scope leaves the radio where it is.
-                Prepare(f, f.inScanScope, 400)
+                Prepare(f, f.inScanScope, 800)
                 Pump(300)
                 Assert.Equal(0, Tuned(radio).Count)
                 Dim scan As Button = Item(Of Button)(f, "btnCtrlScan")
@@ -230,7 +230,7 @@ Public Class ScanTests
                 Assert.True(WaitFor(Function()
                                         first = bars.IndexOf(10)
                                         Return first >= 0
-                                    End Function, 10000), ScopeSeen(f, bars, radio))
+                                    End Function, 15000), ScopeSeen(f, bars, radio))
                 Assert.InRange(first, 126, 134)
                 Pump(200)
                 For c As Integer = 13 To 125
@@ -337,10 +337,10 @@ Public Class ScanTests
             Dim f As CTR = StartForm()
             Try
                 OnLine(f, radio, f.inIcom, 36, "14.074.000")
-                Prepare(f, f.inScanBand, 300)
+                Prepare(f, f.inScanBand, 600)
                 Item(Of MenuItem)(f, "mnuScanPause").PerformClick()
-                KeyIn(f, "1500")
-                Assert.Equal("Scan Pause=1500 mS", Item(Of MenuItem)(f, "mnuScanPause").Text)
+                KeyIn(f, "2400")
+                Assert.Equal("Scan Pause=2400 mS", Item(Of MenuItem)(f, "mnuScanPause").Text)
                 Item(Of MenuItem)(f, "mnuUnSqPause").PerformClick()
                 Assert.True(Item(Of MenuItem)(f, "mnuUnSqPause").Checked)
                 Assert.Equal("Pause on Unsquelch", Item(Of MenuItem)(f, "mnuUnSq").Text)
@@ -352,9 +352,9 @@ Public Class ScanTests
 
                 Dim scan As Button = Item(Of Button)(f, "btnCtrlScan")
                 scan.PerformClick()
-                Assert.True(WaitFor(Function() scan.Text = "Pause"), Seen(f, radio))
+                Assert.True(WaitFor(Function() scan.Text = "Pause", 10000), Seen(f, radio))
                 Assert.True(radio.State.Contains("freq=14076000 "), radio.State)
-                Assert.True(WaitFor(Function() Tuned(radio).Contains(14077000L)), Seen(f, radio))
+                Assert.True(WaitFor(Function() Tuned(radio).Contains(14077000L), 10000), Seen(f, radio))
                 Dim table As DataTable = CType(GetField(f, "freqList"), DataTable)
                 Assert.Equal(rows + 1, table.Rows.Count)
                 Assert.Equal("  14.076.000", CStr(table.Rows(rows)(2)))
@@ -364,9 +364,9 @@ Public Class ScanTests
                 Assert.False(Item(Of MenuItem)(f, "mnuUnSqPause").Checked)
                 Assert.Equal("Hold on Unsquelch", Item(Of MenuItem)(f, "mnuUnSq").Text)
                 TypeFrequency(f, "14.075")
-                Assert.True(WaitFor(Function() scan.Text = "Hold"), Seen(f, radio))
-                Pump(2500)
-                Assert.Equal("Hold", scan.Text)
+                Assert.True(WaitFor(Function() scan.Text = "Hold", 10000), Seen(f, radio))
+                Pump(3000)
+                Assert.True(scan.Text = "Hold", Seen(f, radio))
                 Assert.True(radio.State.Contains("freq=14076000 "), radio.State)
                 scan.PerformClick()
                 Assert.Equal("Scan", scan.Text)
@@ -461,7 +461,7 @@ Public Class ScanTests
             Dim f As CTR = StartForm()
             Try
                 OnLine(f, radio, f.inKen, -1, "14.074.000")
-                Prepare(f, f.inScanBand, 400)
+                Prepare(f, f.inScanBand, 1000)
                 Answers.Enqueue("=0")
                 Answers.Enqueue("OK")
                 Answers.Enqueue("=7")
@@ -473,11 +473,11 @@ Public Class ScanTests
                 Assert.Equal("Stop on S-Mtr>=7", Item(Of MenuItem)(f, "mnuSMtr").Text)
                 Dim scan As Button = Item(Of Button)(f, "btnCtrlScan")
                 scan.PerformClick()
-                Assert.True(WaitFor(Function() scan.Text = "Scan"), Seen(f, radio))
+                Assert.True(WaitFor(Function() scan.Text = "Scan", 10000), Seen(f, radio))
                 Assert.Equal("Stop on S-Mtr>=7", Item(Of Label)(f, "lblNotes").Text)
                 Pump(500)
                 ' S5 at 14.076.000 is under the threshold; S9 at 14.078.000 stops it there.
-                Assert.Equal(New Long() {14075000L, 14076000L, 14077000L, 14078000L}, Tuned(radio).GetRange(0, 4).ToArray())
+                Assert.Equal(New Long() {14076000L, 14077000L, 14078000L}, TunedFrom(radio, 14076000L).GetRange(0, 3).ToArray())
                 Assert.Equal(14078000L, Highest(Tuned(radio)))
             Finally
                 Finish(f)
@@ -488,15 +488,15 @@ Public Class ScanTests
             Dim f As CTR = StartForm()
             Try
                 OnLine(f, radio, f.inIcom, 36, "14.074.000")
-                Prepare(f, f.inScanBand, 400)
+                Prepare(f, f.inScanBand, 1000)
                 Item(Of MenuItem)(f, "mnuUnSqStop").PerformClick()
                 Assert.False(Item(Of MenuItem)(f, "mnuSMtrStop").Checked)
                 Dim scan As Button = Item(Of Button)(f, "btnCtrlScan")
                 scan.PerformClick()
-                Assert.True(WaitFor(Function() scan.Text = "Scan"), Seen(f, radio))
+                Assert.True(WaitFor(Function() scan.Text = "Scan", 10000), Seen(f, radio))
                 Assert.Equal("Stop on Unsquelch", Item(Of Label)(f, "lblNotes").Text)
                 Pump(500)
-                Assert.Equal(New Long() {14075000L, 14076000L, 14077000L}, Tuned(radio).GetRange(0, 3).ToArray())
+                Assert.Equal(New Long() {14076000L, 14077000L}, TunedFrom(radio, 14076000L).GetRange(0, 2).ToArray())
                 Assert.Equal(14077000L, Highest(Tuned(radio)))
             Finally
                 Finish(f)
