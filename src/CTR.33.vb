@@ -16,7 +16,7 @@ Partial Public Class CTR
         Dim tbSelR As Integer
 
         Cmd(0) = nul
-        n = msg.Length
+        n = Len(msg)    'a stored message never set is Nothing, which msg.Length threw on
         msg = UCase(msg)
         If msg.Length = 0 Then Exit Sub
         If Not boKeyerOnline Then
@@ -93,7 +93,7 @@ Partial Public Class CTR
                     Else
                         txtKeyBuffer.Text = txtKeyBuffer.Text & msg
                     End If
-                    tbSelL += 1
+                    tbSelL += msg.Length    'after the inserted text; +1 left the caret inside it, so the next message split it
                     With txtKeyBuffer
                         .SelectionStart = tbSelL
                     End With
@@ -304,6 +304,12 @@ Partial Public Class CTR
     End Sub
 
     Private Sub btnKeyOptionsOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnKeyOptionsOK.Click
+        ' Set hands the panel's settings to the keyer (these send only while it is on-line); before,
+        ' they reached it only at the next ConfigWinKey.
+        SetKeyMode()
+        SetKeyOutput()
+        SetKeySideTone()
+        SetKeyFarnsSp()
         With pnlKeyOptions
             .Visible = False
             .SendToBack()
@@ -732,8 +738,9 @@ SkipKeyerOnlineStart:
         Dim Cmd() As Byte = {nul, 0}
         Dim mode As Integer
         If boKeyerOnline Then
-            ' Uses the same cboKeyMode index as SetKeyMode. With no selection, mode stays 0.
-            Select Case cboKeyMode.SelectedIndex
+            ' The pins follow the keyer output list (cboKeyOutput), not cboKeyMode's paddle mode
+            ' as this once read. With no selection, mode stays 0.
+            Select Case cboKeyOutput.SelectedIndex
                 Case 0      'Paddle A
                     mode = 5
                 Case 1      'Paddle B'
