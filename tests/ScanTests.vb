@@ -213,7 +213,7 @@ Public Class ScanTests
                 Item(Of ComboBox)(f, "cboSliderRes").SelectedIndex = 2
                 OnLine(f, radio, f.inIcom, 36, "14.074.000")
                 ' Choosing Scope leaves the radio where it is.
-                Prepare(f, f.inScanScope, 800)
+                Prepare(f, f.inScanScope, 400)
                 Pump(300)
                 Assert.Equal(0, Tuned(radio).Count)
                 Dim scan As Button = Item(Of Button)(f, "btnCtrlScan")
@@ -337,10 +337,10 @@ Public Class ScanTests
             Dim f As CTR = StartForm()
             Try
                 OnLine(f, radio, f.inIcom, 36, "14.074.000")
-                Prepare(f, f.inScanBand, 600)
+                Prepare(f, f.inScanBand)
                 Item(Of MenuItem)(f, "mnuScanPause").PerformClick()
-                KeyIn(f, "2400")
-                Assert.Equal("Scan Pause=2400 mS", Item(Of MenuItem)(f, "mnuScanPause").Text)
+                KeyIn(f, "1000")
+                Assert.Equal("Scan Pause=1000 mS", Item(Of MenuItem)(f, "mnuScanPause").Text)
                 Item(Of MenuItem)(f, "mnuUnSqPause").PerformClick()
                 Assert.True(Item(Of MenuItem)(f, "mnuUnSqPause").Checked)
                 Assert.Equal("Pause on Unsquelch", Item(Of MenuItem)(f, "mnuUnSq").Text)
@@ -365,7 +365,7 @@ Public Class ScanTests
                 Assert.Equal("Hold on Unsquelch", Item(Of MenuItem)(f, "mnuUnSq").Text)
                 TypeFrequency(f, "14.075")
                 Assert.True(WaitFor(Function() scan.Text = "Hold", 10000), Seen(f, radio))
-                Pump(3000)
+                Pump(1500)
                 Assert.True(scan.Text = "Hold", Seen(f, radio))
                 Assert.True(radio.State.Contains("freq=14076000 "), radio.State)
                 scan.PerformClick()
@@ -461,7 +461,7 @@ Public Class ScanTests
             Dim f As CTR = StartForm()
             Try
                 OnLine(f, radio, f.inKen, -1, "14.074.000")
-                Prepare(f, f.inScanBand, 1000)
+                Prepare(f, f.inScanBand, 400)
                 Answers.Enqueue("=0")
                 Answers.Enqueue("OK")
                 Answers.Enqueue("=7")
@@ -488,7 +488,7 @@ Public Class ScanTests
             Dim f As CTR = StartForm()
             Try
                 OnLine(f, radio, f.inIcom, 36, "14.074.000")
-                Prepare(f, f.inScanBand, 1000)
+                Prepare(f, f.inScanBand, 400)
                 Item(Of MenuItem)(f, "mnuUnSqStop").PerformClick()
                 Assert.False(Item(Of MenuItem)(f, "mnuSMtrStop").Checked)
                 Dim scan As Button = Item(Of Button)(f, "btnCtrlScan")
