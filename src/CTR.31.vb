@@ -593,7 +593,7 @@ Partial Public Class CTR
                 End With
             Catch
             End Try
-        Else
+        ElseIf pnlScope.Visible Then
             freqString = Convert.ToString(lgScopeCenterFreq)
             ' A frequency with fewer than 7 digits gets a leading "." before it is formatted. For
             ' example, "145000" becomes ".145000".
@@ -723,8 +723,8 @@ Partial Public Class CTR
 
         CalcScopeOffsetFreq(offsetFreq)
 
-        ' MousePosition is in screen coordinates. The click offset is measured from screen X 120.
-        mouseXPos = MousePosition.X - 120
+        ' MousePosition is in screen coordinates. The click offset is measured from column 120.
+        mouseXPos = picScope.PointToClient(MousePosition).X - 120
 
         If btnZoom.Text = "z" Then
             factor = cboSliderRes.SelectedIndex * 4 + 1
