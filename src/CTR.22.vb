@@ -99,6 +99,9 @@ Partial Public Class CTR
                     ' never loaded as a row.
                     If Not (stLine = "") And InStr(UCase(stLine), "NAME") > 0 And InStr(UCase(stLine), "NAME") < 4 Then
                         grdList.Visible = False
+                        ' Under Mono a read-only DataGrid keeps its current row for good once its table goes
+                        ' from empty to one row, so the grid is read-only again only when the rows are in.
+                        grdList.ReadOnly = False
                         ' The old list is cleared only after the header check passes. An invalid
                         ' file leaves the current list in place.
                         freqList.Clear()
@@ -182,6 +185,7 @@ Partial Public Class CTR
             End If
         End With
         grdList.Visible = True
+        grdList.ReadOnly = True
         grdList.CurrentRowIndex = 0
         grdList.Refresh()
 ' Both early exits jump here, so busy is released on those paths too.

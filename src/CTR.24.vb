@@ -556,6 +556,7 @@ GetOut:
         If boCanceled Then Exit Sub
         ' The grid is hidden while the table is rebuilt, so it does not redraw after each change.
         grdList.Visible = False
+        grdList.ReadOnly = False
 
         With freqList
             ' The table is emptied and given one blank row. The grid then fills that row with a
@@ -582,6 +583,7 @@ GetOut:
         lblListName.Text = ""
         stListFileName = ""
         grdList.Visible = True
+        grdList.ReadOnly = True
     End Sub
 
     Private Sub btnDXClstrClr_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDXClstrClr.Click

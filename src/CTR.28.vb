@@ -373,6 +373,7 @@ abovenewrow:
         ' True means the modified-file check asked to stop, so the current log is kept.
         If stFileToSave = True Then Exit Sub
         grdLog.Visible = False
+        grdLog.ReadOnly = False
         logList.Clear()
         lblLogModified.Visible = False
         boLogModified = False
@@ -390,6 +391,7 @@ abovenewrow:
         lblLogName.Text = ""
         stLogFileName = ""
         grdLog.Visible = True
+        grdLog.ReadOnly = True
     End Sub
 
     Private Sub mnuOpenLog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpenLog.Click

@@ -48,6 +48,7 @@ Partial Public Class CTR
                             ' The grid stays hidden while rows are filled. It is shown again after
                             ' the Try even when an error is swallowed by the empty Catch.
                             grdLog.Visible = False
+                            grdLog.ReadOnly = False
                             ' The tag boxes are emptied so the user-defined columns are reassigned
                             ' from this file's unknown tags.
                             txtLogEditTag1.Text = ""
@@ -273,6 +274,7 @@ Newloop:                        If Trim(regKey) = "" And iLogEntry >= 2 Then
                     End Try
                 End If
                 grdLog.Visible = True
+                grdLog.ReadOnly = True
                 grdLog.CurrentRowIndex = 0
                 grdLog.Refresh()
             End If

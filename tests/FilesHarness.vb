@@ -110,13 +110,9 @@ Public Module FilesHarness
         Return found.ToArray()
     End Function
 
-    ''' <summary>Makes row the current row of grdList or grdLog, as a click on it does. Mono's
-    ''' DataGrid stops taking a new current row once its table has gone from empty to one row (its
-    ''' position handler throws inside CurrentCell and leaves its busy flag set), which every list
-    ''' or log load does; the flag is cleared here first.</summary>
+    ''' <summary>Makes row the current row of grdList or grdLog, as a click on it does.</summary>
     Public Sub SelectRow(ByVal f As CTR_PC.CTR, ByVal grid As String, ByVal row As Integer)
         Dim g As DataGrid = Item(Of DataGrid)(f, grid)
-        GetType(DataGrid).GetField("setting_current_cell", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(g, False)
         g.CurrentRowIndex = row
     End Sub
 
