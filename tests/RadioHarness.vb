@@ -4,7 +4,7 @@ Public Class StandInRadio
     Implements IDisposable
 
     Private Shared count As Integer
-    Private ReadOnly socat As Process
+    Private process As Process
     Private ReadOnly lines As New List(Of String)
     ''' <summary>The pty that socat links to the stand-in.</summary>
     Public ReadOnly Link As String
@@ -16,17 +16,26 @@ Public Class StandInRadio
         Link = "/tmp/ctrpc-radio-" & Process.GetCurrentProcess().Id & "-" & count
         Dim exe As String = IO.Path.GetFullPath(RootPath & "../../../../stubs/Radio/bin/Debug/net48/Radio.exe")
         Dim psi As New ProcessStartInfo("socat", "pty,link=" & Link & ",raw,echo=0 ""EXEC:mono " & exe & " " & family & " -v " & args & ",pty,raw,echo=0""")
-        psi.UseShellExecute = False
-        psi.RedirectStandardError = True
-        socat = Process.Start(psi)
-        AddHandler socat.ErrorDataReceived, AddressOf OnLine
-        socat.BeginErrorReadLine()
+        Watch(psi)
         Dim until As Date = Date.Now.AddSeconds(5)
         Do Until IO.File.Exists(Link) Or Date.Now > until
             Threading.Thread.Sleep(20)
         Loop
         ' Mono takes a moment to start the stand-in behind the pty.
         Threading.Thread.Sleep(300)
+    End Sub
+
+    ''' <summary>For a stand-in that a subclass starts itself, with Watch.</summary>
+    Protected Sub New()
+    End Sub
+
+    ''' <summary>Starts the stand-in's process, collecting what it writes to stderr (see Log).</summary>
+    Protected Sub Watch(ByVal psi As ProcessStartInfo)
+        psi.UseShellExecute = False
+        psi.RedirectStandardError = True
+        process = Process.Start(psi)
+        AddHandler process.ErrorDataReceived, AddressOf OnLine
+        process.BeginErrorReadLine()
     End Sub
 
     Private Sub OnLine(ByVal sender As Object, ByVal e As DataReceivedEventArgs)
@@ -59,12 +68,14 @@ Public Class StandInRadio
 
     Public Sub Dispose() Implements IDisposable.Dispose
         ' With socat gone the pty closes and the stand-in reads the end of its input and stops.
+        ' Over TCP the stand-in itself ends, and its end of the connection closes with it.
         Try
-            If Not socat.HasExited Then socat.Kill()
-            socat.WaitForExit(2000)
+            If Not process.HasExited Then process.Kill()
+            process.WaitForExit(2000)
         Catch
         End Try
-        socat.Dispose()
+        process.Dispose()
+        If Link Is Nothing Then Return
         Try
             IO.File.Delete(Link)
         Catch

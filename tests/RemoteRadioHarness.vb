@@ -1,10 +1,8 @@
 ' Helpers for the remote radio tests: the stand-in radio (stubs/Radio) serving over TCP on
 ' 127.0.0.1 at a free port, and the host address and port set on the keypad as a user does.
 Public Class TcpStandInRadio
-    Implements IDisposable
+    Inherits StandInRadio
 
-    Private ReadOnly radio As Process
-    Private ReadOnly lines As New List(Of String)
     ''' <summary>The port on 127.0.0.1 that the stand-in listens on.</summary>
     Public ReadOnly Port As Integer
 
@@ -16,54 +14,11 @@ Public Class TcpStandInRadio
         Port = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
         probe.Stop()
         Dim exe As String = IO.Path.GetFullPath(RootPath & "../../../../stubs/Radio/bin/Debug/net48/Radio.exe")
-        Dim psi As New ProcessStartInfo("mono", """" & exe & """ " & family & " --tcp " & Port & " -v " & args)
-        psi.UseShellExecute = False
-        psi.RedirectStandardError = True
-        radio = Process.Start(psi)
-        AddHandler radio.ErrorDataReceived, AddressOf OnLine
-        radio.BeginErrorReadLine()
+        Watch(New ProcessStartInfo("mono", """" & exe & """ " & family & " --tcp " & Port & " -v " & args))
         Dim until As Date = Date.Now.AddSeconds(10)
-        Do Until Log.Contains("listening on") Or Date.Now > until Or radio.HasExited
+        Do Until Log.Contains("listening on") Or Date.Now > until
             Threading.Thread.Sleep(20)
         Loop
-    End Sub
-
-    Private Sub OnLine(ByVal sender As Object, ByVal e As DataReceivedEventArgs)
-        If e.Data Is Nothing Then Return
-        SyncLock lines
-            lines.Add(e.Data)
-        End SyncLock
-    End Sub
-
-    ''' <summary>All that the stand-in has written to stderr so far.</summary>
-    Public ReadOnly Property Log As String
-        Get
-            SyncLock lines
-                Return String.Join(vbLf, lines)
-            End SyncLock
-        End Get
-    End Property
-
-    ''' <summary>The state that the stand-in logged last ("freq=... mode=... ptt=...").</summary>
-    Public ReadOnly Property State As String
-        Get
-            SyncLock lines
-                For i As Integer = lines.Count - 1 To 0 Step -1
-                    If lines(i).Contains("[vfo=") Then Return lines(i).Substring(lines(i).IndexOf("[vfo="))
-                Next
-            End SyncLock
-            Return ""
-        End Get
-    End Property
-
-    ''' <summary>Ends the stand-in; its end of the connection closes with it.</summary>
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Try
-            If Not radio.HasExited Then radio.Kill()
-            radio.WaitForExit(2000)
-        Catch
-        End Try
-        radio.Dispose()
     End Sub
 
 End Class
