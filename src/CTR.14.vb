@@ -627,14 +627,14 @@ Partial Public Class CTR
                 If inScanning <> 0 AndAlso cboScanType.SelectedIndex <> inScanScope Then
                     If mnuUnSqPause.Checked = True Or mnuUnSqHold.Checked = True Or mnuUnSqStop.Checked = True Then
                         stRxType = "SQUELCH"
-                        TxMsg(rqIcom1)
                         inExpectedRx = 8
+                        TxMsg(rqIcom1)
                         Wait4Rx()
                     End If
                     Exit Sub
                 Else
-                    TxMsg(rqIcom2)
                     inExpectedRx = 9
+                    TxMsg(rqIcom2)
                 End If
         End Select
 
@@ -713,13 +713,13 @@ Partial Public Class CTR
                 ' Icom calls alternate between rqIcom1 and rqIcom2, so each request goes out on
                 ' every second call.
                 If boFreqModeToggleIcom = False Then                                            'allows less to be sent to the radio during scanning
-                    TxMsg(rqIcom1)
                     ' Models "731" and "735" expect a 10-byte reply, and all others 11.
                     If stRadioModel = "731" Or stRadioModel = "735" Then inExpectedRx = 10 _
                     Else inExpectedRx = 11                         'mode is returned, but width is not
+                    TxMsg(rqIcom1)
                 Else
-                    TxMsg(rqIcom2)
                     inExpectedRx = 8
+                    TxMsg(rqIcom2)
                 End If
                 boFreqModeToggleIcom = Not boFreqModeToggleIcom
         End Select

@@ -364,6 +364,23 @@ Public Class RadioTests
     End Sub
 
     <Fact>
+    Public Sub IcomRepliesReachTheDiagnosticsListAndTheDisplayWithTheDxClusterWindowShown()
+        Using radio As New StandInRadio("icom", "--civ4 --freq 7074000")
+            Dim f As CTR = StartForm()
+            Try
+                Item(Of MenuItem)(f, "mnuShowDX").PerformClick()
+                Item(Of MenuItem)(f, "mnuRadioDiagnostics").PerformClick()
+                GoOnline(f, radio, f.inIcom, 17)
+                AssertShown(f, "txtFreq", "   7.074.000")
+                Dim log As ListBox = Item(Of ListBox)(f, "lstLog")
+                Assert.True(WaitFor(Function() log.Items.Cast(Of Object)().Any(Function(o) CStr(o) = "Rx FREQ: FE FE E0 04 03 00 40 07 07 FD ")))
+            Finally
+                Finish(f)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub VoiceReadOutPlaysTheFrequencyAndModeInOrder()
         Using radio As New StandInRadio("kenwood", "--freq 14074000"), wav As New WavTap()
             Dim f As CTR = StartForm()
