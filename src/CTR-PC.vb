@@ -393,6 +393,9 @@ Partial Public Class CTR
             .Item(0, 19) = ""
             .Item(0, 20) = ""
             .Visible = True
+            ' As for grdList: the log window is hidden at start, and an entry added before it is
+            ' first shown sets CurrentRowIndex.
+            Dim hGrid As IntPtr = .Handle
 
         End With
         With SerialPort

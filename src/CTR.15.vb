@@ -295,7 +295,8 @@ Show_Mem_Name:
                 End If
                 lblMem.Text = "M#" & tempNum + 1
                 tempNotes = Trim(Convert.ToString(grdList.Item(tempNum, 9)))
-                grdList.CurrentRowIndex = tempNum
+                ' Under Mono each set re-opens the grid's cell editor, which takes the keyboard focus.
+                If grdList.CurrentRowIndex <> tempNum Then grdList.CurrentRowIndex = tempNum
                 btnCtrlEdit.Visible = True
                 btnCtrlSave.Visible = False
             End If

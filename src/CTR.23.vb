@@ -65,12 +65,14 @@ Partial Public Class CTR
 
         Select Case UCase(txtEditReturn.Text)
             Case "ADD"
-                freqList.Rows(grdList.CurrentRowIndex).Delete()
-                grdList.CurrentRowIndex = freqList.Rows.Count - 1
+                ' Under Mono the grid's current row must still exist when a new one is set, so the
+                ' cursor moves up to the row above before the new row is deleted.
+                grdList.CurrentRowIndex -= 1
+                freqList.Rows(grdList.CurrentRowIndex + 1).Delete()
             Case "SAVE"
                 Call tabControl.BringToFront()
-                freqList.Rows(grdList.CurrentRowIndex).Delete()
-                grdList.CurrentRowIndex = freqList.Rows.Count - 1
+                grdList.CurrentRowIndex -= 1
+                freqList.Rows(grdList.CurrentRowIndex + 1).Delete()
             Case "EDIT"
                 Call tabControl.BringToFront()
         End Select

@@ -335,6 +335,9 @@ abovenewrow:
                 With .Rows
                     If logList.Rows.Count > 1 Then
                         Dim dr As DataRow = .Item(grdLog.CurrentRowIndex)
+                        ' Under Mono the grid's current row must still exist when a new one is
+                        ' set, so the cursor leaves the last row before that row goes.
+                        If iCurrentRowIndex = logList.Rows.Count - 1 Then grdLog.CurrentRowIndex -= 1
                         .Remove(dr)
                     Else
                         Dim x As Integer

@@ -134,6 +134,29 @@ Public Class FilesTests
     End Sub
 
     <Fact>
+    Public Sub CancelAfterAddOrSaveRemovesOnlyTheNewRow()
+        Dim f As CTR = StartWithWindows()
+        Using radio As New StandInRadio("yaesu", "--freq 7074000")
+            Try
+                OpenList(f, ListFile(TempDir(), RepA, Wwv))
+                Menu(f, "mnuListAdd").PerformClick()
+                Item(Of TextBox)(f, "txtListName").Text = "Net"
+                Item(Of Button)(f, "btnListEditCancel").PerformClick()
+                Assert.Equal(New String() {RepARow, WwvRow}, Rows(f, "freqList"))
+                GoOnline(f, radio, f.inYaesu, f.inYaesu817)
+                AssertShown(f, "txtFreq", "   7.074.000")
+                Item(Of Button)(f, "btnCtrlSave").PerformClick()
+                Assert.Equal("SAVE", Item(Of TextBox)(f, "txtEditReturn").Text)
+                Item(Of Button)(f, "btnListEditCancel").PerformClick()
+                Assert.Equal(New String() {RepARow, WwvRow}, Rows(f, "freqList"))
+                Assert.Equal(1, Item(Of DataGrid)(f, "grdList").CurrentRowIndex)
+            Finally
+                Finish(f)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub EditARowWithApplyOkAndCancel()
         Dim f As CTR = StartWithWindows()
         Try
@@ -301,6 +324,31 @@ Public Class FilesTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub TypingInTheLogEditorWhileTheRadioSitsOnAListFrequency()
+        Dim f As CTR = StartWithWindows()
+        Using radio As New StandInRadio("yaesu", "--freq 7074000")
+            Try
+                GoOnline(f, radio, f.inYaesu, f.inYaesu817)
+                AssertShown(f, "txtFreq", "   7.074.000")
+                Item(Of Button)(f, "btnCtrlSave").PerformClick()
+                Item(Of TextBox)(f, "txtListName").Text = "FT8"
+                Item(Of Button)(f, "btnListEditOk").PerformClick()
+                Item(Of Button)(f, "btnCtrlLog").PerformClick()
+                ' Keys go to the focused box; the polls that find the radio on the FT8 row leave it there.
+                Dim callBox As TextBox = Item(Of TextBox)(f, "txtLogEditCall")
+                callBox.Focus()
+                Pump(1000)
+                Assert.True(callBox.Focused)
+                callBox.Text = "JA1XYZ"
+                Item(Of Button)(f, "btnLogEditOK").PerformClick()
+                Assert.Equal(New String() {"JA1XYZ", "7.074.000", "SSB"}, {Cell(f, 1, 1), Cell(f, 1, 2).Trim(), Cell(f, 1, 3)})
+            Finally
+                Finish(f)
+            End Try
+        End Using
+    End Sub
+
     ' ---- Station log ----
 
     Private Function AdiFile(ByVal dir As String, ByVal ParamArray records() As String) As String
@@ -349,6 +397,41 @@ Public Class FilesTests
             Menu(f, "mnuLogOpDel").PerformClick()
             Assert.Equal(1, Rows(f, "logList").Length)
             Assert.Equal("W2XYZ", Cell(f, 0, 1))
+        Finally
+            CloseForm(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LogAddBeforeTheLogWindowWasEverShown()
+        Dim f As CTR = StartForm()
+        Try
+            Menu(f, "mnuLogAdd").PerformClick()
+            Assert.True(Item(Of Panel)(f, "pnlEditLog").Visible)
+            Item(Of TextBox)(f, "txtLogEditCall").Text = "K1ABC"
+            Item(Of Button)(f, "btnLogEditOK").PerformClick()
+            Assert.Equal("K1ABC", Cell(f, 1, 1))
+        Finally
+            CloseForm(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DeleteAMiddleThenTheLastLogEntry()
+        Dim f As CTR = StartWithWindows()
+        Try
+            WithFileDialog(AdiFile(TempDir(), "<CALL:2>K1<EOR>", "<CALL:2>K2<EOR>", "<CALL:2>K3<EOR>"), "Open", Sub() Menu(f, "mnuOpenLog").PerformClick())
+            Dim grid As DataGrid = Item(Of DataGrid)(f, "grdLog")
+            SelectRow(f, "grdLog", 1)
+            Answers.Enqueue("Yes")
+            Menu(f, "mnuLogDelete").PerformClick()
+            Assert.Equal(New String() {"K1", "K3"}, {Cell(f, 0, 1), Cell(f, 1, 1)})
+            Assert.Equal(1, grid.CurrentRowIndex)
+            Answers.Enqueue("Yes")
+            Menu(f, "mnuLogDelete").PerformClick()
+            Assert.Equal(1, Rows(f, "logList").Length)
+            Assert.Equal("K1", Cell(f, 0, 1))
+            Assert.Equal(0, grid.CurrentRowIndex)
         Finally
             CloseForm(f)
         End Try
