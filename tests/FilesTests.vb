@@ -134,7 +134,7 @@ Public Class FilesTests
     End Sub
 
     <Fact>
-    Public Sub CancelAfterAddOrSaveRemovesOnlyTheNewRow()
+    Public Sub CancelAfterAddOrSaveRemovesOnlyTheNewRowAndPollsOnASavedRowKeepTheFocus()
         Dim f As CTR = StartWithWindows()
         Using radio As New StandInRadio("yaesu", "--freq 7074000")
             Try
@@ -150,6 +150,15 @@ Public Class FilesTests
                 Item(Of Button)(f, "btnListEditCancel").PerformClick()
                 Assert.Equal(New String() {RepARow, WwvRow}, Rows(f, "freqList"))
                 Assert.Equal(1, Item(Of DataGrid)(f, "grdList").CurrentRowIndex)
+                ' Saved, the frequency is on the list: keys go to the focused box, and the polls
+                ' that find the radio on that row leave the focus in the log editor.
+                Item(Of Button)(f, "btnCtrlSave").PerformClick()
+                Item(Of Button)(f, "btnListEditOk").PerformClick()
+                Item(Of Button)(f, "btnCtrlLog").PerformClick()
+                Dim callBox As TextBox = Item(Of TextBox)(f, "txtLogEditCall")
+                callBox.Focus()
+                Pump(1000)
+                Assert.True(callBox.Focused)
             Finally
                 Finish(f)
             End Try
@@ -318,31 +327,6 @@ Public Class FilesTests
                 Item(Of TextBox)(f, "txtLogEditCall").Text = "JA1XYZ"
                 Item(Of Button)(f, "btnLogEditOK").PerformClick()
                 Assert.Equal(New String() {"JA1XYZ", "7.074.000", "SSB", "40 m"}, {Cell(f, 0, 1), Cell(f, 0, 2).Trim(), Cell(f, 0, 3), Cell(f, 0, 12)})
-            Finally
-                Finish(f)
-            End Try
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub TypingInTheLogEditorWhileTheRadioSitsOnAListFrequency()
-        Dim f As CTR = StartWithWindows()
-        Using radio As New StandInRadio("yaesu", "--freq 7074000")
-            Try
-                GoOnline(f, radio, f.inYaesu, f.inYaesu817)
-                AssertShown(f, "txtFreq", "   7.074.000")
-                Item(Of Button)(f, "btnCtrlSave").PerformClick()
-                Item(Of TextBox)(f, "txtListName").Text = "FT8"
-                Item(Of Button)(f, "btnListEditOk").PerformClick()
-                Item(Of Button)(f, "btnCtrlLog").PerformClick()
-                ' Keys go to the focused box; the polls that find the radio on the FT8 row leave it there.
-                Dim callBox As TextBox = Item(Of TextBox)(f, "txtLogEditCall")
-                callBox.Focus()
-                Pump(1000)
-                Assert.True(callBox.Focused)
-                callBox.Text = "JA1XYZ"
-                Item(Of Button)(f, "btnLogEditOK").PerformClick()
-                Assert.Equal(New String() {"JA1XYZ", "7.074.000", "SSB"}, {Cell(f, 1, 1), Cell(f, 1, 2).Trim(), Cell(f, 1, 3)})
             Finally
                 Finish(f)
             End Try
