@@ -316,6 +316,7 @@ Partial Public Class CTR
                 Mid(txtListNotes.Text, (InStr(txtListNotes.Text, ",")), 1) = "_"
             Loop
             .Item(curList, 9) = txtListNotes.Text
+            .Refresh()
         End With
         lblListModified.Visible = True
         boListModified = True

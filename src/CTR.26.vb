@@ -225,9 +225,9 @@ Partial Public Class CTR
 
                                 ' Shows the QTH tab for half a second, then returns to the QSO
                                 ' tab.
-                                tabLogEditQTH.BringToFront()
+                                tabLogEdit.SelectedTab = tabLogEditQTH
                                 DelayTime(500)
-                                tabLogEditQSO.BringToFront()
+                                tabLogEdit.SelectedTab = tabLogEditQSO
                             End If
                         End If
                     Else

@@ -604,7 +604,7 @@ MsgError:
         If UCase(txtLogEditReturn.Text) = "SAVEDX_1" Then
             chkDXAutoCallLookup.Checked = True
         ElseIf UCase(Mid(txtLogEditReturn.Text, 1, 7)) = "SAVEKEY" Then
-            tabKey.BringToFront()
+            tabCtrl.SelectedTab = tabKey
         Else
             tabControl.BringToFront()
         End If

@@ -185,7 +185,7 @@ abovenewrow:
             ElseIf txtLogEditReturn.Text = "SAVEDX_1" Then
                 chkDXAutoCallLookup.Checked = True
             ElseIf Mid(txtLogEditReturn.Text, 1, 7) = "SAVEKEY" Then
-                tabKey.BringToFront()
+                tabCtrl.SelectedTab = tabKey
             End If
 
             ' And binds tighter than Or, so the row is dropped when the return code is an add code
@@ -362,7 +362,7 @@ abovenewrow:
         If Mid(txtLogEditReturn.Text, 1, 8) = "SAVECTRL" Then
             tabControl.BringToFront()
         ElseIf Mid(txtLogEditReturn.Text, 1, 7) = "SAVEKEY" Then
-            tabKey.BringToFront()
+            tabCtrl.SelectedTab = tabKey
         Else
             DisableKeyPad()
             grdLog.Focus()

@@ -82,6 +82,10 @@ Public Class CallLookupTests
             Assert.Single(Prompts)
             Assert.Equal("BERT PLACEHOLDER", Item(Of TextBox)(f, "txtLogEditName").Text)
             Assert.Equal("3 TEST LANE  EXAMPLETON EX1 2YZ  ENGLAND", Item(Of TextBox)(f, "txtLogEditQTH").Text)
+            ' Back on the QSO page, the headers in their order (the QTH header holds the name).
+            Dim pages As TabControl = Item(Of TabControl)(f, "tabLogEdit")
+            Assert.Equal({"tabLogEditContest", "tabLogEditQTH", "tabLogEditQSO", "tabLogEditQSO"},
+                pages.TabPages.Cast(Of TabPage).Select(Function(p) p.Name).Concat({pages.SelectedTab.Name}))
 
             ' A second look-up finds the fields filled: No keeps them.
             Item(Of TextBox)(f, "txtLogEditCall").Text = "N0XYZ"

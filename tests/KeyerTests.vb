@@ -297,6 +297,27 @@ Public Class KeyerTests
     End Sub
 
     <Fact>
+    Public Sub KeyToLogLogsTheCallAndReturnsToTheKeyerTab()
+        Dim f As CTR = StartForm()
+        Try
+            Dim tabs As TabControl = Item(Of TabControl)(f, "tabCtrl")
+            tabs.SelectedIndex = 1
+            Answers.Enqueue("=ja1xyz")
+            Item(Of Button)(f, "btnKeyCall").PerformClick()     ' no call yet: asks for it
+            Item(Of Button)(f, "btnKey2Log").PerformClick()
+            Assert.True(Item(Of Panel)(f, "pnlEditLog").Visible)
+            Assert.Equal("JA1XYZ", Item(Of TextBox)(f, "txtLogEditCall").Text)
+            Item(Of Button)(f, "btnLogEditOK").PerformClick()
+            Assert.Equal("JA1XYZ", Rows(f, "logList").Last().Split("|"c)(1))
+            Assert.Equal({"Ctrl", "Keyer"}, tabs.TabPages.Cast(Of TabPage).Select(Function(p) p.Text))
+            Assert.Same(Item(Of TabPage)(f, "tabKey"), tabs.SelectedTab)
+            Assert.True(Item(Of MenuItem)(f, "mnuKeyer").Visible)
+        Finally
+            CloseForm(f)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ATextFileIsSentAsCW()
         Dim f As CTR = StartForm()
         Dim rig As New KeyerRig()
