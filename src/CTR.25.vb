@@ -34,9 +34,9 @@ Partial Public Class CTR
 
         ' Trailing zeros of a decimal frequency are trimmed, then the point itself, so "14.07000"
         ' is spoken as 14.07 and "7.000" as 7. Trimming stops at the first other character, or
-        ' once the point is gone.
+        ' once the point is gone; a text without a point, such as "7000", is left whole.
         For i = txt.Length To 1 Step -1
-            If Mid(txt, i, 1) = "0" Or Mid(txt, i, 1) = "." Then
+            If (Mid(txt, i, 1) = "0" Or Mid(txt, i, 1) = ".") And InStr(txt, ".") > 0 Then
                 txt = Mid(txt, 1, txt.Length - 1)
                 If InStr(txt, ".") = 0 Then
                     Exit For
@@ -279,7 +279,8 @@ Partial Public Class CTR
             ' Receive the response.
             If socRadio.Available > 0 And socRadio.Connected Then
                 ' Only what is already buffered is read, so the call does not wait on the radio.
-                inRxLen = socRadio.Receive(bytes, socRadio.Available, 0)
+                ' At most the buffer's 256 bytes are taken; the rest is read on a later call.
+                inRxLen = socRadio.Receive(bytes, Math.Min(socRadio.Available, bytes.Length), 0)
 
                 ' With inExpectedRx at 0 the bytes are still read from the socket, but they are
                 ' discarded.

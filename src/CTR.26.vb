@@ -330,12 +330,12 @@ LookupDXCallOut:
 
         ' Only chunks that start with "DX DE" and are longer than 37 characters go through the
         ' band filter; any other text is always logged. The three characters from position 17 are
-        ' read as a whole number, and Convert.ToInt32 throws if they are not digits. For example,
+        ' read as a whole number; when they are not one (a long spotter call shifts the columns),
+        ' the band is unknown and the spot is logged unfiltered. For example,
         ' 14 passes only when chkDX20 is checked, 28 or 29 when chkDX10 is checked, and 3 when
         ' chkDX80 is checked; values outside every range are dropped.
         If intStringLength > 37 And InStr(UCase(stString), "DX DE") = 1 Then
-            ctr = Convert.ToInt32(Trim(Mid(stString, 17, 3)))
-            If Not (ctr < 2 And chkDX160.Checked _
+            If Integer.TryParse(Trim(Mid(stString, 17, 3)), ctr) AndAlso Not (ctr < 2 And chkDX160.Checked _
                 OrElse (ctr > 2 And ctr < 4 And chkDX80.Checked) _
                 OrElse (ctr = 5 And chkDX60.Checked) _
                 OrElse (ctr = 7 And chkDX40.Checked) _

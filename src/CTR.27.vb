@@ -202,11 +202,16 @@ Partial Public Class CTR
         If busy = True Then Exit Sub
 
         busy = True
-        'set scantype = inscandxclstr
-        cboScanType.SelectedIndex = inScanDXClstr
-        ' This must follow the index change, because that handler calls SetScanMode(False) inside
-        ' the assignment.
-        SetScanMode(True)
+        If chkDXClstrScan4DX.Checked Then
+            'set scantype = inscandxclstr
+            cboScanType.SelectedIndex = inScanDXClstr
+            ' This must follow the index change, because that handler calls SetScanMode(False)
+            ' inside the assignment.
+            SetScanMode(True)
+        ElseIf cboScanType.SelectedIndex = inScanDXClstr Then
+            ' Unchecked: a DX cluster scan stops; another scan type that the user picked stays.
+            SetScanMode(False)
+        End If
         busy = False
     End Sub
 
@@ -262,10 +267,10 @@ Partial Public Class CTR
             If result = MsgBoxResult.Yes Then
                 cboDXClstrAdrs.Items.Remove(cboDXClstrAdrs.Items(cboDXClstrAdrs.SelectedIndex))
                 ' The same position is kept, which now holds the next address. It falls back to
-                ' the first entry when the last one was removed.
+                ' the first entry when the last one was removed, and to none when the list is empty.
                 If index <= cboDXClstrAdrs.Items.Count - 1 Then
                     cboDXClstrAdrs.SelectedIndex = index
-                Else
+                ElseIf cboDXClstrAdrs.Items.Count > 0 Then
                     cboDXClstrAdrs.SelectedIndex = 0
                 End If
             End If

@@ -415,11 +415,13 @@ Partial Public Class CTR
 
         Dim tmpStr As String
         ' ValueMember is blanked while the selection moves off the current line and back, then it
-        ' is restored.
+        ' is restored. With no line selected, the spot picked last is saved.
         tmpStr = lstLog.ValueMember
         lstLog.ValueMember = ""
-        lstLog.SelectedIndex = lstLog.SelectedIndex - 1
-        lstLog.SelectedIndex = lstLog.SelectedIndex + 1
+        If lstLog.SelectedIndex > -1 Then
+            lstLog.SelectedIndex = lstLog.SelectedIndex - 1
+            lstLog.SelectedIndex = lstLog.SelectedIndex + 1
+        End If
         lstLog.ValueMember = tmpStr
 
         If Trim(stDXCall) <> "" Then

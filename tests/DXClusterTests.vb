@@ -86,6 +86,14 @@ Public Class DXClusterTests
             Assert.Equal(n, adrs.Items.Count)
             Assert.DoesNotContain("127.0.0.1:7301", adrs.Items.Cast(Of String)())
             Assert.Equal(0, adrs.SelectedIndex)
+
+            ' Deleting every address, the only one left last, leaves nothing selected.
+            For i As Integer = 1 To n
+                Answers.Enqueue("Yes")
+                Item(Of MenuItem)(f, "mnuDXClstrDelAdrs").PerformClick()
+            Next
+            Assert.Empty(adrs.Items)
+            Assert.Equal(-1, adrs.SelectedIndex)
         Finally
             CloseForm(f)
         End Try
@@ -231,6 +239,14 @@ Public Class DXClusterTests
                 Assert.Equal("JA1XYZ", row(1))
                 Assert.StartsWith("CQ up 2  ", CStr(row(9)))
                 Assert.True(Item(Of Panel)(f, "pnlEditLog").Visible)
+
+                ' With no line selected, the spot picked last is saved.
+                Item(Of Button)(f, "btnLogEditCancel").PerformClick()
+                Assert.False(Item(Of Panel)(f, "pnlEditLog").Visible)
+                Item(Of ListBox)(f, "lstLog").SelectedIndex = -1
+                save.PerformClick()
+                Assert.Equal("JA1XYZ", log.Rows(log.Rows.Count - 1)(1))
+                Assert.True(Item(Of Panel)(f, "pnlEditLog").Visible)
             Finally
                 CloseForm(f)
             End Try
@@ -372,6 +388,32 @@ Public Class DXClusterTests
                 CloseForm(f)
             End Try
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub SpotOfASpotterCallTooLongForTheMHzColumnIsShownAndTheSessionGoesOn()
+        ' A node that passes on a skimmer's long call, so the MHz column holds ": 1".
+        Dim node As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        node.Start()
+        Dim f As CTR = StartForm()
+        Try
+            If Not Item(Of MenuItem)(f, "mnuShowDX").Checked Then Item(Of MenuItem)(f, "mnuShowDX").PerformClick()
+            Dim adrs As ComboBox = Item(Of ComboBox)(f, "cboDXClstrAdrs")
+            adrs.Items.Add("127.0.0.1:" & CType(node.LocalEndpoint, Net.IPEndPoint).Port)
+            adrs.SelectedIndex = adrs.Items.Count - 1
+            Dim conn As Button = Item(Of Button)(f, "btnDXClstrConn")
+            conn.PerformClick()
+            Using peer As Net.Sockets.TcpClient = node.AcceptTcpClient()
+                Dim b() As Byte = Text.Encoding.ASCII.GetBytes("DX de DL8LAS-2-#: 14025.0  JA1XYZ  CW 22 dB  1936Z" & vbCrLf)
+                peer.GetStream().Write(b, 0, b.Length)
+                Assert.True(WaitFor(Function() HasLine(f, "DX de DL8LAS-2-#: 14025.0  JA1XYZ")))
+                Assert.Equal("Disconnect", conn.Text)
+                Assert.Equal("", Item(Of ListBox)(f, "lstLog").ValueMember)
+            End Using
+        Finally
+            node.Stop()
+            CloseForm(f)
+        End Try
     End Sub
 
     <Fact>

@@ -22,6 +22,19 @@ Public Class RemoteRadioTests
                 Assert.True(WaitFor(Function() Item(Of Label)(f, "lblSMtr").Text = "S7"), radio.Log)
                 Assert.Equal("USB", Item(Of ComboBox)(f, "cboMode").Text)
 
+                ' More than 256 bytes waiting (ten replies asked for at once) are read in turns,
+                ' and the radio is still followed after them.
+                Dim sock As Net.Sockets.Socket = CType(GetField(f, "socRadio"), Net.Sockets.Socket)
+                For i As Integer = 1 To 10
+                    sock.Send(Text.Encoding.ASCII.GetBytes("IF;"))
+                Next
+                Dim until As Date = Date.Now.AddSeconds(3)
+                Do While sock.Available <= 256 And Date.Now < until
+                    Threading.Thread.Sleep(10)
+                Loop
+                sock.Send(Text.Encoding.ASCII.GetBytes("FA00014074000;"))
+                Assert.True(WaitFor(Function() Item(Of TextBox)(f, "txtFreq").Text = "  14.074.000"), Item(Of TextBox)(f, "txtFreq").Text & vbLf & radio.Log)
+
                 TypeFrequency(f, "7.074")
                 Assert.True(WaitFor(Function() radio.State.Contains("freq=7074000 ")), radio.Log)
                 Dim mode As ComboBox = Item(Of ComboBox)(f, "cboMode")
