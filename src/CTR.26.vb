@@ -89,6 +89,8 @@ Partial Public Class CTR
         stEndKey = "</TD></TR>"
 
         Dim strUrl As String = "http://www.qrz.com/db/" & stDXCallsign
+        ' The caller's marker (DXSocTxRx's when it selects a spot) is put back at the end.
+        Dim stValueMember As String = lstLog.ValueMember
         lstLog.ValueMember = "SOCLOOKUPCALL"
         Try
 
@@ -261,7 +263,7 @@ LookupDXCallError:
         End If
 
 LookupDXCallOut:
-        lstLog.ValueMember = ""
+        lstLog.ValueMember = stValueMember
         boQRZBusy = False
 
     End Sub
@@ -500,7 +502,8 @@ ClearDXSocTxRx:
         Dim stMark As String
 
         ' ValueMember doubles as a busy flag. LookupDXCall and DXSocTxRx set it while they run and
-        ' clear it to "" on exit, so "" here means the selection change came from the user.
+        ' clear it on exit (LookupDXCall puts back the marker it found), so "" here means the
+        ' selection change came from the user.
         If chkDXClstrScan4DX.Checked _
             Or tmrSocDX.Enabled = False _
             Or lstLog.ValueMember = "" _
