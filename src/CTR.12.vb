@@ -59,11 +59,14 @@ Partial Public Class CTR
         End If
 
         ' Before the keyer is opened, only a reply that starts with Chr(0) followed by 7 is read,
-        ' and its fourth character sets the speed.
+        ' and its fourth character sets the speed. A reply that came in split goes back to the
+        ' buffer until its fourth character is there too.
         If boKeyOpen = False Then
             If Mid(stKeyRx, 1, 1) = Chr(0) And Len(stKeyRx) > 1 Then
                 c = Asc(Mid(stKeyRx, 2, 1))
-                If c = 7 Then
+                If c = 7 And Len(stKeyRx) < 4 Then
+                    stKeyRxBuff = stKeyRx & stKeyRxBuff
+                ElseIf c = 7 Then
                     cboKeyWPM.Text = Convert.ToString(Asc(Mid(stKeyRx, 4, 1)))
                 End If
             End If

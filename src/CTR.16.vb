@@ -383,9 +383,9 @@ Partial Public Class CTR
 
                 Case "MNUSCANSPEED"
 
-                    ' Convert.ToInt32 raises an exception for empty or non-numeric text. Only 100
+                    ' Empty or non-numeric text leaves inTemp 0, which is refused below. Only 100
                     ' to 32000 mS is accepted.
-                    inTemp = Convert.ToInt32(strFreq)
+                    Integer.TryParse(strFreq, inTemp)
                     If inTemp > 99 And inTemp < 32001 Then
                         With mnuScanSpeed
                             .Text = "Scan Speed=" & inTemp & " mS"
@@ -405,7 +405,7 @@ Partial Public Class CTR
 
                 Case "MNUSCANPAUSE"
 
-                    inTemp = Convert.ToInt32(strFreq)
+                    Integer.TryParse(strFreq, inTemp)
                     If inTemp > 99 And inTemp < 32001 Then
                         inScanPause = inTemp
                         With mnuScanPause
@@ -419,7 +419,7 @@ Partial Public Class CTR
 
                 Case "MNUPOLLSPEED"
 
-                    inTemp = Convert.ToInt32(strFreq)
+                    Integer.TryParse(strFreq, inTemp)
                     If inTemp > 99 And inTemp < 32001 Then
                         With mnuPollSpeed
                             .Text = "Poll Speed=" & inTemp & " mS"
@@ -437,7 +437,7 @@ Partial Public Class CTR
 
                 Case "PTTTIMEOUT"
 
-                    inTemp = Convert.ToInt32(strFreq)
+                    Integer.TryParse(strFreq, inTemp)
                     If inTemp > 9 And inTemp <= 300 Then
                         ' The value is entered in seconds and stored in milliseconds. For example,
                         ' 30 gives 30000.

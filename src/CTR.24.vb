@@ -214,7 +214,7 @@ NoScan:
 
         With System.DateTime.UtcNow
             inRunMinute = CType(.Minute, Int32)
-            inRunSecond = CType(System.DateTime.UtcNow.Second, Int32)
+            inRunSecond = CType(.Second, Int32)
         End With
 
         ' inBeaconSec holds the minute within the 3 minute cycle (0, 1 or 2), not a second count.
@@ -340,8 +340,8 @@ Restart:
         DisablePolling()
         stTrv = InputBox("Enter the S-Mtr threshold level", "S-Mtr Threshold", stTrv)
         If stTrv = "" Then GoTo GetOut
-        ' Convert.ToInt32 throws on text that is not a whole number.
-        inTrv = Convert.ToInt32(stTrv)
+        ' Text that is not a whole number leaves inTrv 0, which is refused below.
+        Int32.TryParse(stTrv, inTrv)
         If inTrv < 1 Or inTrv > 255 Then
             MsgBox("You must enter an S-Meter value between 1 and 255. Actual S-Meter range depends on the radio type.", MsgBoxStyle.OkOnly, "Invalid S-Meter Threshold")
             GoTo Restart

@@ -513,7 +513,7 @@ Exit_hscLogEditSelect_ValueChanged:
                             End Select
                             If Trim(txPwr) <> "" Then
                                 lblBlueAirProgress.Text = "Saving Tx Pwr..."
-                                .Write("ATSPF," & txPwr & vbCr)
+                                .Write("ATSPF" & txPwr & vbCr)
                                 .Purge(True, True)
                                 DelayTime(300)
                             End If
@@ -634,6 +634,12 @@ Exit_hscLogEditSelect_ValueChanged:
 
                             '   CLOSE
                             .Enabled = False
+
+                        Case Else
+                            '   No command set for this adapter type: nothing is sent, so CLOSE
+                            '   and report nothing.
+                            .Enabled = False
+                            Exit Try
 
                     End Select
 

@@ -82,7 +82,7 @@ Partial Public Class CTR
                         tbSelL = txtKeyBuffer.Text.Length
                     End If
                     If tbSelL = 0 Then
-                        txtKeyBuffer.Text = msg & txtKeyBuffer.Text
+                        txtKeyBuffer.Text = msg & Mid(txtKeyBuffer.Text, tbSelR + 1)
                     ElseIf tbSelL < txtKeyBuffer.Text.Length Then
                         If tbSelR > 0 Then
                             txtKeyBuffer.Text = Mid(txtKeyBuffer.Text, 1, tbSelL) & _

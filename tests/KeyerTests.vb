@@ -433,6 +433,9 @@ Public Class KeyerTests
             Assert.Equal("18", wpm.Text)
             read({0, 7, 1, 22})
             Assert.Equal("22", wpm.Text)
+            read({0, 7})                              ' split by the port: waits for the rest
+            read({1, 25})
+            Assert.Equal("25", wpm.Text)
 
             f.boKeyOpen = True
             read({&HC4})

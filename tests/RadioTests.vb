@@ -317,7 +317,7 @@ Public Class RadioTests
                 Item(Of ComboBox)(f, "cboBluePower").SelectedIndex = 2
                 Answers.Enqueue("OK")
                 Item(Of Button)(f, "btnBlueSave").PerformClick()
-                For Each at As String In New String() {"""ATSN,CTR1.""", """ATSPF,,15,+.""", """ATSW20,39,0,1,1.""", """ATSW21,4096,18,4096,18.""", """ATURST."""}
+                For Each at As String In New String() {"""ATSN,CTR1.""", """ATSPF,15,+.""", """ATSW20,39,0,1,1.""", """ATSW21,4096,18,4096,18.""", """ATURST."""}
                     AssertLogged(radio, at)
                 Next
                 Assert.Contains("Property Update Complete", Prompts(Prompts.Count - 1))

@@ -440,6 +440,13 @@ Public Class ScanTests
                 Pump(100)
                 Assert.Equal(5000, f.inScanPause)
                 Assert.Contains("You must enter pause value between 100 and 32000 milliseconds.", Prompts(Prompts.Count - 1))
+                ' An empty entry is refused too, and the keypad closes.
+                Item(Of MenuItem)(f, "mnuScanSpeed").PerformClick()
+                KeyIn(f, "")
+                Pump(100)
+                Assert.Equal("Scan Speed=200 mS", Item(Of MenuItem)(f, "mnuScanSpeed").Text)
+                Assert.Contains("You must enter a scan speed between 100 and 32000 milliseconds.", Prompts(Prompts.Count - 1))
+                Assert.False(Item(Of Panel)(f, "pnlKeyPad").Visible)
 
                 ' Band scan: past the top of the band (20 m: 14.349.000 at 1 kHz a step) it goes
                 ' on from the bottom.
@@ -462,11 +469,13 @@ Public Class ScanTests
             Try
                 OnLine(f, radio, f.inKen, -1, "14.074.000")
                 Prepare(f, f.inScanBand, 400)
+                Answers.Enqueue("=x")
+                Answers.Enqueue("OK")
                 Answers.Enqueue("=0")
                 Answers.Enqueue("OK")
                 Answers.Enqueue("=7")
                 Item(Of MenuItem)(f, "mnuSMtrSet").PerformClick()
-                Assert.Contains(Prompts, Function(p) p.Contains("You must enter an S-Meter value between 1 and 255."))
+                Assert.Equal(2, Prompts.FindAll(Function(p) p.Contains("You must enter an S-Meter value between 1 and 255.")).Count)
                 Assert.Equal(7, f.inSMtrThreshold)
                 Assert.Equal("S-Mtr>=7", Item(Of MenuItem)(f, "mnuSMtrSet").Text)
                 Item(Of MenuItem)(f, "mnuSMtrStop").PerformClick()
