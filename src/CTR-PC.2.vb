@@ -248,7 +248,7 @@ Partial Public Class CTR
                                     Select Case stSendList2RadioMode
                                         Case "LSB" : myIdx = 0
                                         Case "USB" : myIdx = 1
-                                        Case "CW", "RTTY" : myIdx = 2
+                                        Case "CW" : myIdx = 2
                                         Case "CWR" : myIdx = 3
                                         Case "AM" : myIdx = 4
                                         Case "AMSY" : myIdx = 5

@@ -422,7 +422,8 @@ FuncExit:
         Select Case cboRadio.SelectedIndex
           Case inKen
             ' The Kenwood model is three decimal digits at positions 3-5. An unlisted id is shown
-            ' as the digits read, e.g. "005".
+            ' as the digits read, e.g. "005"; a reply without three digits there is not used.
+            If Not Mid(st, 3, 3) Like "###" Then Exit Select
             stRadioModel = Mid(st, 3, 3)
             Select Case Convert.ToInt32(stRadioModel)
               Case 1 : stRadioModel = "711"

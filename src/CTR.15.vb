@@ -273,6 +273,9 @@ Calc_Freq:
         btnCtrlEdit.Visible = False
         If inScanning = False Then
             tempNotes = ""
+            ' tempNum may still hold a reply byte from above; the check under Format_Freq_Notes
+            ' must not see it.
+            tempNum = 0
             If mnuTrackSelected.Checked And boTimeout = False Then
                 'Check if displayed frequency in freqList
                 If Trim(tempHz) = Trim(Convert.ToString(grdList.Item(grdList.CurrentRowIndex, 2))) Then
@@ -312,7 +315,8 @@ Format_Freq_Notes:
                     SetScanNote("")
                 End If
                 ' Reached with tempNum equal to freqList.Rows.Count when the For loop above found
-                ' no match, so the memory label is cleared only in that case.
+                ' no match, or 0 when no search ran, so the memory label is cleared only on a miss
+                ' or with an empty list.
                 If tempNum >= freqList.Rows.Count Then
                     lblMem.Text = ""
                     If Mid(lblName.Text, 1, 3) <> "DX:" Then

@@ -315,7 +315,7 @@ nextStep_YCtone7100:
                             ' sent.
                             If sendStr.Length Then
                                 If sendStr.Length < 4 Then sendStr = "0" + sendStr
-                                If Me.cboModel.SelectedIndex <> Me.inYaesu847 Then
+                                If Me.cboModel.SelectedIndex <> Me.inYaesu847 Or Me.cboToneType.SelectedIndex = 3 Then
                                     Try
                                         ' Non-digit characters make this throw. The Catch leaves
                                         ' both bytes at 0.
@@ -323,9 +323,9 @@ nextStep_YCtone7100:
                                     Catch
                                     End Try
                                 Else
-                                    ' The FT-847 path takes one hex byte from toneTbl847, indexed
+                                    ' An FT-847 tone takes one hex byte from toneTbl847, indexed
                                     ' by cboTone.SelectedIndex, and uses the same byte for both
-                                    ' value bytes.
+                                    ' value bytes. Its DCS code is packed as above.
                                     sendStr = CStr(Me.toneTbl847(CInt(cboTone.SelectedIndex))) : byteX = CInt("&h" & sendStr) : byteY = byteX
                                 End If
                                 Select Case Me.cboToneType.SelectedIndex

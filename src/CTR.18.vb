@@ -62,8 +62,8 @@ Partial Public Class CTR : Inherits System.Windows.Forms.Form
         ' It is cleared only at the end of the routine.
         boXvrTX = True
         inExpectedRx = 0
-        ' This loop runs exactly once.
-        Do
+        ' A packing or send that throws is caught below, so the flag is still cleared.
+        Try
             If force Then
                 ' A forced call always sends a zero offset, which selects simplex.
                 offsetValue = "0"
@@ -216,8 +216,8 @@ Partial Public Class CTR : Inherits System.Windows.Forms.Form
                 Case Else
                     Exit Select
             End Select
-            Exit Do
-        Loop
+        Catch
+        End Try
         boXvrTX = False
     End Sub
 

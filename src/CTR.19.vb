@@ -49,7 +49,7 @@ Partial Public Class CTR
                 vNewBand = 10
             Case 21000000 To 21449990
                 vNewBand = 11
-            Case 24890000 To 24999900
+            Case 24890000 To 24989990
                 vNewBand = 12
             Case 28000000 To 29699990
                 vNewBand = 13
@@ -125,11 +125,11 @@ Partial Public Class CTR
                 hscCoarse.SmallChange = 1
                 hscCoarse.LargeChange = 10
                 ' Slider position is the offset from the band's low edge in slider steps, e.g.
-                ' (14060000 - 14000000) \ 1000 = 60. The result must lie between 0 and Maximum or
-                ' assigning Value throws; a frequency that kept the old band through Case Else can
-                ' lie outside that band.
+                ' (14060000 - 14000000) \ 1000 = 60. A frequency that kept the old band (zero, or
+                ' through Case Else) can lie outside it, off the slider's 0 to Maximum: the slider
+                ' then stays where it is, as assigning Value would throw.
                 vscBandValue = Convert.ToInt32((Convert.ToInt64(vFreq) - Convert.ToInt64(bandLow(vNewBand))) \ inSliderRes)
-                hscCoarse.Value = vscBandValue
+                If vscBandValue >= 0 And vscBandValue <= hscCoarse.Maximum Then hscCoarse.Value = vscBandValue
 
                 Select Case btnVFO.Text
                     Case "VFO-A"
@@ -756,7 +756,7 @@ Partial Public Class CTR
                         Select Case mode
                             Case 0 To 6
                                 i = mode
-                            Case 8 To 10
+                            Case 8 To 11
                                 i = mode - 1
                         End Select
 
@@ -772,7 +772,7 @@ Partial Public Class CTR
                     Case 52 To 54
                         i = CInt(mode) - 48
                     Case &H37
-                        i = 7
+                        i = 3
                 End Select
             Case inIcom
                 i = CInt(mode)

@@ -80,8 +80,8 @@ Partial Public Class CTR
             stEndTrigger = Chr(&HFD)
             TxMsg(stCmd)
         End If
-        ' Icom is not in this test, so its model request is not awaited here.
-        If inIndex1 = inYaesu Or inIndex1 = inKen Or inIndex1 = inElecraft Then
+        ' Yaesu sends no model request, so only the others await a model reply here.
+        If inIndex1 = inIcom Or inIndex1 = inKen Or inIndex1 = inElecraft Then
             stRxType = "MODEL"
             Wait4Rx()
             Do While tmrTimeout.Enabled

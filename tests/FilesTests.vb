@@ -299,6 +299,25 @@ Public Class FilesTests
     End Sub
 
     <Fact>
+    Public Sub ARttyRowSetsAnFt1000ToRtty()
+        Dim f As CTR = StartWithWindows()
+        Try
+            OpenList(f, ListFile(TempDir(), "Rtty,14.080,RTTY,,,,,Freq,"))
+            Item(Of ComboBox)(f, "cboRadio").SelectedIndex = f.inYaesu
+            Item(Of ComboBox)(f, "cboModel").SelectedIndex = f.inYaesu1000
+            ' The stand-in does not answer an FT-1000: the form is put on-line without a port.
+            f.boOnLine = True
+            If Not Menu(f, "mnuTrackSelected").Checked Then Menu(f, "mnuTrackSelected").PerformClick()
+            SelectRow(f, "grdList", 0)
+            CallPrivate(f, "grdList_Click", f, EventArgs.Empty)
+            Assert.Equal("RTTY", Item(Of ComboBox)(f, "cboMode").Text)
+        Finally
+            f.boOnLine = False
+            CloseForm(f)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ControlButtonsSaveEditAndLogTheTunedFrequency()
         Dim f As CTR = StartWithWindows()
         Using radio As New StandInRadio("icom", "--freq 7074000")

@@ -99,6 +99,16 @@ Public Class RadioTests
                 Item(Of ComboBox)(f, "cboMode").SelectedIndex = 2
                 AssertRadio(radio, "mode=3")
                 AssertShown(f, "cboMode", "CW")
+                ' CWr sends mode 7, and the combo keeps showing it.
+                Item(Of ComboBox)(f, "cboMode").SelectedIndex = 3
+                Assert.Equal("CWr", Item(Of ComboBox)(f, "cboMode").Text)
+                AssertRadio(radio, "mode=7")
+                ' Above the 12 m band's top (24.990 MHz), and below every band (50 kHz).
+                TypeFrequency(f, "24.9995")
+                AssertRadio(radio, "freq=24999500")
+                AssertShown(f, "cboBand", "Gen2")
+                TypeFrequency(f, "0.05")
+                AssertRadio(radio, "freq=50000")
             Finally
                 Finish(f)
             End Try
@@ -161,6 +171,25 @@ Public Class RadioTests
                 AssertRadio(radio, "shift=plus", "offset=600000")
                 TypeOnKeypad(f, "txtTxOffset_GotFocus", "-1.6")
                 AssertRadio(radio, "shift=minus", "offset=1600000")
+                ' An offset that cannot be packed (10 Hz) does not hold back the next one.
+                TypeOnKeypad(f, "txtTxOffset_GotFocus", "0.00001")
+                TypeOnKeypad(f, "txtTxOffset_GotFocus", "0.6")
+                AssertRadio(radio, "shift=plus", "offset=600000")
+            Finally
+                Finish(f)
+            End Try
+        End Using
+        ' The FT-847 takes the DCS code chosen, as the others do.
+        Using radio As New StandInRadio("yaesu", "--freq 145500000")
+            Dim f As CTR = StartForm()
+            Try
+                GoOnline(f, radio, f.inYaesu, f.inYaesu847)
+                Item(Of ComboBox)(f, "cboMode").SelectedIndex = 8
+                AssertRadio(radio, "mode=8")
+                Assert.True(WaitFor(Function() Item(Of ComboBox)(f, "cboToneType").Visible))
+                Item(Of ComboBox)(f, "cboToneType").SelectedIndex = 3
+                Item(Of ComboBox)(f, "cboDCS").SelectedIndex = 1
+                AssertRadio(radio, "tone=dcs", "dcs=023")
             Finally
                 Finish(f)
             End Try
@@ -353,6 +382,9 @@ Public Class RadioTests
                 Assert.True(has("Rx FREQ: FE FE E0 70 03 00 00 04 07 00 FD "))
                 Assert.True(has("Tx: FE FE 70 E0 15 02 FD "))
                 Assert.True(has("Rx SMTR: FE FE E0 70 15 02 01 21 FD "))
+                ' The model request waits for its reply.
+                CallPrivate(f, "InitializeRadio")
+                Assert.Contains("Rx MODEL: FE FE E0 70 19 70 FD ", log.Items.Cast(Of Object)().Select(Function(o) CStr(o)))
                 Item(Of MenuItem)(f, "mnuRadioDiagnostics").PerformClick()
                 Dim n As Integer = log.Items.Count
                 Pump(600)
@@ -517,6 +549,10 @@ Public Class RadioTests
             Assert.Equal("CTR: TS-2000", Item(Of Label)(f, "lblName").Text)
             ReplyText(f, "MODEL", "ID005;")
             Assert.Equal("CTR: TS-005", Item(Of Label)(f, "lblName").Text)
+            ' A short one names no model.
+            ReplyText(f, "MODEL", "ID19;")
+            Assert.Equal("CTR: TS-005", Item(Of Label)(f, "lblName").Text)
+            Assert.Equal("", f.stRxBuff)
         Finally
             CloseForm(f)
         End Try
@@ -560,6 +596,24 @@ Public Class RadioTests
                 Finish(f)
             End Try
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub Ft1000ModeComboKeepsTheModeChosen()
+        Dim f As CTR = StartForm()
+        Try
+            Item(Of ComboBox)(f, "cboRadio").SelectedIndex = f.inYaesu
+            Item(Of ComboBox)(f, "cboModel").SelectedIndex = f.inYaesu1000
+            ' The stand-in does not answer an FT-1000: the form is put on-line without a port.
+            f.boOnLine = True
+            ' From USB to Pktf, the last entry, which sends mode byte 11.
+            Item(Of ComboBox)(f, "cboMode").SelectedIndex = 1
+            Item(Of ComboBox)(f, "cboMode").SelectedIndex = 10
+            Assert.Equal("Pktf", Item(Of ComboBox)(f, "cboMode").Text)
+        Finally
+            f.boOnLine = False
+            CloseForm(f)
+        End Try
     End Sub
 
     <Fact>
