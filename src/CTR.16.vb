@@ -584,8 +584,9 @@ Partial Public Class CTR
             MsgBox("You must go off-line before you can exit the program.", 0, "Comm On-Line")
             e.Cancel = True
         Else
-            CloseProgram()
-            Application.Exit()
+            ' Cancel at a save prompt keeps the program open.
+            CloseProgram(e.Cancel)
+            If Not e.Cancel Then Application.Exit()
         End If
 
 
@@ -594,12 +595,12 @@ Partial Public Class CTR
     ''' <summary>
     ''' The save prompts come first, while the list and log are still in memory. Each port or socket
     ''' is closed in its own Try, so one failure does not skip the rest, and the form is disposed
-    ''' last.
+    ''' last. Cancel at a save prompt sets boFail and closes nothing.
     ''' </summary>
-    Private Sub CloseProgram()
-        Dim boFail As Boolean
+    Private Sub CloseProgram(ByRef boFail As Boolean)
 
         ChkFilesModified(boFail)
+        If boFail Then Exit Sub
 
         SaveIniFile()
 

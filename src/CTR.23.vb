@@ -423,18 +423,18 @@ Partial Public Class CTR
                                     End If
                                 Next cnt
                             Case -1
-                                ' From row 2 or higher, the search runs down to row 1 and then
-                                ' from row 0 up to the current row. From row 0 or 1, it runs from
-                                ' the last row down to the current row.
-                                If grdList.CurrentRowIndex > 1 Then
-                                    For cnt = grdList.CurrentRowIndex - 1 To 1 Step -1
+                                ' From row 1 or higher, the search runs down to row 0 and then
+                                ' wraps from the last row down to the current row. From row 0, it
+                                ' runs from the last row down to row 0.
+                                If grdList.CurrentRowIndex > 0 Then
+                                    For cnt = grdList.CurrentRowIndex - 1 To 0 Step -1
                                         If InStr(Convert.ToString(grdList.Item(cnt, 1)), "*") = 1 Then
                                             grdList.CurrentRowIndex = cnt
                                             Call SendList2Radio("LIST")
                                             GoTo ExitValueChanged
                                         End If
                                     Next
-                                    For cnt = 0 To grdList.CurrentRowIndex
+                                    For cnt = freqList.Rows.Count - 1 To grdList.CurrentRowIndex Step -1
                                         If InStr(Convert.ToString(grdList.Item(cnt, 1)), "*") = 1 Then
                                             grdList.CurrentRowIndex = cnt
                                             Call SendList2Radio("LIST")
@@ -507,10 +507,10 @@ ExitValueChanged:
                 txtEditReturn.Text = "SAVE"
 
                 ' In beacon mode lblName is split at its first space: the part before goes to the
-                ' name and the rest goes to the notes.
+                ' name and the rest goes to the notes. A name without a space is all name.
                 If btnCtrlScan.Text = "BECN" Then
-                    .Item(.CurrentRowIndex, 1) = Trim(Mid(lblName.Text, 1, InStr(lblName.Text, " ")))
-                    .Item(.CurrentRowIndex, 9) = Trim(Mid(lblName.Text, InStr(lblName.Text, " "), lblName.Text.Length))
+                    .Item(.CurrentRowIndex, 1) = Trim(Mid(lblName.Text, 1, InStr(lblName.Text & " ", " ")))
+                    .Item(.CurrentRowIndex, 9) = Trim(Mid(lblName.Text, InStr(lblName.Text & " ", " "), lblName.Text.Length))
                 End If
 
                 ' When txtFreqScroll is enabled, the frequency is taken from it rather than from
@@ -627,8 +627,8 @@ ExitValueChanged:
         Try
             Dim temTxOffset As String = txtTxOffset.Text 'Define as string to allow ChkDecimal..to check text.
             Call ChkDecimalFormat(temTxOffset) 'Check if string needs to be modified
-            ' The keypad gets the offset as plain number text from Val.
-            txtFreqInput.Text = Convert.ToString(Val(temTxOffset)) 'present text in decimal format used by radio
+            ' The keypad gets the offset as plain number text from Val, which reads only a period.
+            txtFreqInput.Text = Convert.ToString(Val(Replace(temTxOffset, ",", "."))) 'present text in decimal format used by radio
         Catch
             txtFreqInput.Text = ""
         End Try

@@ -299,6 +299,7 @@ Partial Public Class CTR
 
 
     Private Sub mnuCtrlExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCtrlExit.Click
+        Dim boCanceled As Boolean
 
         ' Exit is refused while on line.
         If boOnLine = True Then
@@ -308,8 +309,9 @@ Partial Public Class CTR
 
         End If
 
-        CloseProgram()
-        Application.Exit()
+        ' Cancel at a save prompt keeps the program open.
+        CloseProgram(boCanceled)
+        If Not boCanceled Then Application.Exit()
 
     End Sub
 

@@ -76,8 +76,8 @@ abovenewrow:
             ElseIf btnCtrlScan.Text = "BECN" Then
                 ' The label holds the call, a space, then the notes. "W1AW 14.100" gives call
                 ' "W1AW" and notes "14.100".
-                .Item(.CurrentRowIndex, 1) = Trim(Mid(lblName.Text, 1, InStr(lblName.Text, " ")))
-                .Item(.CurrentRowIndex, 9) = Trim(Mid(lblName.Text, InStr(lblName.Text, " "), lblName.Text.Length))
+                .Item(.CurrentRowIndex, 1) = Trim(Mid(lblName.Text, 1, InStr(lblName.Text & " ", " ")))
+                .Item(.CurrentRowIndex, 9) = Trim(Mid(lblName.Text, InStr(lblName.Text & " ", " "), lblName.Text.Length))
                 'if the call is not a DX call from the call lookup
 
             ElseIf Mid(txtLogEditReturn.Text, 1, 7) = "SAVEKEY" Or Mid(txtLogEditReturn.Text, 1, 8) = "SAVECTRL" Then
@@ -139,7 +139,7 @@ abovenewrow:
             'If a logged duplicated entry then copy everything besides it's notes to the new logged
             If logList.Rows.Count > 1 Then
                 'if rigcall is not blank then populate a blank rig call with it
-                If Convert.ToString(.Item(logList.Rows.Count - 2, 13)) <> "" Then .Item(.CurrentRowIndex, 13) = .Item(logList.Rows.Count - 2, 13)
+                If Convert.ToString(.Item(logList.Rows.Count - 2, 13)) <> "" And Convert.ToString(.Item(.CurrentRowIndex, 13)) = "" Then .Item(.CurrentRowIndex, 13) = .Item(logList.Rows.Count - 2, 13)
                 'if message sent is not empty then populate blank message sent with it
                 If Convert.ToString(.Item(logList.Rows.Count - 2, 14)) <> "" Then .Item(.CurrentRowIndex, 14) = .Item(logList.Rows.Count - 2, 14)
                 'add one to the net qso number

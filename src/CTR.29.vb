@@ -46,7 +46,7 @@ Partial Public Class CTR
                         stResponse = sr.ReadLine
                         If stResponse <> "" Then
                             ' The grid stays hidden while rows are filled. It is shown again after
-                            ' the Try even when an error is swallowed by the empty Catch.
+                            ' the Try even when an error ends the load in the Catch.
                             grdLog.Visible = False
                             grdLog.ReadOnly = False
                             ' The tag boxes are emptied so the user-defined columns are reassigned
@@ -271,6 +271,9 @@ Newloop:                        If Trim(regKey) = "" And iLogEntry >= 2 Then
                             sr.Close()
                         End If
                     Catch e
+                        ' A file cut short or with a broken tag stops the load: the rows read so
+                        ' far stay in the grid, and the user is told.
+                        If Not sr Is Nothing Then MsgBox(.FileName & " could not be read completely." & vbCr & e.Message, 0, "Log File Error")
                     End Try
                 End If
                 grdLog.Visible = True

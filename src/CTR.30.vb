@@ -59,9 +59,11 @@ Partial Public Class CTR
                                             Else
                                                 MsgBox("Unknown Date Format - must use [/], [.], or [-] format." & vbCr & "Unable to save log file.", 0, "Date Format Error")
                                                 ' The remaining rows are not written. The file keeps
-                                                ' its header and any earlier rows, and is still
-                                                ' closed and recorded as the log file below.
-                                                GoTo SkipLog
+                                                ' its header and any earlier rows and is closed, but
+                                                ' the log stays modified and is not recorded as the
+                                                ' log file.
+                                                cLogFile.Close()
+                                                Exit Sub
                                             End If
                                         End If
                                     End If
@@ -211,9 +213,9 @@ Partial Public Class CTR
                     End If
                 Next
             End If
-' Both the normal path and a date error reach here. The log is marked unmodified and the name is
-' saved to the ini file in either case.
-SkipLog:    cLogFile.Flush()
+            ' Only a complete save reaches here. The log is marked unmodified and the name is saved
+            ' to the ini file.
+            cLogFile.Flush()
             cLogFile.Close()
             lblLogName.Text = .FileName
             lblLogModified.Visible = False

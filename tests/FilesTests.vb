@@ -102,6 +102,16 @@ Public Class FilesTests
             Menu(f, "mnuNewLog").PerformClick()
             Assert.Contains("Log has been modified", Prompts(0))
             Assert.True(f.boLogModified)
+            ' Exit, from the menu or the window's close box, stops at Cancel too.
+            Prompts.Clear()
+            Answers.Enqueue("Cancel")
+            Menu(f, "mnuCtrlExit").PerformClick()
+            Assert.Contains("Log has been modified", Prompts(0))
+            Assert.False(f.IsDisposed)
+            Answers.Enqueue("Cancel")
+            f.Close()
+            Assert.False(f.IsDisposed)
+            Assert.True(f.boLogModified)
         Finally
             CloseForm(f)
         End Try
@@ -299,6 +309,36 @@ Public Class FilesTests
     End Sub
 
     <Fact>
+    Public Sub MemoryBarStepsBackToThePriorityRowBeforeOrAfterTheCurrentRow()
+        Dim f As CTR = StartWithWindows()
+        Using radio As New StandInRadio("icom", "--freq 14074000")
+            Try
+                OpenList(f, ListFile(TempDir(), "* " & RepA, Wwv, ",3.5,CW,,,,,Freq,"))
+                GoOnline(f, radio, f.inIcom)
+                If Menu(f, "mnuTrackSelected").Checked Then Menu(f, "mnuTrackSelected").PerformClick()
+                Item(Of ComboBox)(f, "cboScanType").SelectedIndex = f.inScanListPriority
+                Dim grid As DataGrid = Item(Of DataGrid)(f, "grdList")
+                ' Back from row 1, the only marked row is row 0.
+                SelectRow(f, "grdList", 1)
+                Item(Of VScrollBar)(f, "vscMem").Value = -1
+                Assert.Equal(0, grid.CurrentRowIndex)
+                ' Back from row 2, the only marked row is after it (a fourth row, as a registered
+                ' copy loads): the step wraps round to it.
+                Dim table As DataTable = CType(GetField(f, "freqList"), DataTable)
+                table.Rows.Add(table.NewRow())
+                grid(3, 1) = "* D"
+                grid(3, 2) = "   7.000.000"
+                grid(0, 1) = "Rep A"
+                SelectRow(f, "grdList", 2)
+                Item(Of VScrollBar)(f, "vscMem").Value = -1
+                Assert.Equal(3, grid.CurrentRowIndex)
+            Finally
+                Finish(f)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ControlButtonsSaveEditAndLogTheTunedFrequency()
         Dim f As CTR = StartWithWindows()
         Using radio As New StandInRadio("icom", "--freq 7074000")
@@ -360,14 +400,16 @@ Public Class FilesTests
             Assert.Equal(1, Rows(f, "logList").Length)
             Assert.Equal("K1ABC", Cell(f, 0, 1))
             Assert.True(Item(Of Label)(f, "lblLogModified").Visible)
-            ' A second contact, with its name and QTH on the editor's QTH tab.
+            ' A second contact, with its name and QTH on the editor's QTH tab, after the operator
+            ' changed the own call: the new call is logged.
+            Item(Of TextBox)(f, "txtcall").Text = "N0NEW"
             Menu(f, "mnuLogAdd").PerformClick()
             Item(Of TabControl)(f, "tabLogEdit").SelectedTab = Item(Of TabPage)(f, "tabLogEditQTH")
             Item(Of TextBox)(f, "txtLogEditCall").Text = "W2XYZ"
             Item(Of TextBox)(f, "txtLogEditName").Text = "Ann"
             Item(Of TextBox)(f, "txtLogEditQTH").Text = "Paris, FR"
             Item(Of Button)(f, "btnLogEditOK").PerformClick()
-            Assert.Equal(New String() {"W2XYZ", "Ann", "Paris_ FR"}, {Cell(f, 1, 1), Cell(f, 1, 7), Cell(f, 1, 8)})
+            Assert.Equal(New String() {"W2XYZ", "Ann", "Paris_ FR", "N0NEW"}, {Cell(f, 1, 1), Cell(f, 1, 7), Cell(f, 1, 8), Cell(f, 1, 13)})
             ' Double-click edits the current row.
             SelectRow(f, "grdLog", 0)
             CallPrivate(f, "grdLog_DoubleClick", f, EventArgs.Empty)
@@ -488,6 +530,11 @@ Public Class FilesTests
             WithFileDialog(dir & "saved.adi", "Save", Sub() Menu(f, "mnuSaveLog").PerformClick())
             Assert.Contains("<CALL:4>G4AB<QSL_SENT:1>N<QSL_RCVD:1>Y<BAND:3>20m<GRIDSQUARE:4>IO91<EOR>", IO.File.ReadAllText(dir & "saved.adi"))
             Assert.Contains("<CALL:4>DL1X<GRIDSQUARE:4>JO62<SOTA_REF:8>G/LD-001<EOR>", IO.File.ReadAllText(dir & "saved.adi"))
+            ' A file cut off inside a tag is reported; the records before it stay.
+            Prompts.Clear()
+            WithFileDialog(AdiFile(dir, "<CALL:4>K1AB<EOR>", "<CALL:4>W2XY<MOD"), "Open", Sub() Menu(f, "mnuOpenLog").PerformClick())
+            Assert.Contains("could not be read completely", String.Join(" ", Prompts))
+            Assert.Equal("K1AB", Cell(f, 0, 1))
         Finally
             CloseForm(f)
         End Try
@@ -525,6 +572,9 @@ Public Class FilesTests
             WithFileDialog(dir & "bad.adi", "Save", Sub() Menu(f, "mnuSaveLog").PerformClick())
             Assert.Contains("Unknown Date Format", String.Join(" ", Prompts))
             Assert.DoesNotContain("<CALL:", IO.File.ReadAllText(dir & "bad.adi"))
+            ' The log stays modified, and the cut-short file does not become the log file.
+            Assert.True(Item(Of Label)(f, "lblLogModified").Visible)
+            Assert.NotEqual(dir & "bad.adi", f.stLogFileName)
         Finally
             CloseForm(f)
         End Try
@@ -541,6 +591,15 @@ Public Class FilesTests
             Menu(f, "mnuDecimalComma").PerformClick()
             Assert.False(Menu(f, "mnuDecimalPeriod").Checked)
             Assert.Equal("Decimal = ,", Menu(f, "mnuDecimalEquals").Text)
+            ' A transmit offset keyed in with the comma opens on the keypad as it was keyed.
+            CallPrivate(f, "txtTxOffset_GotFocus", f, EventArgs.Empty)
+            For Each key As String In {"btnClr", "btn0", "btnDot", "btn6", "btnOK"}
+                Item(Of Button)(f, key).PerformClick()
+            Next
+            Assert.Equal("0,6", Item(Of TextBox)(f, "txtTxOffset").Text)
+            CallPrivate(f, "txtTxOffset_GotFocus", f, EventArgs.Empty)
+            Assert.Equal("0,6", Item(Of TextBox)(f, "txtFreqInput").Text)
+            Item(Of Button)(f, "btnEsc").PerformClick()
             OpenList(f, ListFile(dir, RepA))
             Assert.Equal("0,600", Rows(f, "freqList")(0).Split("|"c)(5))
             Menu(f, "mnuListEdit").PerformClick()
