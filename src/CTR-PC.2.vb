@@ -37,16 +37,16 @@ Partial Public Class CTR
                         For k = 1 To 8
                             Try
                                 stw = System.Convert.ToString(grdList.Item(m, k))
-                                ' Only the first comma in a cell becomes a period, so that comma
-                                ' cannot split the CSV field.
-                                If InStr(stw, ",") > 0 Then Mid(stw, InStr(stw, ","), 1) = "."
+                                ' Every comma in a cell becomes a period, so no comma can split
+                                ' the CSV field.
+                                stw = Replace(stw, ",", ".")
                             Catch
                                 stw = ""
                             End Try
 
                             stx = stx & stw & ","
                         Next k
-                        stx = stx & Convert.ToString(grdList.Item(m, 9))
+                        stx = stx & Replace(Convert.ToString(grdList.Item(m, 9)), ",", ".")
                         fstp.WriteLine(stx)
                     Next m
                 End If

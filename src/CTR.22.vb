@@ -46,7 +46,8 @@ Partial Public Class CTR
                             lstLog.Items.Add(stLine)
                         Loop
                     Catch
-                        If Not obFile Is Nothing Then obFile.Close()
+                        ' A file that cannot be opened leaves no reader, and the user is told.
+                        If Not obFile Is Nothing Then obFile.Close() Else MsgBox(.FileName & " could not be opened.", 0, "DX Log File")
                     End Try
                     lstLog.ValueMember = ""
                 End If
@@ -181,6 +182,12 @@ Partial Public Class CTR
                         obFile.Close()
                     End If
                 Catch ex
+                    ' An error after the file was opened closes the reader, so the file is not
+                    ' left locked, and the user is told.
+                    If Not obFile Is Nothing Then
+                        obFile.Close()
+                        MsgBox(.FileName & " could not be read completely." & vbCr & ex.Message, , "List File Error")
+                    End If
                 End Try
             End If
         End With
