@@ -304,6 +304,7 @@ Partial Public Class CTR
 
 
     Private Sub mnuCtrlExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCtrlExit.Click
+        Dim boCanceled As Boolean
 
         ' Exit is refused while on line.
         If boOnLine = True Then
@@ -313,8 +314,9 @@ Partial Public Class CTR
 
         End If
 
-        CloseProgram()
-        Application.Exit()
+        ' Cancel at a save prompt keeps the program open.
+        CloseProgram(boCanceled)
+        If Not boCanceled Then Application.Exit()
 
     End Sub
 
