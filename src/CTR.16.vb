@@ -647,6 +647,8 @@ Partial Public Class CTR
             End If
             If response = MsgBoxResult.Yes Then
                 SaveListFile()
+                ' A save cancelled at its file dialog leaves the list modified, and counts as Cancel.
+                If boListModified Then fail = True : Exit Sub
             End If
         End If
 
@@ -662,6 +664,8 @@ Partial Public Class CTR
             End If
             If response = MsgBoxResult.Yes Then
                 SaveLogFile()
+                ' A log save that was cancelled or stopped leaves the log modified, as Cancel does.
+                If boLogModified Then fail = True : Exit Sub
             End If
         End If
 

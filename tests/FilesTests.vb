@@ -102,6 +102,10 @@ Public Class FilesTests
             Menu(f, "mnuNewLog").PerformClick()
             Assert.Contains("Log has been modified", Prompts(0))
             Assert.True(f.boLogModified)
+            ' Yes, then Cancel at the file dialog, saves nothing and keeps the log as Cancel does.
+            Answers.Enqueue("Yes")
+            WithFileDialog("", "Cancel", Sub() Menu(f, "mnuNewLog").PerformClick())
+            Assert.True(f.boLogModified)
             ' Exit, from the menu or the window's close box, stops at Cancel too.
             Prompts.Clear()
             Answers.Enqueue("Cancel")
