@@ -1,7 +1,7 @@
 Partial Public Class CTR
     Inherits System.Windows.Forms.Form
 
-    Private k As Boolean
+    Private boInitRadioBusy As Boolean
 
     Private Sub InitializeRadio()
         Dim inIndex1 As Integer
@@ -23,9 +23,9 @@ Partial Public Class CTR
         stCmd(5) = &HFD
 
         ' Guards against re-entry, because the DoEvents loops below let other UI events run and
-        ' could call this again mid-exchange. k is cleared only at the end.
-        If k Then Exit Sub
-        k = True
+        ' could call this again mid-exchange. boInitRadioBusy is cleared only at the end.
+        If boInitRadioBusy Then Exit Sub
+        boInitRadioBusy = True
 
         inIndex1 = cboRadio.SelectedIndex
         If inIndex1 = inYaesu Then
@@ -88,7 +88,7 @@ Partial Public Class CTR
                 Application.DoEvents()
             Loop
         End If
-        k = False
+        boInitRadioBusy = False
     End Sub
 
     Private Sub mnuOpenList_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuOpenList.Click

@@ -25,15 +25,13 @@ Partial Public Class CTR
 
 
         'Fix for Fix for strStartupPath weirdness (ReadWriteFile)
-        Dim codeBase As String = Reflection.Assembly.GetExecutingAssembly.Location
         ' The trailing backslash lets file names be appended straight onto stRootPath.
-        stRootPath = System.IO.Path.GetDirectoryName(codeBase) & "\"
+        stRootPath = System.IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location) & "\"
 
         Dim st1 As New DataGridTextBoxColumn
         Dim st2 As New DataGridTextBoxColumn
         Dim st3 As New DataGridTextBoxColumn
         Dim st4 As New DataGridTextBoxColumn
-        Dim st10 As New DataGridTextBoxColumn
         Dim st5 As New DataGridTextBoxColumn
         Dim st6 As New DataGridTextBoxColumn
         Dim st7 As New DataGridTextBoxColumn
@@ -818,28 +816,28 @@ Partial Public Class CTR
         chkKeyAutoSpace.Checked = False
         chkKeyCTSpacing.Checked = False
 
-        Dim btnClr As New Drawing.Color
-        btnClr = Drawing.Color.LightGoldenrodYellow
-        btnKeyRpt.BackColor = btnClr
-        btnKeyBk2U.BackColor = btnClr
-        btnKeyBrag.BackColor = btnClr
-        btnKeyCQ1.BackColor = btnClr
-        btnKeyCQ2.BackColor = btnClr
-        btnKeyCT1.BackColor = btnClr
-        btnKeyCT2.BackColor = btnClr
-        btnKeyM1.BackColor = btnClr
-        btnKeyM2.BackColor = btnClr
-        btnKeyM3.BackColor = btnClr
-        btnKeyM4.BackColor = btnClr
-        btnKeyM5.BackColor = btnClr
-        btnKeyM6.BackColor = btnClr
-        btnKeyName.BackColor = btnClr
-        btnKeyQTH.BackColor = btnClr
-        btnKeyRST.BackColor = btnClr
-        btnKeyStrt.BackColor = btnClr
-        btnKeyCall.BackColor = btnClr
-        btnKeyMe.BackColor = btnClr
-        btnKeySTX.BackColor = btnClr
+        Dim keyBtnColor As New Drawing.Color
+        keyBtnColor = Drawing.Color.LightGoldenrodYellow
+        btnKeyRpt.BackColor = keyBtnColor
+        btnKeyBk2U.BackColor = keyBtnColor
+        btnKeyBrag.BackColor = keyBtnColor
+        btnKeyCQ1.BackColor = keyBtnColor
+        btnKeyCQ2.BackColor = keyBtnColor
+        btnKeyCT1.BackColor = keyBtnColor
+        btnKeyCT2.BackColor = keyBtnColor
+        btnKeyM1.BackColor = keyBtnColor
+        btnKeyM2.BackColor = keyBtnColor
+        btnKeyM3.BackColor = keyBtnColor
+        btnKeyM4.BackColor = keyBtnColor
+        btnKeyM5.BackColor = keyBtnColor
+        btnKeyM6.BackColor = keyBtnColor
+        btnKeyName.BackColor = keyBtnColor
+        btnKeyQTH.BackColor = keyBtnColor
+        btnKeyRST.BackColor = keyBtnColor
+        btnKeyStrt.BackColor = keyBtnColor
+        btnKeyCall.BackColor = keyBtnColor
+        btnKeyMe.BackColor = keyBtnColor
+        btnKeySTX.BackColor = keyBtnColor
 
         With pnlScope
             .Left = 700

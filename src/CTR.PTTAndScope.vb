@@ -211,16 +211,16 @@ Partial Public Class CTR
     Private Sub chkVFOMode_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkVFOMode.CheckStateChanged
         ' The last byte is the opcode. It is 8EH when VFO mode is switched off and 4EH when it is
         ' switched on.
-        Dim pollArray() As Byte = {3, 3, 3, 3, 0}
+        Dim vfoModeCmd() As Byte = {3, 3, 3, 3, 0}
 
         If boOnLine Then
             If chkVFOMode.Checked = False Then
-                pollArray(4) = 142              '8EH
+                vfoModeCmd(4) = 142              '8EH
                 cboVFOMode.SelectedIndex = 0
             Else
-                pollArray(4) = 78               '4EH
+                vfoModeCmd(4) = 78               '4EH
             End If
-            TxMsg(pollArray)
+            TxMsg(vfoModeCmd)
             ' No reply is expected to this command, so the triggers and the expected receive count
             ' are cleared.
             SerialPort.StartTrigger = ""
@@ -313,11 +313,11 @@ Partial Public Class CTR
             indx = cboRadio.SelectedIndex
 
             If indx = inYaesu Then
-                Dim modeIndx As Integer
-                modeIndx = cboModel.SelectedIndex
+                Dim modelIndx As Integer
+                modelIndx = cboModel.SelectedIndex
                 ' Only these Yaesu models get PTT frames. For any other model, state is forced to
                 ' False, so the button shows the off state.
-                If modeIndx = inYaesu817 OrElse modeIndx = inYaesu847 OrElse modeIndx = inYaesu857 OrElse modeIndx = inYaesu897 Then
+                If modelIndx = inYaesu817 OrElse modelIndx = inYaesu847 OrElse modelIndx = inYaesu857 OrElse modelIndx = inYaesu897 Then
                     txPTTOn = {8, 8, 8, 8, 8}                                   'PTT on
                     txPTTOff = {&H88, &H88, &H88, &H88, &H88}                   'PTT off
                     If state Then
@@ -325,7 +325,7 @@ Partial Public Class CTR
                     Else
                         TxMsg(txPTTOff)
                     End If
-                ElseIf modeIndx = inYaesu100 OrElse modeIndx = inYaesu890 OrElse modeIndx = inYaesu1000 Then
+                ElseIf modelIndx = inYaesu100 OrElse modelIndx = inYaesu890 OrElse modelIndx = inYaesu1000 Then
                     txPTTOn = {1, 1, 1, 1, &HF}                                 'PTT on
                     txPTTOff = {0, 0, 0, 0, &HF}                                'PTT off
                     If state Then
@@ -389,7 +389,7 @@ Partial Public Class CTR
         inMnuSoftwarePTTBusy = False
     End Sub
 
-    Private Sub mnuHardwarePTT_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHardwarePTT.Click
+    Private Sub mnuHardwarePTT_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHardwarePTT.Click
 
         If inMnuHardwarePTTBusy Then Exit Sub
 
@@ -404,8 +404,7 @@ Partial Public Class CTR
     Private Sub mnuPTTTimeout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPTTTimeout.Click
         ' The timeout is stored in milliseconds but edited in seconds. "/" gives a Double, so 1500
         ' shows as "1.5".
-        Dim pttTimeoutStr As String = Convert.ToString(inPTTTimeoutMax / 1000)
-        txtFreqInput.Text = Trim(pttTimeoutStr)
+        txtFreqInput.Text = Trim(Convert.ToString(inPTTTimeoutMax / 1000))
         txtKeyPadReturnType.Text = "PTTTIMEOUT"
         lblKeyPad.Text = "PTT TIMEOUT (sec)"
         EnableKeyPad()
@@ -794,7 +793,7 @@ Partial Public Class CTR
 
         scopePen = New Pen(barColor)
         For j = 10 To 230
-            barHt = Convert.ToInt32(Convert.ToSingle(arScope.Item(j))) * 4
+            barHt = Convert.ToInt32(arScope.Item(j)) * 4
             e.Graphics.DrawLine(scopePen, j, 64, j, 64 - barHt)
         Next
 

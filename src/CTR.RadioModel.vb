@@ -32,7 +32,6 @@ Partial Public Class CTR
     ''' </summary>
     Public inPollSpeed As Integer         'Milliseconds between polls.
 
-    Private s As Boolean
 
 #End Region
 #Region " On Line "
@@ -169,8 +168,8 @@ Partial Public Class CTR
     ''' </summary>
     Private Sub cboModel_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboModel.SelectedIndexChanged
 
-        Dim stModel As String
-        Dim byModel As Byte
+        Dim stIcomAdrs As String
+        Dim byIcomAdrs As Byte
 
         'Normal (non-Yaesu VFO) mode.
         cboVFOMode.Visible = False
@@ -644,96 +643,96 @@ Partial Public Class CTR
                     Case 1
                         ' Short literals such as &H20S are converted to Byte as constants. Option
                         ' Strict allows this only while the value fits in 0 to 255.
-                        byModel = &H20S 'Rig: 271
+                        byIcomAdrs = &H20S 'Rig: 271
                     Case 2
 
-                        byModel = &H10S 'Rig: 275
+                        byIcomAdrs = &H10S 'Rig: 275
                     Case 3
-                        byModel = &H12S 'Rig: 375
+                        byIcomAdrs = &H12S 'Rig: 375
                     Case 4
-                        byModel = &H22S 'Rig: 471
+                        byIcomAdrs = &H22S 'Rig: 471
                     Case 5
 
-                        byModel = &H14S 'Rig: 475
+                        byIcomAdrs = &H14S 'Rig: 475
                     Case 6
-                        byModel = &H16S 'Rig: 575
+                        byIcomAdrs = &H16S 'Rig: 575
                     Case 7
-                        byModel = &H68S 'Rig: 703
+                        byIcomAdrs = &H68S 'Rig: 703
                     Case 8
 
-                        byModel = &H48S 'Rig: 706
+                        byIcomAdrs = &H48S 'Rig: 706
                     Case 9
-                        byModel = &H4ES 'Rig: 706mkII
+                        byIcomAdrs = &H4ES 'Rig: 706mkII
                     Case 10
-                        byModel = &H58S 'Rig: 706mkIIG
+                        byIcomAdrs = &H58S 'Rig: 706mkIIG
                     Case 11
-                        byModel = &H3ES 'Rig: 707
+                        byIcomAdrs = &H3ES 'Rig: 707
                     Case 12
-                        byModel = &H5ES 'Rig: 718
+                        byIcomAdrs = &H5ES 'Rig: 718
                     Case 13
-                        byModel = &H28S 'Rig: 725
+                        byIcomAdrs = &H28S 'Rig: 725
                     Case 14
-                        byModel = &H30S 'Rig: 726
+                        byIcomAdrs = &H30S 'Rig: 726
                     Case 15
-                        byModel = &H38S 'Rig: 728
+                        byIcomAdrs = &H38S 'Rig: 728
                     Case 16
-                        byModel = &H3AS 'Rig: 729
+                        byIcomAdrs = &H3AS 'Rig: 729
                     Case 17
-                        byModel = &H4S  'Rig: 735
+                        byIcomAdrs = &H4S  'Rig: 735
                     Case 18
-                        byModel = &H40S 'Rig: 736
+                        byIcomAdrs = &H40S 'Rig: 736
                     Case 19
-                        byModel = &H3CS 'Rig: 737
+                        byIcomAdrs = &H3CS 'Rig: 737
                     Case 20
-                        byModel = &H44S 'Rig: 738
+                        byIcomAdrs = &H44S 'Rig: 738
                     Case 21
-                        byModel = &H56S 'Rig: 746
+                        byIcomAdrs = &H56S 'Rig: 746
                     Case 22
-                        byModel = &H66S 'Rig: 746Pro
+                        byIcomAdrs = &H66S 'Rig: 746Pro
                     Case 23
-                        byModel = &H1CS 'Rig: 751
+                        byIcomAdrs = &H1CS 'Rig: 751
                     Case 24
-                        byModel = &H50S 'Rig: 756
+                        byIcomAdrs = &H50S 'Rig: 756
                     Case 25
-                        byModel = &H5CS 'Rig: 756Pro
+                        byIcomAdrs = &H5CS 'Rig: 756Pro
                     Case 26
-                        byModel = &H64S 'Rig: 756ProII
+                        byIcomAdrs = &H64S 'Rig: 756ProII
                     Case 27
-                        byModel = &H1ES 'Rig: 761
+                        byIcomAdrs = &H1ES 'Rig: 761
                     Case 28
-                        byModel = &H2CS 'Rig: 765
+                        byIcomAdrs = &H2CS 'Rig: 765
                     Case 29
-                        byModel = &H46S 'Rig: 775
+                        byIcomAdrs = &H46S 'Rig: 775
                     Case 30
-                        byModel = &H62S 'Rig: 78
+                        byIcomAdrs = &H62S 'Rig: 78
                     Case 31
-                        byModel = &H26S 'Rig: 781
+                        byIcomAdrs = &H26S 'Rig: 781
                     Case 32
-                        byModel = &H42S 'Rig: 820
+                        byIcomAdrs = &H42S 'Rig: 820
                     Case 33
-                        byModel = &H4CS 'Rig: 821
+                        byIcomAdrs = &H4CS 'Rig: 821
                     Case 34
-                        byModel = &H60S 'Rig: 910
+                        byIcomAdrs = &H60S 'Rig: 910
                     Case 35
-                        byModel = &H2ES 'Rig: 970
+                        byIcomAdrs = &H2ES 'Rig: 970
                     Case 36
-                        byModel = &H70S 'Rig: 7000
+                        byIcomAdrs = &H70S 'Rig: 7000
 
-                    ' For "Other" or no selection, byModel keeps its default of 0, so inIcomAdrs
+                    ' For "Other" or no selection, byIcomAdrs keeps its default of 0, so inIcomAdrs
                     ' becomes 0 and the menu reads "Icom Adrs=00".
                     Case Else
                         MsgBox("Select COMM->ICOM ADRS and enter this radio's CI-V address.", , "Other Icom Radio")
                         Exit Select
 
                 End Select
-                inIcomAdrs = byModel
+                inIcomAdrs = byIcomAdrs
                 ' Hex adds no leading zero, so a one-digit result is padded. For example, &H4
                 ' gives "4", shown as "04", while &H70 stays "70".
-                stModel = Hex(byModel)
-                If stModel.Length = 1 Then
-                    stModel = "0" & stModel
+                stIcomAdrs = Hex(byIcomAdrs)
+                If stIcomAdrs.Length = 1 Then
+                    stIcomAdrs = "0" & stIcomAdrs
                 End If
-                mnuIcomAdrs.Text = "Icom Adrs=" & stModel
+                mnuIcomAdrs.Text = "Icom Adrs=" & stIcomAdrs
                 lblName.Text = "CTR: Icom " & Trim(cboModel.Text)
                 stDefaultName = lblName.Text
                 stRadioModel = Trim(cboModel.Text)

@@ -2,7 +2,6 @@ Imports SerialNET
 Imports System.Security.Permissions
 Imports System.Data.OleDb
 Imports System.Net.Sockets
-Imports CTR_PC.MemoryFileReader
 
 
 Partial Public Class CTR

@@ -16,7 +16,7 @@ Partial Public Class CTR
         ' it is "", so it must be cleared on the way out.
         cboBand.ValueMember = "AUTO"
         Dim vOldFreq As String
-        Dim vscBandValue As Integer
+        Dim vCoarseValue As Integer
         Dim vFreq As Long
         Dim vNewBand As Integer
         vOldFreq = freq
@@ -128,8 +128,8 @@ Partial Public Class CTR
                 ' (14060000 - 14000000) \ 1000 = 60. A frequency that kept the old band (zero, or
                 ' through Case Else) can lie outside it, off the slider's 0 to Maximum: the slider
                 ' then stays where it is, as assigning Value would throw.
-                vscBandValue = Convert.ToInt32((Convert.ToInt64(vFreq) - Convert.ToInt64(bandLow(vNewBand))) \ inSliderRes)
-                If vscBandValue >= 0 And vscBandValue <= hscCoarse.Maximum Then hscCoarse.Value = vscBandValue
+                vCoarseValue = Convert.ToInt32((vFreq - Convert.ToInt64(bandLow(vNewBand))) \ inSliderRes)
+                If vCoarseValue >= 0 And vCoarseValue <= hscCoarse.Maximum Then hscCoarse.Value = vCoarseValue
 
                 Select Case btnVFO.Text
                     Case "VFO-A"
@@ -235,7 +235,7 @@ Partial Public Class CTR
         Next
 
         cboHistory.Items.Clear()
-        cboHistory.Items.Add(freq & "     " & Convert.ToString(cboMode.Text))
+        cboHistory.Items.Add(freq & "     " & cboMode.Text)
         For i = 0 To UBound(vFreq)
             ' The new entry goes first and older ones follow, so the list is newest first.
             If vFreq(i) = "" Then Exit For
@@ -435,15 +435,12 @@ Partial Public Class CTR
 
     ' SETS THE RADIO MODE
     Private Sub SetMode(ByVal mode As Byte, ByVal freq As String)
-        Dim vSpan As String
+        Dim vMHz As String
         ' Static keeps the flag across calls, so a call made while one is in progress returns
         ' without sending anything.
         Static swBusy As Boolean
         Dim vMsg As Byte(), amsg As Byte()
         Dim yMsg As Byte()
-        Dim i As Integer
-        Dim vModel As Integer
-        Dim vRadio As Integer
 
         ' Yaesu 5-byte command: four parameter bytes, then the opcode in byte 4.
         yMsg = New Byte() {0, 0, 0, 0, 7}
@@ -461,22 +458,20 @@ Partial Public Class CTR
             'EXCLUDE 76.00 - 108.00
             '*** NOTE**** YAESU DOES NOT TUNE PAST 75.95
             Try
-                ' vSpan is the whole MHz part. With no "." Mid gets a negative length and throws,
-                ' vSpan stays Nothing and converts to 0, so the mode is still sent.
-                vSpan = Trim(Mid(freq, 1, InStr(freq, ".") - 1))
+                ' vMHz is the whole MHz part. With no "." Mid gets a negative length and throws,
+                ' vMHz stays Nothing and converts to 0, so the mode is still sent.
+                vMHz = Trim(Mid(freq, 1, InStr(freq, ".") - 1))
             Catch
             End Try
 
             ' Between 75.9 and 108 MHz nothing is sent and the mode combo is not resynced.
-            If Convert.ToSingle(vSpan) > 75.9 And Convert.ToSingle(vSpan) < 108 Then
+            If Convert.ToSingle(vMHz) > 75.9 And Convert.ToSingle(vMHz) < 108 Then
                 freq = freq
             Else
                 SetCBOMode(mode)
-                vRadio = cboRadio.SelectedIndex
-                Select Case vRadio
+                Select Case cboRadio.SelectedIndex
                     Case inYaesu
-                        vModel = cboModel.SelectedIndex
-                        Select Case vModel
+                        Select Case cboModel.SelectedIndex
                             Case inYaesu100, inYaesu757, inYaesu890, inYaesu1000
                                 ' The older models fill all four parameter bytes with the mode and
                                 ' use opcode &HC.
@@ -721,11 +716,11 @@ Partial Public Class CTR
             Case inYaesu
                 Select Case cboModel.SelectedIndex
                     Case inYaesu100, inYaesu757, inYaesu890
-                        i = Convert.ToInt32(mode)
+                        i = mode
                     Case inYaesu817, inYaesu857, inYaesu897
                         Select Case mode
                             Case 0, 1, 2, 3, 4
-                                i = Convert.ToInt32(mode)
+                                i = mode
                             Case &H8
                                 i = 5
                             Case &HA
@@ -736,7 +731,7 @@ Partial Public Class CTR
                     Case inYaesu847
                         Select Case mode
                             Case 0, 1, 2
-                                i = Convert.ToInt32(mode)
+                                i = mode
                             Case &H82
                                 i = 3
                             Case &H3
@@ -766,16 +761,16 @@ Partial Public Class CTR
                 ' cboMode_SelectedIndexChanged, turning an ASCII digit back into a combo index.
                 Select Case mode
                     Case 49 To 51
-                        i = CInt(mode) - 49
+                        i = mode - 49
                     Case 56 To 57
-                        i = CInt(mode) - 49
+                        i = mode - 49
                     Case 52 To 54
-                        i = CInt(mode) - 48
+                        i = mode - 48
                     Case &H37
                         i = 3
                 End Select
             Case inIcom
-                i = CInt(mode)
+                i = mode
         End Select
 
         Try
