@@ -19,7 +19,6 @@ Partial Public Class CTR
 
         Dim db_freq As Double
         Dim mode As String
-        Dim goofy As Double
 
         ' Nothing changes while the mode box is under manual control, while off line, or when no
         ' frequency is given.
@@ -167,13 +166,9 @@ Partial Public Class CTR
     End Sub
 
     Private Sub mnuSaveDX2Log_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSaveDX2Log.Click
-        Dim goofy As Boolean
-
-        goofy = mnuSaveDX2Log.Checked
-
         ' The checked state is read before anything changes. Turning saving on is left to
         ' SaveDXLogFile.
-        If goofy = False Then
+        If mnuSaveDX2Log.Checked = False Then
             'create the dx log file if we need to
             SaveDXLogFile()
         Else
@@ -217,13 +212,13 @@ Partial Public Class CTR
 
 
     Private Sub mnuDXClstrAddAdrs_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDXClstrAddAdrs.Click
-        Dim stRadioNumber As String = ""
+        Dim stAdrsInput As String = ""
 
-        stRadioNumber = InputBox("Add a new DX Cluster address...", "New Address")
+        stAdrsInput = InputBox("Add a new DX Cluster address...", "New Address")
         ' InputBox returns "" on Cancel, so Cancel and empty input both add nothing.
-        If stRadioNumber.Length > 0 Then
+        If stAdrsInput.Length > 0 Then
             Try
-                cboDXClstrAdrs.Items.Add(stRadioNumber)
+                cboDXClstrAdrs.Items.Add(stAdrsInput)
                 cboDXClstrAdrs.SelectedIndex = cboDXClstrAdrs.Items.Count - 1
             Catch
             End Try
@@ -235,18 +230,18 @@ Partial Public Class CTR
 
         Dim index As Integer
         Dim stAdrs As String
-        Dim stRadioNumber As String = ""
+        Dim stAdrsInput As String = ""
 
         stAdrs = Convert.ToString(cboDXClstrAdrs.SelectedItem)
         index = cboDXClstrAdrs.SelectedIndex
         ' The current address is offered as the default. Empty input or Cancel leaves it
         ' unchanged.
-        stRadioNumber = InputBox("Edit DX Cluster address...", "Edit Address", stAdrs)
-        If stRadioNumber.Length > 0 Then
+        stAdrsInput = InputBox("Edit DX Cluster address...", "Edit Address", stAdrs)
+        If stAdrsInput.Length > 0 Then
             Try
                 ' With nothing selected the index is -1, so the assignment throws and the empty
                 ' Catch leaves the list as it was.
-                cboDXClstrAdrs.Items(cboDXClstrAdrs.SelectedIndex) = stRadioNumber
+                cboDXClstrAdrs.Items(cboDXClstrAdrs.SelectedIndex) = stAdrsInput
                 cboDXClstrAdrs.SelectedIndex = index
             Catch
             End Try
@@ -278,7 +273,6 @@ Partial Public Class CTR
     End Sub
 
     Private Sub cboScanType_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboScanType.SelectedIndexChanged
-        Dim goofy As Panel
         Dim index As Integer
 
         ' Any change of scan type drops DX scanning and stops the scan first.
@@ -290,14 +284,12 @@ Partial Public Class CTR
         ' copied to the "old" boxes, then selects inScanRange. That re-enters this handler with a
         ' normal index.
         If index = inScanRangeEdit Then
-            goofy = pnlScanRange
             txtScanOldStart.Text = txtScanStart.Text
             txtScanOldEnd.Text = txtScanEnd.Text
-            goofy.Top = 62
-            goofy.Left = 25
-            goofy.Visible = True
-            goofy.BringToFront()
-            goofy = Nothing
+            pnlScanRange.Top = 62
+            pnlScanRange.Left = 25
+            pnlScanRange.Visible = True
+            pnlScanRange.BringToFront()
             cboScanType.SelectedIndex = inScanRange
         End If
     End Sub
@@ -330,7 +322,7 @@ Partial Public Class CTR
     Private Sub mnuIcomAdrs_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuIcomAdrs.Click
 
 
-        Dim incol As Integer
+        Dim inAdrs As Integer
         Dim stInput As String
         Dim stHex As String
 
@@ -343,13 +335,13 @@ Partial Public Class CTR
             Try
                 ' The "&h" prefix makes CInt read the text as hex, e.g. "5A" gives 90. Text that
                 ' is not hex throws and becomes 0, which the range test rejects.
-                incol = CInt("&h" + stInput)
+                inAdrs = CInt("&h" + stInput)
             Catch
-                incol = 0
+                inAdrs = 0
             End Try
             ' Only 1 to 255 (01 to FF) is accepted. 0 and negative results are refused.
-            If incol > 0 And incol < 256 Then
-                inIcomAdrs = incol
+            If inAdrs > 0 And inAdrs < 256 Then
+                inIcomAdrs = inAdrs
                 ' The menu shows the text as typed, uppercased, so "a" shows as "A", not "0A".
                 mnuIcomAdrs.Text = "Icom Adrs=" + UCase(stInput)
                 SaveIniFile()
@@ -395,10 +387,6 @@ Partial Public Class CTR
 
         Static busy As Boolean
         Dim rowindex As Int32
-        Dim logrow() As String
-        Dim goofy As Panel
-        Dim goofyTab As TabControl
-        Dim goofyGrid As DataGrid
 
         If busy = True Then Exit Sub
         busy = True
@@ -411,54 +399,48 @@ Partial Public Class CTR
             rowindex = grdLog.CurrentRowIndex
         End If
 
-        goofy = pnlEditLog
-        goofy.Top = 0
-        goofy.Left = 100
-        goofy.Visible = True
-        goofy.BringToFront()
-        goofy = Nothing
+        pnlEditLog.Top = 0
+        pnlEditLog.Left = 100
+        pnlEditLog.Visible = True
+        pnlEditLog.BringToFront()
 
-        goofyTab = tabLogEdit
-        goofyTab.SelectedTab = tabLogEditQSO
-        goofyTab = Nothing
+        tabLogEdit.SelectedTab = tabLogEditQSO
 
         Try
 
-            goofyGrid = grdLog
-
             ' A bad row index throws here. The empty Catch then skips the remaining fields but
             ' still lets busy be reset.
-            txtLogEditDate.Text = Convert.ToString(goofyGrid.Item(rowindex, 0))
-            txtLogEditCall.Text = Convert.ToString(goofyGrid.Item(rowindex, 1))
-            txtLogEditFreq.Text = Convert.ToString(goofyGrid.Item(rowindex, 2))
-            cboLogEditMode.Text = Convert.ToString(goofyGrid.Item(rowindex, 3))
-            txtLogEditPwr.Text = Convert.ToString(goofyGrid.Item(rowindex, 4))
-            TxtLogEditRSTS.Text = Convert.ToString(goofyGrid.Item(rowindex, 5))
-            txtLogEditRSTR.Text = Convert.ToString(goofyGrid.Item(rowindex, 6))
-            txtLogEditName.Text = Convert.ToString(goofyGrid.Item(rowindex, 7))
-            txtLogEditQTH.Text = Convert.ToString(goofyGrid.Item(rowindex, 8))
-            txtLogEditNotes.Text = Convert.ToString(goofyGrid.Item(rowindex, 9))
+            txtLogEditDate.Text = Convert.ToString(grdLog.Item(rowindex, 0))
+            txtLogEditCall.Text = Convert.ToString(grdLog.Item(rowindex, 1))
+            txtLogEditFreq.Text = Convert.ToString(grdLog.Item(rowindex, 2))
+            cboLogEditMode.Text = Convert.ToString(grdLog.Item(rowindex, 3))
+            txtLogEditPwr.Text = Convert.ToString(grdLog.Item(rowindex, 4))
+            TxtLogEditRSTS.Text = Convert.ToString(grdLog.Item(rowindex, 5))
+            txtLogEditRSTR.Text = Convert.ToString(grdLog.Item(rowindex, 6))
+            txtLogEditName.Text = Convert.ToString(grdLog.Item(rowindex, 7))
+            txtLogEditQTH.Text = Convert.ToString(grdLog.Item(rowindex, 8))
+            txtLogEditNotes.Text = Convert.ToString(grdLog.Item(rowindex, 9))
             ' The QSL flags are compared without regard to case, matching the "Yes"/"No" that
             ' UpdateGrdLog writes.
-            If UCase(Convert.ToString(goofyGrid.Item(rowindex, 10))) = "YES" Then
+            If UCase(Convert.ToString(grdLog.Item(rowindex, 10))) = "YES" Then
                 chkQSLS.Checked = True
             Else
                 chkQSLS.Checked = False
             End If
-            If UCase(Convert.ToString(goofyGrid.Item(rowindex, 11))) = "YES" Then
+            If UCase(Convert.ToString(grdLog.Item(rowindex, 11))) = "YES" Then
                 chkQSLR.Checked = True
             Else
                 chkQSLR.Checked = False
             End If
-            cboLogEditBand.Text = Convert.ToString(goofyGrid.Item(rowindex, 12))
-            txtLogEditOper.Text = Convert.ToString(goofyGrid.Item(rowindex, 13))
-            txtLogEditCntstID.Text = Convert.ToString(goofyGrid.Item(rowindex, 14))
-            txtLogEditSTX.Text = Convert.ToString(goofyGrid.Item(rowindex, 15))
-            txtLogEditSRX.Text = Convert.ToString(goofyGrid.Item(rowindex, 16))
-            txtLogEditResult1.Text = Convert.ToString(goofyGrid.Item(rowindex, 17))
-            txtLogEditResult2.Text = Convert.ToString(goofyGrid.Item(rowindex, 18))
-            txtLogEditResult3.Text = Convert.ToString(goofyGrid.Item(rowindex, 19))
-            txtLogEditResult4.Text = Convert.ToString(goofyGrid.Item(rowindex, 20))
+            cboLogEditBand.Text = Convert.ToString(grdLog.Item(rowindex, 12))
+            txtLogEditOper.Text = Convert.ToString(grdLog.Item(rowindex, 13))
+            txtLogEditCntstID.Text = Convert.ToString(grdLog.Item(rowindex, 14))
+            txtLogEditSTX.Text = Convert.ToString(grdLog.Item(rowindex, 15))
+            txtLogEditSRX.Text = Convert.ToString(grdLog.Item(rowindex, 16))
+            txtLogEditResult1.Text = Convert.ToString(grdLog.Item(rowindex, 17))
+            txtLogEditResult2.Text = Convert.ToString(grdLog.Item(rowindex, 18))
+            txtLogEditResult3.Text = Convert.ToString(grdLog.Item(rowindex, 19))
+            txtLogEditResult4.Text = Convert.ToString(grdLog.Item(rowindex, 20))
             lblLogEditEntryNum.Text = "Entry " & Convert.ToString(grdLog.CurrentRowIndex + 1) & "/" & Convert.ToString(logList.Rows.Count) & "  "
 
 
@@ -472,8 +454,6 @@ Partial Public Class CTR
             End If
 
             txtLogEditCall.Focus()
-
-            goofyGrid = Nothing
 
         Catch
         End Try
@@ -553,56 +533,51 @@ MsgError:
     Private Sub UpdateGrdLog()
 
         Dim rowindex As Int32
-        Dim goofyText As TextBox
-        Dim goofyGrid As DataGrid
 
         rowindex = grdLog.CurrentRowIndex
 
         If rowindex < 0 Then rowindex = 0
 
-        goofyGrid = grdLog
-        goofyGrid.Item(rowindex, 0) = Trim(txtLogEditDate.Text)
-        goofyGrid.Item(rowindex, 1) = Trim(txtLogEditCall.Text)
-        goofyText = txtLogEditFreq
-        FormatFreq(goofyText.Text)
-        goofyGrid.Item(rowindex, 2) = Trim(txtLogEditFreq.Text)
-        goofyGrid.Item(rowindex, 3) = cboLogEditMode.Text
-        goofyGrid.Item(rowindex, 4) = Trim(txtLogEditPwr.Text)
+        grdLog.Item(rowindex, 0) = Trim(txtLogEditDate.Text)
+        grdLog.Item(rowindex, 1) = Trim(txtLogEditCall.Text)
+        FormatFreq(txtLogEditFreq.Text)
+        grdLog.Item(rowindex, 2) = Trim(txtLogEditFreq.Text)
+        grdLog.Item(rowindex, 3) = cboLogEditMode.Text
+        grdLog.Item(rowindex, 4) = Trim(txtLogEditPwr.Text)
         stLastLogPower = Trim(txtLogEditPwr.Text)
-        goofyGrid.Item(rowindex, 5) = Trim(TxtLogEditRSTS.Text)
-        goofyGrid.Item(rowindex, 6) = Trim(txtLogEditRSTR.Text)
-        goofyGrid.Item(rowindex, 7) = Trim(txtLogEditName.Text)
+        grdLog.Item(rowindex, 5) = Trim(TxtLogEditRSTS.Text)
+        grdLog.Item(rowindex, 6) = Trim(txtLogEditRSTR.Text)
+        grdLog.Item(rowindex, 7) = Trim(txtLogEditName.Text)
 
         'weed out any comas
         Do While InStr(txtLogEditQTH.Text, ",") > 0
             ' The edit box itself is changed too, e.g. "Paris, FR" becomes "Paris_ FR".
             Mid(txtLogEditQTH.Text, InStr(txtLogEditQTH.Text, ","), 1) = "_"
         Loop
-        goofyGrid.Item(rowindex, 8) = Trim(txtLogEditQTH.Text)
+        grdLog.Item(rowindex, 8) = Trim(txtLogEditQTH.Text)
         While InStr(txtLogEditNotes.Text, ",") > 0
             Mid(txtLogEditNotes.Text, InStr(txtLogEditNotes.Text, ","), 1) = "_"
         End While
-        goofyGrid.Item(rowindex, 9) = Trim(txtLogEditNotes.Text)
+        grdLog.Item(rowindex, 9) = Trim(txtLogEditNotes.Text)
         If chkQSLS.Checked = True Then
-            goofyGrid.Item(rowindex, 10) = "Yes"
+            grdLog.Item(rowindex, 10) = "Yes"
         Else
-            goofyGrid.Item(rowindex, 10) = "No"
+            grdLog.Item(rowindex, 10) = "No"
         End If
         If chkQSLR.Checked = True Then
-            goofyGrid.Item(rowindex, 11) = "Yes"
+            grdLog.Item(rowindex, 11) = "Yes"
         Else
-            goofyGrid.Item(rowindex, 11) = "No"
+            grdLog.Item(rowindex, 11) = "No"
         End If
-        goofyGrid.Item(rowindex, 12) = Trim(cboLogEditBand.Text)
-        goofyGrid.Item(rowindex, 13) = Trim(txtLogEditOper.Text)
-        goofyGrid.Item(rowindex, 14) = Trim(txtLogEditCntstID.Text)
-        goofyGrid.Item(rowindex, 15) = Trim(txtLogEditSTX.Text)
-        goofyGrid.Item(rowindex, 16) = Trim(txtLogEditSRX.Text)
-        goofyGrid.Item(rowindex, 17) = Trim(txtLogEditResult1.Text)
-        goofyGrid.Item(rowindex, 18) = Trim(txtLogEditResult2.Text)
-        goofyGrid.Item(rowindex, 19) = Trim(txtLogEditResult3.Text)
-        goofyGrid.Item(rowindex, 20) = Trim(txtLogEditResult4.Text)
-        goofyGrid = Nothing
+        grdLog.Item(rowindex, 12) = Trim(cboLogEditBand.Text)
+        grdLog.Item(rowindex, 13) = Trim(txtLogEditOper.Text)
+        grdLog.Item(rowindex, 14) = Trim(txtLogEditCntstID.Text)
+        grdLog.Item(rowindex, 15) = Trim(txtLogEditSTX.Text)
+        grdLog.Item(rowindex, 16) = Trim(txtLogEditSRX.Text)
+        grdLog.Item(rowindex, 17) = Trim(txtLogEditResult1.Text)
+        grdLog.Item(rowindex, 18) = Trim(txtLogEditResult2.Text)
+        grdLog.Item(rowindex, 19) = Trim(txtLogEditResult3.Text)
+        grdLog.Item(rowindex, 20) = Trim(txtLogEditResult4.Text)
         lblLogModified.Visible = True
         ' Marks the log as changed, both on screen and in boLogModified.
         boLogModified = True

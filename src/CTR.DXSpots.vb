@@ -12,30 +12,16 @@ Imports System.Xml.XPath
 Imports System.Xml.Serialization
 Imports Microsoft.Win32
 Imports SerialNET
-Imports CTR_PC.WAVFile
 
 #End Region ' Imports
 
 Partial Public Class CTR
     Inherits System.Windows.Forms.Form
 
-#Region "Dynamically Created Controls"
-
-#Region "Form Declarations"
-#End Region ' Form Declarations
-
-#End Region ' Dynamically Created Controls
-
-#Region " Windows Form Designer generated code "
-
-#End Region ' Windows Form Designer generated code
-
 #Region "Form Declarations"
 
     Public stDXCall As String
     Public stDXLogFileName As String
-    Private boFlag1 As Boolean
-    Private boFlag2 As Boolean
     ''' <summary>
     ''' Set while LookupDXCall runs; a second call returns at once.
     ''' </summary>
@@ -47,31 +33,30 @@ Partial Public Class CTR
     ''' <summary>
     ''' The last call announced, compared against before announcing again.
     ''' </summary>
-    Private stDXCall_mnuAnnounceCall As String
+    Private stLastAnnouncedDXCall As String
 
 #End Region ' Form Declarations
 
-#Region "   Sub CTR_Load,Closing,Closed Events"
+#Region " DX Spots and Call Lookup "
 
     Private Sub LookupDXCall()
 
         ' Look up DX Callsign and display Call Name and QTH
         Dim stStartKey As String
-        Dim stEndKey As String
-        Dim stItem1 As String
+        Dim stMailLabel As String
         Dim inQTHL As Integer
         Dim inEOL As Integer
         Dim boNotFound As Boolean
-        Dim stTempCall As String
+        Dim stMailingKey As String
         Dim stCallName As String
         Dim stDXCallsign As String
         Dim stQTH(3) As String
         Dim stData As String
-        Dim nDemo As MsgBoxResult
+        Dim overwriteAnswer As MsgBoxResult
 
         stDXCallsign = UCase(stDXCall)
 
-        stTempCall = "MAILING("
+        stMailingKey = "MAILING("
 
         ' MsgBox runs a message loop, so timer and selection events can call this again before it
         ' returns. Every path after the flag is set ends at LookupDXCallOut, which clears it.
@@ -86,7 +71,6 @@ Partial Public Class CTR
         End If
 
         stStartKey = "<TR><TD>"
-        stEndKey = "</TD></TR>"
 
         Dim strUrl As String = "http://www.qrz.com/db/" & stDXCallsign
         ' The caller's marker (DXSocTxRx's when it selects a spot) is put back at the end.
@@ -141,8 +125,8 @@ Partial Public Class CTR
 
             ' A page without "MAILING(", or without a later "<P STYLE=", falls out of the Try into
             ' LookupDXCallError with the not-found wording.
-            If InStr(stData, stTempCall) > 0 Then
-                inQTHL = InStr(stData, stTempCall)
+            If InStr(stData, stMailingKey) > 0 Then
+                inQTHL = InStr(stData, stMailingKey)
                 inEOL = InStr(inQTHL, stData, "<P STYLE=")
                 If inEOL > 0 Then
                     ' Keeps the text from "MAILING(" to just before "<P STYLE=", drops everything
@@ -160,67 +144,67 @@ Partial Public Class CTR
                         stData = Mid(stData, 1, InStr(stData, "</B>") - 1) & Mid(stData, InStr(stData, "</B>") + 4, stData.Length)
                     End While
 
-                    stItem1 = stData
+                    stMailLabel = stData
                     ' Lines are taken from the first LF on. The first becomes stCallName and the
                     ' next three fill stQTH(1) to stQTH(3); stQTH(0) is not used. A missing LF
                     ' ends the loop with the remaining text in the current slot.
                     Dim ptr As Integer = InStr(stData, vbLf) + 1
-                    Dim struMailLabel As Integer
-                    For struMailLabel = 0 To 3
+                    Dim inLabelLine As Integer
+                    For inLabelLine = 0 To 3
 
                         inEOL = InStr(ptr + 1, stData, vbLf)
                         If inEOL > ptr Then
-                            If struMailLabel = 0 Then
+                            If inLabelLine = 0 Then
                                 stCallName = Trim(Mid(stData, ptr, inEOL - ptr))
                             Else
-                                stQTH(struMailLabel) = Trim(Mid(stData, ptr, inEOL - ptr))
+                                stQTH(inLabelLine) = Trim(Mid(stData, ptr, inEOL - ptr))
                             End If
                         Else
-                            If struMailLabel = 0 Then
+                            If inLabelLine = 0 Then
                                 stCallName = Trim(Mid(stData, ptr, stData.Length))
                                 Exit For
                             Else
-                                stQTH(struMailLabel) = Trim(Mid(stData, ptr, stData.Length))
+                                stQTH(inLabelLine) = Trim(Mid(stData, ptr, stData.Length))
                                 Exit For
                             End If
                         End If
                         ptr = inEOL + 1
                     Next
 
-                    For struMailLabel = 1 To 3
+                    For inLabelLine = 1 To 3
                         ' stStartKey is reused as scratch while control characters other than CR
                         ' are removed from each QTH line.
                         stStartKey = ""
-                        If stQTH(struMailLabel) <> "" Then
+                        If stQTH(inLabelLine) <> "" Then
                             Dim i As Integer
-                            For i = 1 To Len(stQTH(struMailLabel))
-                                If Mid(stQTH(struMailLabel), i, 1) = vbCr Or Asc(Mid(stQTH(struMailLabel), i, 1)) > 31 Then
-                                    stStartKey = stStartKey & Mid(stQTH(struMailLabel), i, 1)
+                            For i = 1 To Len(stQTH(inLabelLine))
+                                If Mid(stQTH(inLabelLine), i, 1) = vbCr Or Asc(Mid(stQTH(inLabelLine), i, 1)) > 31 Then
+                                    stStartKey = stStartKey & Mid(stQTH(inLabelLine), i, 1)
                                 End If
                             Next i
-                            stQTH(struMailLabel) = Trim(stStartKey)
+                            stQTH(inLabelLine) = Trim(stStartKey)
                         End If
                     Next
 
                     ' A manual lookup, or one made with the log edit panel open, reports in
                     ' message boxes; an automatic lookup writes only to lblCallName.
                     If chkDXAutoCallLookup.Checked = False Or pnlEditLog.Visible Then
-                        stStartKey = stItem1 & vbCr & "<<<Provided by QRZ.com>>>"
+                        stStartKey = stMailLabel & vbCr & "<<<Provided by QRZ.com>>>"
                         MsgBox(stStartKey, MsgBoxStyle.OkOnly, "Lookup " & stDXCallsign)
                         ' Show Mailing Label in Log (QSO) edit screen
                         If pnlEditLog.Visible Then
-                            nDemo = MsgBoxResult.Yes
+                            overwriteAnswer = MsgBoxResult.Yes
                             ' Existing Name or QTH text is replaced only after the user confirms.
                             If Trim(txtLogEditName.Text) <> "" Or Trim(txtLogEditQTH.Text) <> "" Then
-                                nDemo = MsgBox("Overwrite existing Name and QTH data in the Log Edit window?", MsgBoxStyle.YesNo, "Save to Log")
+                                overwriteAnswer = MsgBox("Overwrite existing Name and QTH data in the Log Edit window?", MsgBoxStyle.YesNo, "Save to Log")
                             End If
-                            If nDemo = MsgBoxResult.Yes Then
+                            If overwriteAnswer = MsgBoxResult.Yes Then
                                 txtLogEditName.Text = stCallName
                                 stStartKey = ""
-                                For struMailLabel = 1 To 3
+                                For inLabelLine = 1 To 3
                                     ' The three QTH lines are joined into one line, separated by
                                     ' two spaces.
-                                    stStartKey = stStartKey & stQTH(struMailLabel) & "  "
+                                    stStartKey = stStartKey & stQTH(inLabelLine) & "  "
                                 Next
                                 stStartKey = Trim(stStartKey)
                                 txtLogEditQTH.Text = stStartKey
@@ -233,7 +217,7 @@ Partial Public Class CTR
                             End If
                         End If
                     Else
-                        lblCallName.Text = stItem1 & " [via QRZ.com]"
+                        lblCallName.Text = stMailLabel & " [via QRZ.com]"
                     End If
                     GoTo LookupDXCallOut
                 End If
@@ -271,24 +255,23 @@ LookupDXCallOut:
 
         ' DX Cluster Scan: Transmit & Receive IP data 
         Dim chItem As String
-        Dim stByteString As String
         Dim stString As String
         Dim stBuffer As String
         Dim byBuffer(255) As Byte
         Dim intBytesRead As Integer
         Dim intStringLength As Integer
         Dim i As Integer
-        Dim ctr As Integer
+        Dim inSpotMHz As Integer
         Dim stByte As String
-        Dim stCR As Byte()
+        Dim byCrLf As Byte()
         Dim intMaxChars As Integer
         Dim inByteCount As Integer
         Dim enc As Encoding = Encoding.ASCII
-        Dim byTx As [Byte]() = enc.GetBytes(txt)
+        Dim byTx As Byte() = enc.GetBytes(txt)
 
-        stCR = New [Byte](1) {}
-        stCR(0) = 13
-        stCR(1) = 10
+        byCrLf = New Byte(1) {}
+        byCrLf(0) = 13
+        byCrLf(1) = 10
 
         intMaxChars = 80
         ' Without a registration key, spot handling stops once the counter reaches 3. The counter
@@ -306,7 +289,7 @@ LookupDXCallOut:
             ' The text and its CR LF terminator go out as two sends. An empty txt sends nothing
             ' and only polls for received data.
             socDX.Send(byTx, byTx.Length, SocketFlags.None)
-            socDX.Send(stCR, stCR.Length, SocketFlags.None)
+            socDX.Send(byCrLf, byCrLf.Length, SocketFlags.None)
             lstLog.Items.Add("Tx: " & txt)
             Call Save2DXLog("Tx: " & txt, True)
             Application.DoEvents()
@@ -325,9 +308,7 @@ LookupDXCallOut:
             GoTo ClearDXSocTxRx
         End If
 
-        stByteString = enc.GetString(byBuffer, 0, intBytesRead)
-
-        stString = stByteString
+        stString = enc.GetString(byBuffer, 0, intBytesRead)
         intStringLength = stString.Length
 
         ' Only chunks that start with "DX DE" and are longer than 37 characters go through the
@@ -337,20 +318,20 @@ LookupDXCallOut:
         ' 14 passes only when chkDX20 is checked, 28 or 29 when chkDX10 is checked, and 3 when
         ' chkDX80 is checked; values outside every range are dropped.
         If intStringLength > 37 And InStr(UCase(stString), "DX DE") = 1 Then
-            If Integer.TryParse(Trim(Mid(stString, 17, 3)), ctr) AndAlso Not (ctr < 2 And chkDX160.Checked _
-                OrElse (ctr > 2 And ctr < 4 And chkDX80.Checked) _
-                OrElse (ctr = 5 And chkDX60.Checked) _
-                OrElse (ctr = 7 And chkDX40.Checked) _
-                OrElse (ctr = 10 And chkDX30.Checked) _
-                OrElse (ctr = 14 And chkDX20.Checked) _
-                OrElse (ctr = 18 And chkDX17.Checked) _
-                OrElse (ctr = 21 And chkDX15.Checked) _
-                OrElse (ctr = 24 And chkDX12.Checked) _
-                OrElse ((ctr = 28 Or ctr = 29) And chkDX10.Checked) _
-                OrElse (ctr > 49 And ctr < 55 And chkDX6.Checked) _
-                OrElse (ctr > 143 And ctr < 148 And chkDX2.Checked) _
-                OrElse (ctr > 221 And ctr < 226 And chkDX220.Checked) _
-                OrElse (ctr > 419 And ctr < 451 And chkDX440.Checked)) Then
+            If Integer.TryParse(Trim(Mid(stString, 17, 3)), inSpotMHz) AndAlso Not (inSpotMHz < 2 And chkDX160.Checked _
+                OrElse (inSpotMHz > 2 And inSpotMHz < 4 And chkDX80.Checked) _
+                OrElse (inSpotMHz = 5 And chkDX60.Checked) _
+                OrElse (inSpotMHz = 7 And chkDX40.Checked) _
+                OrElse (inSpotMHz = 10 And chkDX30.Checked) _
+                OrElse (inSpotMHz = 14 And chkDX20.Checked) _
+                OrElse (inSpotMHz = 18 And chkDX17.Checked) _
+                OrElse (inSpotMHz = 21 And chkDX15.Checked) _
+                OrElse (inSpotMHz = 24 And chkDX12.Checked) _
+                OrElse ((inSpotMHz = 28 Or inSpotMHz = 29) And chkDX10.Checked) _
+                OrElse (inSpotMHz > 49 And inSpotMHz < 55 And chkDX6.Checked) _
+                OrElse (inSpotMHz > 143 And inSpotMHz < 148 And chkDX2.Checked) _
+                OrElse (inSpotMHz > 221 And inSpotMHz < 226 And chkDX220.Checked) _
+                OrElse (inSpotMHz > 419 And inSpotMHz < 451 And chkDX440.Checked)) Then
                 ' A filtered spot is neither shown nor logged, but it still reaches the Refresh
                 ' below and clears ValueMember.
                 GoTo ExitDXSocTxRx
@@ -495,9 +476,9 @@ ClearDXSocTxRx:
     Private Sub lstLog_SelectedIndexChanged(ByVal sender As System.Object, _
         ByVal e As System.EventArgs) Handles lstLog.SelectedIndexChanged
         ' Show the DX call from the selected spot in the Log window, display in lblName
-        Dim stItem2 As String
-        Dim inPOS2_1 As Integer
-        Dim inPOS2_2 As Integer
+        Dim stSpotCall As String
+        Dim inFieldEnd As Integer
+        Dim inDotPos As Integer
         Dim stFreq As String
         Dim stMark As String
 
@@ -514,32 +495,32 @@ ClearDXSocTxRx:
             Try
 
                 btnDXLookupCall.Enabled = False
-                Dim ctr As Integer
+                Dim inPos As Integer
                 ' With SelectedIndex at -1 this throws, and the empty Catch ends the handler with
                 ' btnDXLookupCall left disabled.
                 Dim stItem As String = lstLog.GetItemText(lstLog.Items(lstLog.SelectedIndex))
                 If Mid(stItem, 1, 2) = "DX" Then
                     ' Fields are parsed assuming two spaces between them, as left by the space
                     ' collapsing in DXSocTxRx, so each +2 skips both spaces. Example: "DX de
-                    ' SPOTTER:  14025.0  DXCALL  CQ" gives stFreq "14025.0", stItem2 "DXCALL" and
+                    ' SPOTTER:  14025.0  DXCALL  CQ" gives stFreq "14025.0", stSpotCall "DXCALL" and
                     ' stMark "CQ".
-                    ctr = InStr(stItem, ": ") + 2
-                    inPOS2_1 = InStr(ctr + 1, stItem, " ")
-                    If ctr > 3 And inPOS2_1 > ctr Then
-                        stFreq = Trim(Mid(stItem, ctr, inPOS2_1 - ctr))
+                    inPos = InStr(stItem, ": ") + 2
+                    inFieldEnd = InStr(inPos + 1, stItem, " ")
+                    If inPos > 3 And inFieldEnd > inPos Then
+                        stFreq = Trim(Mid(stItem, inPos, inFieldEnd - inPos))
                     End If
-                    ctr = inPOS2_1 + 2
-                    inPOS2_1 = InStr(ctr, stItem, " ")
-                    If inPOS2_1 = 0 Then
-                        inPOS2_1 = stItem.Length + 1
+                    inPos = inFieldEnd + 2
+                    inFieldEnd = InStr(inPos, stItem, " ")
+                    If inFieldEnd = 0 Then
+                        inFieldEnd = stItem.Length + 1
                     End If
-                    If inPOS2_1 > ctr Then
-                        stItem2 = Mid(stItem, ctr, inPOS2_1 - ctr)
+                    If inFieldEnd > inPos Then
+                        stSpotCall = Mid(stItem, inPos, inFieldEnd - inPos)
                     End If
-                    ctr = inPOS2_1 + 2
-                    inPOS2_1 = stItem.Length + 1
-                    If inPOS2_1 > ctr Then
-                        stMark = Mid(stItem, ctr, inPOS2_1 - ctr)
+                    inPos = inFieldEnd + 2
+                    inFieldEnd = stItem.Length + 1
+                    If inFieldEnd > inPos Then
+                        stMark = Mid(stItem, inPos, inFieldEnd - inPos)
                     End If
 
                     If lstLog.SelectedIndex < lstLog.Items.Count - 1 Then
@@ -551,23 +532,23 @@ ClearDXSocTxRx:
                         End If
                     End If
 
-                    If Trim(stItem2) <> "" Then
+                    If Trim(stSpotCall) <> "" Then
                         mnuDXClstrSave2Log.Enabled = True
                         btnDXLookupCall.Enabled = True
-                        lblName.Text = "DX: " & stItem2
+                        lblName.Text = "DX: " & stSpotCall
                         lblName.Refresh()
                         Application.DoEvents()
-                        stDXCall = UCase(stItem2)
+                        stDXCall = UCase(stSpotCall)
 
                         ' A call is announced only when it differs from the last one announced, or
                         ' when the user picked it, so a reselection made by DXSocTxRx does not
                         ' repeat it.
                         If mnuAnnounceCall.Checked = True AndAlso _
-                            (stDXCall <> stDXCall_mnuAnnounceCall Or lstLog.ValueMember = "") Then
+                            (stDXCall <> stLastAnnouncedDXCall Or lstLog.ValueMember = "") Then
                             SayTxt("PAUSE")
                             SayTxt(stDXCall)
                             SayTxt("PAUSE")
-                            stDXCall_mnuAnnounceCall = stDXCall
+                            stLastAnnouncedDXCall = stDXCall
                         End If
                         If chkDXAutoCallLookup.Checked And pnlEditLog.Visible = False Then
                             Call LookupDXCall()
@@ -580,16 +561,16 @@ ClearDXSocTxRx:
                         ' And binds tighter than Or, so this runs when scanning, or when offline
                         ' with auto-announce on.
                         If chkDXClstrScan4DX.Checked = True Or boOnLine = False And mnuAutoAnnounce.Checked = True Then
-                            ctr = InStr(stFreq, ".")
-                            If ctr > 4 Then
+                            inPos = InStr(stFreq, ".")
+                            If inPos > 4 Then
                                 Try
                                     ' The dot moves three characters left: "14025.0" becomes
                                     ' "14.025.0" and "7025.0" becomes "7.025.0". Values with three
                                     ' or fewer characters before the dot are skipped.
-                                    stFreq = Mid(stFreq, 1, ctr - 4) & "." & _
-                                        Mid(stFreq, ctr - 3, stFreq.Length)
-                                    inPOS2_2 = InStr(stFreq, ".")
-                                    If inPOS2_2 > 5 Then
+                                    stFreq = Mid(stFreq, 1, inPos - 4) & "." & _
+                                        Mid(stFreq, inPos - 3, stFreq.Length)
+                                    inDotPos = InStr(stFreq, ".")
+                                    If inDotPos > 5 Then
                                         'Limit output to 5 digit frequencies
                                     Else
                                         Call FormatFreq(stFreq)
@@ -622,6 +603,6 @@ ClearDXSocTxRx:
 
     End Sub
 
-#End Region ' Sub Form Events
+#End Region ' DX Spots and Call Lookup
 
 End Class

@@ -1,4 +1,3 @@
-Imports SerialNET.SerialPort
 Imports System.Threading
 Partial Public Class CTR
     Inherits System.Windows.Forms.Form
@@ -10,7 +9,6 @@ Partial Public Class CTR
     ''' </summary>
     Private Sub OpenIniFile()
         'gets starting data and previous control settings
-        Dim result As MsgBoxResult
         Dim boListFile As Boolean = False
         Dim boLogFile As Boolean
         Dim inList As Integer
@@ -255,9 +253,7 @@ Partial Public Class CTR
                                 mnuDXClstrAddWhiteSpace.Checked = Convert.ToBoolean(stText)
                             Case 25
                                 'time format selection
-                                Dim stTimeFormat As String
-                                stTimeFormat = Trim$(stText)
-                                Select Case stTimeFormat
+                                Select Case Trim$(stText)
                                     Case "2"
                                         mnuDDMMYYYY.Checked = True
                                         mnuMMDDYYYY.Checked = False
@@ -629,7 +625,7 @@ Partial Public Class CTR
         Catch
             ' This message appears for any failure in the block, not only a missing file,
             ' including a bad setting value.
-            result = MsgBox("Unable of open " & stRootPath & "CTR_ini.txt." & vbCr & vbCr & _
+            MsgBox("Unable of open " & stRootPath & "CTR_ini.txt." & vbCr & vbCr & _
                 "Please select your LOCAL TIME FORMAT and DECIMAL type in the FILE->OPTIONS menu.", MsgBoxStyle.OkOnly, _
                 "Region Properties")
             ' srIniFile is Nothing if OpenText failed. The NullReferenceException from Close is

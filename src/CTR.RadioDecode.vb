@@ -9,10 +9,6 @@ Imports SerialNET
 Partial Public Class CTR
   Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
-
-
-#End Region
 
 #Region " Comm Port Routines "
 
@@ -29,11 +25,10 @@ Partial Public Class CTR
     Const inSQ_Closed As Integer = 0
     Const inSQ_Open As Integer = 1
     Dim st As String
-    Dim inLen As Integer
     st = stRxBuff
 
     ' An empty buffer skips decoding and also skips the polling restart at the end.
-    If st.Length = 0 Then GoTo Melon
+    If st.Length = 0 Then GoTo ClearRxBuff
     If cboRadio.SelectedIndex = inIcom Then
       '--- Examine the Command # in the string to see what it IS
       Select Case Asc(Mid(st, 5, 1))
@@ -90,7 +85,7 @@ Partial Public Class CTR
               Select Case cboModel.SelectedIndex
                 Case inYaesu100
                   ' The FT-100 reply must be exactly 18 characters, with the meter as a hex pair
-                  ' at positions 7-8. A bad value jumps to Melon, which clears the buffer but does
+                  ' at positions 7-8. A bad value jumps to ClearRxBuff, which clears the buffer but does
                   ' not restart polling.
                   If st.Length <> 18 Then GoTo FuncExit
                   Try
@@ -101,7 +96,7 @@ Partial Public Class CTR
                     ' drives the unsquelch test below.
                     GoTo MeterExit
                   Catch
-                    GoTo Melon
+                    GoTo ClearRxBuff
                   End Try
 
                 Case inYaesu757
@@ -230,13 +225,13 @@ Partial Public Class CTR
               inSMtr = 255
 
             Case inIcom
-              '#### LOTS of Conversions to make this into the BDCD reading it should be ####
+              '#### LOTS of Conversions to make this into the BCD reading it should be ####
               If st.Length <> 9 Then GoTo FuncExit
               ' The Icom meter is two BCD bytes. For bytes &H01 &H20: the second gives 2*10+0 =
               ' 20, the first gives 1*100, so the total is 120, which shows as 8.
-              inSMtr = Asc(Mid(st, 8, 1))              'convert 3rd byte to BDCD(1-digit)
+              inSMtr = Asc(Mid(st, 8, 1))              'convert 3rd byte to BCD(1-digit)
               inSMtrLast = ((inSMtr And &HF0) \ 16) * 10 + (inSMtr And &HF)
-              inSMtr = Asc(Mid(st, 7, 1)) * 100        'convert 1st byte to 100's BDCD
+              inSMtr = Asc(Mid(st, 7, 1)) * 100        'convert 1st byte to 100's BCD
               inSMtr = inSMtr + inSMtrLast             'add 1 digit BCD to 100's value
               Select Case inSMtr
                 Case 0 To 17 : prgSMtr.Value = 0      'convert to correct 0-15 sclae
@@ -273,7 +268,7 @@ Partial Public Class CTR
             Case 15 : stCmd = "9+60"
             Case Else
               lblSMtr.Visible = False
-              GoTo FFFUuuu
+              GoTo SMtrThresholdTest
           End Select
 
           ' Readings above S9 are shown white on red.
@@ -325,7 +320,7 @@ MeterExit:
           'Save current audio status, comare to previous status
           'for Stop on Unsq detection feature
 
-FFFUuuu:
+SMtrThresholdTest:
 
           ' Stop takes precedence over pause and hold. Pause applies only when inScanning is -1;
           ' Hold applies in any scanning state.
@@ -334,7 +329,7 @@ FFFUuuu:
             If Not inScanning = 0 Then
 
               Try
-                If Convert.ToInt32(prgSMtr.Value) >= inSMtrThreshold Then
+                If prgSMtr.Value >= inSMtrThreshold Then
                   If mnuSMtrStop.Checked = True Then
                     blScanOff = True        'set flag to turn OFF scan if found
                     Save2DXLog("Scan=Off - S-mtr>=" & inSMtrThreshold, False)
@@ -512,7 +507,7 @@ FuncExit:
     ' so the next reply is classified afresh.
     stRxType = "" 'Get End of Command Response from radio
     EnableTmrPoll()
-Melon:
+ClearRxBuff:
     stRxBuff = ""
   End Sub
 
@@ -569,12 +564,7 @@ Melon:
 
 #End Region
 
-#Region " Database Routines "
-
-
-#End Region
-
-#Region " Phone Number Routines "
+#Region " Comm Port Open/Close "
 
   ''' <summary>
   ''' Enables the serial port, sets the Bluetooth baud rate if a Bluetooth type is chosen, and

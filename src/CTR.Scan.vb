@@ -205,32 +205,32 @@ NoScan:
     Private Sub CalcBeaconPtr()
         Static stAnnouncedCall As String
         Dim inRunMinute, inRunSecond As Int32
-        Dim inBeaconSec, inBandBeaconFreq As Int32
+        Dim inCycleMinute, inBandOffset As Int32
         '******** This routine calculates the beacon array pointer based on the current 
         '******** UTC time and the band selected. Output is the beacon call and location
         '******** with the power step being sent, plus the note for the beacon cycle.
-        Dim stBeaconPower As String
+        Dim stSlotSecond As String
         Dim inHopRate As Int32
 
         With System.DateTime.UtcNow
-            inRunMinute = CType(.Minute, Int32)
-            inRunSecond = CType(.Second, Int32)
+            inRunMinute = .Minute
+            inRunSecond = .Second
         End With
 
-        ' inBeaconSec holds the minute within the 3 minute cycle (0, 1 or 2), not a second count.
+        ' inCycleMinute holds the minute within the 3 minute cycle (0, 1 or 2), not a second count.
         Select Case inRunMinute
             '******* Each beacon sends for 10 seconds on a band, then moves on to the next band.
             '******* All 18 beacons are heard on a band in a 3 minute cycle.
 
             Case 0, 3, 6, 9, 12, 15, 18, 21, 24, 27, 30, 33, 36, 39, 42, 45, 48, 51, 54, 57
                 '******* Minute 0 of the 3 minute cycle
-                inBeaconSec = 0
+                inCycleMinute = 0
             Case 1, 4, 7, 10, 13, 16, 19, 22, 25, 28, 31, 34, 37, 40, 43, 46, 49, 52, 55, 58
                 '******* Minute 1 of the 3 minute cycle
-                inBeaconSec = 1
+                inCycleMinute = 1
             Case 2, 5, 8, 11, 14, 17, 20, 23, 26, 29, 32, 35, 38, 41, 44, 47, 50, 53, 56, 59
                 '******* Minute 2 of the 3 minute cycle
-                inBeaconSec = 2
+                inCycleMinute = 2
         End Select
 
         '******* Each beacon steps its power down during its 10 second slot
@@ -256,11 +256,11 @@ NoScan:
         End Select
 
         '******* Subtract the cboBand band index so each band is offset in the beacon list
-        inBandBeaconFreq = CType(cboBand.Tag, Integer) - 9
+        inBandOffset = CType(cboBand.Tag, Integer) - 9
         ' The slot number is 6 per cycle minute plus the 10-second slot, minus the band offset,
         ' which gives -4 to 17. Worked example at UTC 12:04:23 on 20 m: minute 4 is cycle minute
         ' 1, second 23 is slot 2, and the offset is 13-9=4, so 6+2-4 = 4.
-        inBeaconPtr = (6 * inBeaconSec) + inHopRate - inBandBeaconFreq
+        inBeaconPtr = (6 * inCycleMinute) + inHopRate - inBandOffset
         ' A negative result wraps into the last four entries. Example at UTC 12:00:05 on 20 m:
         ' 0+0-4 = -4, and 18-4 gives 14. beaconCall and beaconLoc must therefore hold exactly 18
         ' entries in schedule order.
@@ -288,10 +288,10 @@ NoScan:
 
         '******* Now do the notes for the band.
 
-        stBeaconPower = CType(inHopRate * 10, String)
+        stSlotSecond = CType(inHopRate * 10, String)
 
-        If stBeaconPower.Length < 2 Then
-            stBeaconPower = "0" & stBeaconPower
+        If stSlotSecond.Length < 2 Then
+            stSlotSecond = "0" & stSlotSecond
         End If
 
         Dim stBeaconCall As String = Mid(lblName.Text, 1, InStr(lblName.Text, " ") - 1)
@@ -302,7 +302,7 @@ NoScan:
             stAnnouncedCall = stBeaconCall
         End If
 
-        lblNotes.Text = "NCDXF/IARU BEACON " & inBeaconSec & ":" & stBeaconPower
+        lblNotes.Text = "NCDXF/IARU BEACON " & inCycleMinute & ":" & stSlotSecond
         stScanNote = lblNotes.Text
     End Sub
 
@@ -319,10 +319,7 @@ NoScan:
     End Sub
 
     Private Sub mnuScanSpeed_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuScanSpeed.Click
-        Dim stTrv As String
-
-        stTrv = CType(inScanSpeed, String)
-        txtFreqInput.Text = Trim(stTrv)
+        txtFreqInput.Text = Trim(CType(inScanSpeed, String))
         txtKeyPadReturnType.Text = "MNUSCANSPEED"
         lblKeyPad.Text = "SCAN SPEED (mSEC)"
 
@@ -372,10 +369,7 @@ GetOut:
     End Sub
 
     Private Sub mnuScanPause_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuScanPause.Click
-        Dim stTrv As String
-
-        stTrv = CType(inScanPause, String)
-        txtFreqInput.Text = Trim(stTrv)
+        txtFreqInput.Text = Trim(CType(inScanPause, String))
         txtKeyPadReturnType.Text = "MNUSCANPAUSE"
         lblKeyPad.Text = "SCAN PAUSE (mSEC)"
 
@@ -606,9 +600,7 @@ GetOut:
     End Sub
 
     Private Sub mnuPollSpeed_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPollSpeed.Click
-        Dim stPoll As String
-        stPoll = CType(inPollSpeed, String)
-        txtFreqInput.Text = Trim(stPoll)
+        txtFreqInput.Text = Trim(CType(inPollSpeed, String))
         txtKeyPadReturnType.Text = "MNUPOLLSPEED"
         lblKeyPad.Text = "POLL SPEED (mSEC)"
         Call EnableKeyPad()
