@@ -47,7 +47,7 @@ Partial Public Class CTR
                         Loop
                     Catch
                         ' A file that cannot be opened leaves no reader, and the user is told.
-                        If Not obFile Is Nothing Then obFile.Close() Else MsgBox(.FileName & " could not be opened.", 0, "DX Log File")
+                        If Not obFile Is Nothing Then obFile.Close() Else MsgBox(.FileName & " could not be opened.", MsgBoxStyle.OkOnly, "DX Log File")
                     End Try
                     lstLog.ValueMember = ""
                 End If
@@ -215,7 +215,6 @@ on_return:
         ' the reset at the end.
         If busy = True Then Exit Sub
         busy = True
-        Dim rp As MsgBoxResult
         Dim f As StreamWriter
         Try
             ' Nothing is written while no radio is selected, so the existing file is left as it
@@ -411,7 +410,7 @@ on_return:
                     f.Flush()
                     f.Close()
                 Catch
-                    rp = MsgBox("The CTR_ini file failed to save. Make sure that it is not opened in another program.", , "Save Error")
+                    MsgBox("The CTR_ini file failed to save. Make sure that it is not opened in another program.", , "Save Error")
                     Try
                         f.Flush()
                         f.Close()
@@ -432,7 +431,6 @@ on_return:
     ''' Writes lstLog to a chosen text file. Cancel returns without changing anything.
     ''' </summary>
     Private Sub SaveDXLogFile()
-        Dim rp As MsgBoxResult
         Dim f As StreamWriter
         Dim ch As Integer
 
@@ -467,7 +465,7 @@ on_return:
                         stDXLogFileName = .FileName
                         SaveIniFile()
                     Catch
-                        rp = MsgBox("Failed to open " + .FileName, , "File Open Fail")
+                        MsgBox("Failed to open " + .FileName, , "File Open Fail")
                         mnuSaveDX2Log.Checked = False
                         lstLog.BackColor = Color.White
                         If Not f Is Nothing Then

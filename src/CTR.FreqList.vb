@@ -13,7 +13,6 @@ Partial Public Class CTR
         Dim k, m As Integer
         Dim fstp As StreamWriter
         Dim stw, stx As String
-        Dim loopcount As Integer
         With saveFileDialog
             '	SaveFileDialog
             .Filter = "List Files (*.csv)|*.csv"
@@ -138,7 +137,7 @@ Partial Public Class CTR
         ' retuning.
         If btnCtrlScan.Text = "BECN" Then SetScanMode(False)
 
-        Dim row, x, a, k As Integer
+        Dim row As Integer
         Dim myIdx As Byte
 		
         With grdList
@@ -180,7 +179,7 @@ Partial Public Class CTR
                     GoTo SendDone
                 End Try
                 FormatFreq(stSendList2RadioFreq)
-                SelectBand((stSendList2RadioFreq))
+                SelectBand(stSendList2RadioFreq)
                 Me.Refresh()
                 txtFreqScroll.Text = stSendList2RadioFreq
                 txtFreqScroll.Visible = True
@@ -395,13 +394,12 @@ SendDone:
     End Sub
 
     Private Sub EditList()
-        Dim row, x, a As Integer
-        Dim rowTo, rowFrom As Integer
+        Dim row, x As Integer
         Dim stTemp As String
 
         row = grdList.CurrentRowIndex
 
-        'Reentrancy test added
+        'Re-entry guard
         If CTREditFlag Then Exit Sub
         CTREditFlag = True
         With pnlEditList

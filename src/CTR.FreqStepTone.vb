@@ -39,8 +39,7 @@ Partial Public Class CTR
     Public inYaesu890 As Int32
     Public inYaesu897 As Int32
     Public inYaesu1000 As Int32
-    Private f As Boolean
-    Private h As Boolean
+    Private boTxToneBusy As Boolean
 
     ''' <summary>
     ''' Sets the port rate only for the listed rates. Any other value leaves the rate unchanged but
@@ -236,9 +235,9 @@ Partial Public Class CTR
         Dim byteX As Integer
         Dim byteY As Integer
         Dim sendStr As String
-        Dim doneTx_T(4) As Byte : doneTx_T(0) = 0 : doneTx_T(1) = 0 : doneTx_T(2) = 0 : doneTx_T(3) = 0 : doneTx_T(4) = 10
-        Dim doneTx_TH(4) As Byte : doneTx_TH(0) = 0 : doneTx_TH(1) = 0 : doneTx_TH(2) = 0 : doneTx_TH(3) = 0 : doneTx_TH(4) = 11
-        Dim doneTx_D(4) As Byte : doneTx_D(0) = 0 : doneTx_D(1) = 0 : doneTx_D(2) = 0 : doneTx_D(3) = 0 : doneTx_D(4) = 12
+        Dim yToneMode(4) As Byte : yToneMode(0) = 0 : yToneMode(1) = 0 : yToneMode(2) = 0 : yToneMode(3) = 0 : yToneMode(4) = 10
+        Dim yToneValue(4) As Byte : yToneValue(0) = 0 : yToneValue(1) = 0 : yToneValue(2) = 0 : yToneValue(3) = 0 : yToneValue(4) = 11
+        Dim yDcsCode(4) As Byte : yDcsCode(0) = 0 : yDcsCode(1) = 0 : yDcsCode(2) = 0 : yDcsCode(3) = 0 : yDcsCode(4) = 12
         Dim TONS(4) As Byte : TONS(0) = 84 : TONS(1) = 78 : TONS(2) = 48 : TONS(3) = 48 : TONS(4) = 59
         Dim TONO(3) As Byte : TONO(0) = 84 : TONO(1) = 79 : TONO(2) = 48 : TONO(3) = 59
         Dim msgOpenB(7) As Byte : msgOpenB(0) = 254 : msgOpenB(1) = 254 : msgOpenB(2) = Me.inIcomAdrs : msgOpenB(3) = 224 : msgOpenB(4) = 22 : msgOpenB(5) = &H42 : msgOpenB(6) = 0 : msgOpenB(7) = 253
@@ -250,8 +249,8 @@ Partial Public Class CTR
         If cboToneType.ValueMember <> "" Then Exit Sub
         ' The flag makes a nested call return at once. Every path after it is set, including
         ' caught errors, ends at doneTone, which clears it.
-        If Me.f Then Exit Sub
-        Me.f = True
+        If Me.boTxToneBusy Then Exit Sub
+        Me.boTxToneBusy = True
         Try
             ' A combo box with no selection is set to its first entry.
             If cboToneType.SelectedIndex < 0 Then cboToneType.SelectedIndex = 0
@@ -267,39 +266,39 @@ Partial Public Class CTR
                             Select Case cboToneType.SelectedIndex
                                 ' A tone or DCS index of 0 makes CByte(-1) throw. The Catch then
                                 ' skips the rest of the send.
-                                Case 1, 2 : doneTx_TH(4) = &H90 : doneTx_TH(0) = CByte(cboTone.SelectedIndex - 1)
-                                Case 3 : doneTx_TH(4) = &H91 : doneTx_TH(0) = CByte(cboDCS.SelectedIndex - 1)
+                                Case 1, 2 : yToneValue(4) = &H90 : yToneValue(0) = CByte(cboTone.SelectedIndex - 1)
+                                Case 3 : yToneValue(4) = &H91 : yToneValue(0) = CByte(cboDCS.SelectedIndex - 1)
                                 Case Else : GoTo nextStep_YCtone7100
                             End Select
-                            doneTx_TH(1) = doneTx_TH(0) : doneTx_TH(2) = doneTx_TH(0) : doneTx_TH(3) = doneTx_TH(0)
-                            TxMsg(doneTx_TH)
+                            yToneValue(1) = yToneValue(0) : yToneValue(2) = yToneValue(0) : yToneValue(3) = yToneValue(0)
+                            TxMsg(yToneValue)
                             Me.inExpectedRx = 0
 nextStep_YCtone7100:
                             Select Case Me.cboToneType.SelectedIndex
-                                Case 1 : doneTx_T(0) = 1
-                                Case 2 : doneTx_T(0) = 2
-                                Case 3 : doneTx_T(0) = 3
-                                Case Else : doneTx_T(0) = 0
+                                Case 1 : yToneMode(0) = 1
+                                Case 2 : yToneMode(0) = 2
+                                Case 3 : yToneMode(0) = 3
+                                Case Else : yToneMode(0) = 0
                             End Select
-                            doneTx_T(1) = doneTx_T(0) : doneTx_T(2) = doneTx_T(0) : doneTx_T(3) = doneTx_T(0) : doneTx_T(4) = &H92
+                            yToneMode(1) = yToneMode(0) : yToneMode(2) = yToneMode(0) : yToneMode(3) = yToneMode(0) : yToneMode(4) = &H92
                             DelayTime(50)
                         Case Me.inYaesu757
                             GoTo doneTone
                         Case Me.inYaesu817, Me.inYaesu847, Me.inYaesu857, Me.inYaesu897
                             Select Case Me.cboToneType.SelectedIndex
-                                Case 1 : doneTx_T(0) = &H4A : sendStr = Me.cboTone.Text
-                                Case 2 : doneTx_T(0) = &H2A : sendStr = Me.cboTone.Text
-                                Case 3 : doneTx_T(0) = &HA : sendStr = Me.cboDCS.Text
-                                Case Else : doneTx_T(0) = &H8A : sendStr = ""
+                                Case 1 : yToneMode(0) = &H4A : sendStr = Me.cboTone.Text
+                                Case 2 : yToneMode(0) = &H2A : sendStr = Me.cboTone.Text
+                                Case 3 : yToneMode(0) = &HA : sendStr = Me.cboDCS.Text
+                                Case Else : yToneMode(0) = &H8A : sendStr = ""
                             End Select
                             Select Case Me.cboModel.SelectedIndex
                                 Case Me.inYaesu847
                                     Select Case Me.cboVFOMode.SelectedIndex
                                         ' On the FT-847 the opcode depends on cboVFOMode, at
                                         ' indexes 0 to 2.
-                                        Case 0 : doneTx_T(4) = &HA
-                                        Case 1 : doneTx_T(4) = &H1A
-                                        Case 2 : doneTx_T(4) = &H2A
+                                        Case 0 : yToneMode(4) = &HA
+                                        Case 1 : yToneMode(4) = &H1A
+                                        Case 2 : yToneMode(4) = &H2A
                                     End Select
                             End Select
                             If InStr(sendStr, ".") > 0 Then
@@ -326,32 +325,32 @@ nextStep_YCtone7100:
                                     ' An FT-847 tone takes one hex byte from toneTbl847, indexed
                                     ' by cboTone.SelectedIndex, and uses the same byte for both
                                     ' value bytes. Its DCS code is packed as above.
-                                    sendStr = CStr(Me.toneTbl847(CInt(cboTone.SelectedIndex))) : byteX = CInt("&h" & sendStr) : byteY = byteX
+                                    sendStr = CStr(Me.toneTbl847(cboTone.SelectedIndex)) : byteX = CInt("&h" & sendStr) : byteY = byteX
                                 End If
                                 Select Case Me.cboToneType.SelectedIndex
                                     Case 1, 2
-                                        doneTx_TH(0) = CByte(byteX) : doneTx_TH(1) = CByte(byteY) : doneTx_TH(2) = doneTx_TH(0) : doneTx_TH(3) = doneTx_TH(1)
+                                        yToneValue(0) = CByte(byteX) : yToneValue(1) = CByte(byteY) : yToneValue(2) = yToneValue(0) : yToneValue(3) = yToneValue(1)
                                         Select Case Me.cboModel.SelectedIndex
                                             Case Me.inYaesu847
                                                 Select Case Me.cboVFOMode.SelectedIndex
-                                                    Case 0 : doneTx_TH(4) = &HB
-                                                    Case 1 : doneTx_TH(4) = &H1B
-                                                    Case 2 : doneTx_TH(4) = &H2B
+                                                    Case 0 : yToneValue(4) = &HB
+                                                    Case 1 : yToneValue(4) = &H1B
+                                                    Case 2 : yToneValue(4) = &H2B
                                                 End Select
                                         End Select
-                                        TxMsg(doneTx_TH)
+                                        TxMsg(yToneValue)
                                         Me.inExpectedRx = 0
                                     Case 3
-                                        doneTx_D(0) = CByte(byteX) : doneTx_D(1) = CByte(byteY) : doneTx_D(2) = doneTx_D(0) : doneTx_D(3) = doneTx_D(1)
+                                        yDcsCode(0) = CByte(byteX) : yDcsCode(1) = CByte(byteY) : yDcsCode(2) = yDcsCode(0) : yDcsCode(3) = yDcsCode(1)
                                         Select Case Me.cboModel.SelectedIndex
                                             Case Me.inYaesu847
                                                 Select Case Me.cboVFOMode.SelectedIndex
-                                                    Case 0 : doneTx_D(4) = &HC
-                                                    Case 1 : doneTx_D(4) = &H1C
-                                                    Case 2 : doneTx_D(4) = &H2C
+                                                    Case 0 : yDcsCode(4) = &HC
+                                                    Case 1 : yDcsCode(4) = &H1C
+                                                    Case 2 : yDcsCode(4) = &H2C
                                                 End Select
                                         End Select
-                                        TxMsg(doneTx_D)
+                                        TxMsg(yDcsCode)
                                         Me.inExpectedRx = 0
                                 End Select
                                 DelayTime(50)
@@ -360,9 +359,9 @@ nextStep_YCtone7100:
                             ' The 890 and 1000 only send a tone for type 1, and never the mode
                             ' frame.
                             If Me.cboToneType.SelectedIndex = 1 Then
-                                doneTx_TH(0) = CByte(cboTone.SelectedIndex - 1)
-                                doneTx_TH(1) = doneTx_TH(0) : doneTx_TH(2) = doneTx_TH(0) : doneTx_TH(3) = doneTx_TH(0) : doneTx_TH(4) = &H90
-                                TxMsg(doneTx_TH)
+                                yToneValue(0) = CByte(cboTone.SelectedIndex - 1)
+                                yToneValue(1) = yToneValue(0) : yToneValue(2) = yToneValue(0) : yToneValue(3) = yToneValue(0) : yToneValue(4) = &H90
+                                TxMsg(yToneValue)
                                 Me.inExpectedRx = 0
                             End If
                             GoTo doneTone
@@ -371,7 +370,7 @@ nextStep_YCtone7100:
                     End Select
                     ' For the 817/847/857/897 and 100 models, the value frame goes first, then 50
                     ' ms later this frame selects the tone mode.
-                    TxMsg(doneTx_T)
+                    TxMsg(yToneMode)
                     Me.inExpectedRx = 0
                 Case Me.inKen, Me.inElecraft
                     Select Case Me.cboToneType.SelectedIndex
@@ -412,12 +411,11 @@ nextStep_YCtone7100:
                             End If
                         Case 3
                             ' The mode is reset to no tone, and nothing is sent.
-                            sendStr = cboDCS.Text : MsgBox("DCS coding not currently supported in CTR-PC. Resetting to No Tone.", MsgBoxStyle.OkOnly, "DCS")
+                            MsgBox("DCS coding not currently supported in CTR-PC. Resetting to No Tone.", MsgBoxStyle.OkOnly, "DCS")
                             Me.cboToneType.SelectedIndex = 0 : GoTo doneTone
                     End Select
                     ' Tone types other than 1 to 3, or an empty tone text, fall through to here.
                     ' Both frames are sent with byte 6 still 0.
-                    sendStr = ""
                     TxMsg(msgOpenB) : Me.inExpectedRx = 0
                     DelayTime(50)
                     TxMsg(msgOpenC)
@@ -425,6 +423,6 @@ nextStep_YCtone7100:
         Catch
         End Try
 doneTone:
-        Me.f = False
+        Me.boTxToneBusy = False
     End Sub
 End Class

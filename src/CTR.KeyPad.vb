@@ -581,7 +581,7 @@ Partial Public Class CTR
         ' Exit is refused while either serial link is on-line, so a port is not disposed while the
         ' radio or keyer is in use.
         If boOnLine Or boKeyerOnline Then
-            MsgBox("You must go off-line before you can exit the program.", 0, "Comm On-Line")
+            MsgBox("You must go off-line before you can exit the program.", MsgBoxStyle.OkOnly, "Comm On-Line")
             e.Cancel = True
         Else
             ' Cancel at a save prompt keeps the program open.
@@ -722,7 +722,7 @@ Partial Public Class CTR
                 SaveIniFile()
 
             Catch
-                response = MsgBox("Unable to set COM Port " & s, 0, "COM Port error")
+                response = MsgBox("Unable to set COM Port " & s, MsgBoxStyle.OkOnly, "COM Port error")
             End Try
         End If
 

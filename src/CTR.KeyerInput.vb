@@ -24,7 +24,6 @@ Partial Public Class CTR
 #End Region
 
 #Region "Radio stuff"
-    Private boBusy As Boolean
     Private gettingName As Boolean
     Private demoKeyerCTR As Long
 #End Region
@@ -51,12 +50,6 @@ Partial Public Class CTR
     Public stKeyBrag As String
     Public stKeyBk2U As String
     Public stKeyRpt As String
-
-#End Region
-
-#Region " Windows Form Designer generated code "
-
-    'Required by the Windows Form Designer
 
 #End Region
 
@@ -148,7 +141,6 @@ Partial Public Class CTR
         Try
             If KeyerSerialPort.Enabled Then
                 Dim cmd As String
-                Dim b As Integer = 1200
                 Dim pw As String = "5"
                 Dim p As SerialNET.Port
 
@@ -176,10 +168,10 @@ Partial Public Class CTR
 
     Private Sub txtKeyBuffer_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtKeyBuffer.KeyPress
         'when you press enter and the {KEY} button is on it sends to the keyer
-        If e.KeyChar = Chr(CInt(Keys.Enter)) Then
+        If e.KeyChar = ControlChars.Cr Then
             ' Adds a separating space to the buffer before the send.
             txtKeyBuffer.Text &= " "
-            Call Tx2Keyer(Chr(2)) 'send it
+            Call Tx2Keyer(ControlChars.STX) 'send it
         End If
 
     End Sub
@@ -362,7 +354,7 @@ Partial Public Class CTR
 
     End Sub
 
-    Private Sub chkAutoLookup_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkDXAutoCallLookup.CheckedChanged
+    Private Sub chkDXAutoCallLookup_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkDXAutoCallLookup.CheckedChanged
         'show the pnlCallLookup if the auto call lookup is selected
         With pnlCallLookUp
             If chkDXAutoCallLookup.Checked Then

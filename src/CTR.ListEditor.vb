@@ -21,8 +21,6 @@ Partial Public Class CTR
 
 #End Region
 
-#Region "Windows Form Designer generated code "
-#End Region
 #Region "pnlEditList"
     Private Sub cboListToneType_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboListToneType.GotFocus
         Call DisableKeyPad()

@@ -4,10 +4,6 @@ Imports System.IO.Path
 Partial Public Class CTR
     Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
-
-#End Region
-
     Dim logList As DataTable
     Dim grdLogStyle As New DataGridTableStyle
     Public boLogModified As Boolean
@@ -16,7 +12,6 @@ Partial Public Class CTR
     ''' Copied into the power column of every new entry.
     ''' </summary>
     Public stLastLogPower As String
-    Private r As Boolean
 
 
     Private Sub AddEntry2Log()
@@ -173,9 +168,9 @@ abovenewrow:
 
 
     Private Sub btnLogEditCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLogEditCancel.Click
-        Dim dupUserTagBusy As Boolean
-        Call Chk4DupUserTag(dupUserTagBusy)
-        If dupUserTagBusy = True Then Exit Sub
+        Dim boDupUserTag As Boolean
+        Call Chk4DupUserTag(boDupUserTag)
+        If boDupUserTag = True Then Exit Sub
 
         Try
             ' Returns to the tab named by the code's prefix, while "SAVEDX_1" turns DX auto lookup
@@ -314,9 +309,9 @@ abovenewrow:
     End Sub
 
     Private Sub btnLogEditDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLogEditDelete.Click
-        Dim dupUserTagBusy As Boolean
-        Call Chk4DupUserTag(dupUserTagBusy)
-        If dupUserTagBusy = True Then Exit Sub
+        Dim boDupUserTag As Boolean
+        Call Chk4DupUserTag(boDupUserTag)
+        If boDupUserTag = True Then Exit Sub
 
         DeleteLogEntry()
         txtLogEditReturn.Text = ""
@@ -326,11 +321,9 @@ abovenewrow:
         Dim iCurrentRowIndex As Integer
         iCurrentRowIndex = grdLog.CurrentRowIndex
 
-        Dim stInLogMsg As MsgBoxResult
-        ' Style 4 shows Yes and No. Unless Yes is chosen, nothing is removed and the modified flag
+        ' YesNo shows Yes and No. Unless Yes is chosen, nothing is removed and the modified flag
         ' is untouched.
-        stInLogMsg = MsgBox("Are you sure you want to delete the " & Convert.ToString(grdLog.Item(iCurrentRowIndex, 0)) & " entry?", 4, "Delete Log Entry")
-        If stInLogMsg = MsgBoxResult.Yes Then
+        If MsgBox("Are you sure you want to delete the " & Convert.ToString(grdLog.Item(iCurrentRowIndex, 0)) & " entry?", MsgBoxStyle.YesNo, "Delete Log Entry") = MsgBoxResult.Yes Then
             With logList
                 With .Rows
                     If logList.Rows.Count > 1 Then
@@ -371,10 +364,10 @@ abovenewrow:
     End Sub
 
     Private Sub mnuNewLog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuNewLog.Click
-        Dim stFileToSave As Boolean
-        Call ChkFilesModified(stFileToSave)
+        Dim boCanceled As Boolean
+        Call ChkFilesModified(boCanceled)
         ' True means the modified-file check asked to stop, so the current log is kept.
-        If stFileToSave = True Then Exit Sub
+        If boCanceled = True Then Exit Sub
         grdLog.Visible = False
         grdLog.ReadOnly = False
         logList.Clear()

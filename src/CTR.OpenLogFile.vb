@@ -267,13 +267,13 @@ Newloop:                        If Trim(regKey) = "" And iLogEntry >= 2 Then
                                 SaveIniFile()
                             End If
                         Else
-                            MsgBox(.FileName & " is not a valid CTR Log file.", 0, "Invalid Log File")
+                            MsgBox(.FileName & " is not a valid CTR Log file.", MsgBoxStyle.OkOnly, "Invalid Log File")
                             sr.Close()
                         End If
                     Catch e
                         ' A file cut short or with a broken tag stops the load: the rows read so
                         ' far stay in the grid, and the user is told.
-                        If Not sr Is Nothing Then MsgBox(.FileName & " could not be read completely." & vbCr & e.Message, 0, "Log File Error")
+                        If Not sr Is Nothing Then MsgBox(.FileName & " could not be read completely." & vbCr & e.Message, MsgBoxStyle.OkOnly, "Log File Error")
                     End Try
                 End If
                 grdLog.Visible = True

@@ -30,8 +30,8 @@ Partial Public Class CTR
                 cLogFile.WriteLine(" ")
 
                 Dim stField As String, stNum As String, stTemp As String, stMonth As String, stDay As String
-                Dim stYear As String, stMin As String, stSec As String, st1 As Integer
-                Dim st2 As Integer, stTime As String, inHour As Integer
+                Dim stYear As String, stMin As String, stSec As String, inFirstSep As Integer
+                Dim inLastSep As Integer, stTime As String, inHour As Integer
 
                 ' The row count comes from logList, while the cell values are read from grdLog.
                 For inRow As Integer = 0 To logList.Rows.Count - 1
@@ -45,19 +45,19 @@ Partial Public Class CTR
                             Select Case inField
                                 Case 0 'Log date QSO conversion from any format to YYYYMMDD, then log time conversion to HHMMSS.
                                     stTemp &= "<QSO_DATE:"
-                                    st1 = InStr(stField, "/") 'Check for / separator (MM/DD/YYYY or DD/MM/YYYY or YYYY/MM/DD).
-                                    If st1 > 0 Then
-                                        st2 = InStrRev(stField, "/") 'Find location of the last / separator.
+                                    inFirstSep = InStr(stField, "/") 'Check for / separator (MM/DD/YYYY or DD/MM/YYYY or YYYY/MM/DD).
+                                    If inFirstSep > 0 Then
+                                        inLastSep = InStrRev(stField, "/") 'Find location of the last / separator.
                                     Else
-                                        st1 = InStr(stField, ".") 'Check for . separator
-                                        If st1 > 0 Then
-                                            st2 = InStrRev(stField, ".") 'Find location of the last . separator.
+                                        inFirstSep = InStr(stField, ".") 'Check for . separator
+                                        If inFirstSep > 0 Then
+                                            inLastSep = InStrRev(stField, ".") 'Find location of the last . separator.
                                         Else
-                                            st1 = InStr(stField, "-") 'Check for - separator
-                                            If st1 > 0 Then
-                                                st2 = InStrRev(stField, "-") 'Find location of the last - separator.
+                                            inFirstSep = InStr(stField, "-") 'Check for - separator
+                                            If inFirstSep > 0 Then
+                                                inLastSep = InStrRev(stField, "-") 'Find location of the last - separator.
                                             Else
-                                                MsgBox("Unknown Date Format - must use [/], [.], or [-] format." & vbCr & "Unable to save log file.", 0, "Date Format Error")
+                                                MsgBox("Unknown Date Format - must use [/], [.], or [-] format." & vbCr & "Unable to save log file.", MsgBoxStyle.OkOnly, "Date Format Error")
                                                 ' The remaining rows are not written. The file keeps
                                                 ' its header and any earlier rows and is closed, but
                                                 ' the log stays modified and is not recorded as the
@@ -71,32 +71,32 @@ Partial Public Class CTR
                                     ' split. It must match the order the grid actually shows, or
                                     ' day and month are swapped.
                                     If mnuMMDDYYYY.Checked Then
-                                        stDay = Mid(stField, st1 + 1, (st2 - 1) - st1)
+                                        stDay = Mid(stField, inFirstSep + 1, (inLastSep - 1) - inFirstSep)
                                         If stDay.Length = 1 Then stDay = "0" & stDay
-                                        stMonth = Mid(stField, 1, st1 - 1)
+                                        stMonth = Mid(stField, 1, inFirstSep - 1)
                                         If stMonth.Length = 1 Then stMonth = "0" & stMonth
                                         ' At most four characters after the last separator are
                                         ' taken, so the time that follows the year is cut off.
-                                        stYear = Mid(stField, st2 + 1, 4)
+                                        stYear = Mid(stField, inLastSep + 1, 4)
                                     ElseIf mnuDDMMYYYY.Checked Then
-                                        stMonth = Mid(stField, st1 + 1, (st2 - 1) - st1)
+                                        stMonth = Mid(stField, inFirstSep + 1, (inLastSep - 1) - inFirstSep)
                                         If stMonth.Length = 1 Then stMonth = "0" & stMonth
-                                        stDay = Mid(stField, 1, st1 - 1)
+                                        stDay = Mid(stField, 1, inFirstSep - 1)
                                         If stDay.Length = 1 Then stDay = "0" & stDay
-                                        stYear = Mid(stField, st2 + 1, 4)
+                                        stYear = Mid(stField, inLastSep + 1, 4)
                                     ElseIf mnuYYYYMMDD.Checked Then
                                         stYear = Mid(stField, 1, 4)
-                                        stMonth = Mid(stField, st1 + 1, (st2 - 1) - st1)
+                                        stMonth = Mid(stField, inFirstSep + 1, (inLastSep - 1) - inFirstSep)
                                         If stMonth.Length = 1 Then stMonth = "0" & stMonth
                                         ' Trim is needed because a one-digit day is followed by a
                                         ' space before the time.
-                                        stDay = Trim(Mid(stField, st2 + 1, 2))
+                                        stDay = Trim(Mid(stField, inLastSep + 1, 2))
                                         If stDay.Length = 1 Then stDay = "0" & stDay
                                     ElseIf mnuYYYYDDMM.Checked Then
                                         stYear = Mid(stField, 1, 4)
-                                        stDay = Mid(stField, st1 + 1, (st2 - 1) - st1)
+                                        stDay = Mid(stField, inFirstSep + 1, (inLastSep - 1) - inFirstSep)
                                         If stDay.Length = 1 Then stDay = "0" & stDay
-                                        stMonth = Trim(Mid(stField, st2 + 1, 2))
+                                        stMonth = Trim(Mid(stField, inLastSep + 1, 2))
                                         If stMonth.Length = 1 Then stMonth = "0" & stMonth
                                     End If
                                     ' The result is YYYYMMDD. For example month "3", day "7" and a
@@ -106,16 +106,16 @@ Partial Public Class CTR
                                     ' <QSO_DATE:8>. Every tag below follows the same
                                     ' <NAME:length>value form.
                                     stTemp &= CStr(stNum.Length) & ">" & stNum
-                                    ' st1 and st2 are reused here for the first and last colon,
+                                    ' inFirstSep and inLastSep are reused here for the first and last colon,
                                     ' which mark the minutes and the seconds.
-                                    st1 = InStr(stField, ":")
-                                    st2 = InStrRev(stField, ":")
+                                    inFirstSep = InStr(stField, ":")
+                                    inLastSep = InStrRev(stField, ":")
                                     stTemp &= "<TIME_ON:"
                                     ' The hour is the text between the first space and the first
                                     ' colon, so the field must hold the date, one space, then
                                     ' h:mm:ss. For example "... 2:05:09 PM" gives "2", which
                                     ' becomes "14" below and then "140509".
-                                    stTime = Mid(stField, InStr(stField, " ") + 1, ((st1 - InStr(stField, " ")) - 1))
+                                    stTime = Mid(stField, InStr(stField, " ") + 1, ((inFirstSep - InStr(stField, " ")) - 1))
                                     ' The code tests for any "P" or "A" anywhere in the field. 12
                                     ' PM stays "12" and 12 AM becomes "00". Without AM/PM the hour
                                     ' is kept as typed, which suits 24-hour text.
@@ -127,8 +127,8 @@ Partial Public Class CTR
                                         If inHour = 12 Then stTime = "00"
                                     End If
                                     If stTime.Length = 1 Then stTime = "0" & stTime
-                                    stMin = Mid(stField, st1 + 1, 2)
-                                    stSec = Mid(stField, st2 + 1, 2)
+                                    stMin = Mid(stField, inFirstSep + 1, 2)
+                                    stSec = Mid(stField, inLastSep + 1, 2)
                                     stNum = stTime & stMin & stSec
                                     stTemp &= CStr(stNum.Length) & ">" & stNum
                                 Case 1 'Call Sign
@@ -361,7 +361,7 @@ Partial Public Class CTR
             cboHistory.Items.Clear()
             cboHistory.Visible = False
         Else
-            MsgBox("Cannot clear the history list while scanning.", 0, "Clear Previous")
+            MsgBox("Cannot clear the history list while scanning.", MsgBoxStyle.OkOnly, "Clear Previous")
         End If
     End Sub
 
@@ -400,7 +400,7 @@ Partial Public Class CTR
         Dim dblEnd As Double = Convert.ToInt64(stTemp)
         ' Start must be strictly below End. On failure the panel stays open for correction.
         If dblStart >= dblEnd Then
-            MsgBox("The Scan End freq must be greater than the Scan Start freq.", 0, "Start-Stop Error")
+            MsgBox("The Scan End freq must be greater than the Scan Start freq.", MsgBoxStyle.OkOnly, "Start-Stop Error")
             Exit Sub
         End If
         With pnlScanRange

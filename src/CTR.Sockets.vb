@@ -15,10 +15,6 @@ Imports System.Net.Sockets
 Partial Public Class CTR
     Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
-
-#End Region
-
     Private socDX As Socket                     'connection to dx cluster
 
     Public stRootPath As String
@@ -187,7 +183,6 @@ Partial Public Class CTR
     Private Sub RadioSocConnect(ByVal server As String, ByVal port As Integer)
         Dim ipAddress As IPAddress
         Dim remoteEP As IPEndPoint
-        Dim Ipinfo As System.Net.IPHostEntry = Nothing
         Dim stError As String
         Dim sock As Socket
 
@@ -199,8 +194,7 @@ Partial Public Class CTR
                 ipAddress = IPAddress.Parse(server)
             Catch
                 Try
-                    Ipinfo = System.Net.Dns.GetHostByName(server)
-                    ipAddress = Ipinfo.AddressList(0)
+                    ipAddress = System.Net.Dns.GetHostByName(server).AddressList(0)
                 Catch
                     ' On a failed lookup the user is told and socRadio is left unchanged.
                     MsgBox("Unable to resolve address " & server & vbCr & vbCr & _
@@ -280,7 +274,7 @@ Partial Public Class CTR
             If socRadio.Available > 0 And socRadio.Connected Then
                 ' Only what is already buffered is read, so the call does not wait on the radio.
                 ' At most the buffer's 256 bytes are taken; the rest is read on a later call.
-                inRxLen = socRadio.Receive(bytes, Math.Min(socRadio.Available, bytes.Length), 0)
+                inRxLen = socRadio.Receive(bytes, Math.Min(socRadio.Available, bytes.Length), SocketFlags.None)
 
                 ' With inExpectedRx at 0 the bytes are still read from the socket, but they are
                 ' discarded.
@@ -399,7 +393,6 @@ quickXit:
     Private Sub DXSocConnect(ByVal server As String, ByVal port As Integer)
         Dim ipAddress As IPAddress
         Dim remoteEP As IPEndPoint
-        Dim Ipinfo As System.Net.IPHostEntry = Nothing
         Dim stError As String
         Dim sock As Socket
 
@@ -412,8 +405,7 @@ quickXit:
                 ipAddress = IPAddress.Parse(server)
             Catch
                 Try
-                    Ipinfo = System.Net.Dns.GetHostByName(server)
-                    ipAddress = Ipinfo.AddressList(0)
+                    ipAddress = System.Net.Dns.GetHostByName(server).AddressList(0)
                 Catch
                     MsgBox("Unable to resolve address " & server & vbCr & vbCr & _
                       "Click and hold this entry on the list to edit it.", , "Address Error")

@@ -499,11 +499,10 @@ Partial Public Class CTR : Inherits System.Windows.Forms.Form
 
     Private Sub btnVFO_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnVFO.Click
         If boOnLine Then
-            Dim sWhichVFO As String = btnVFO.Text
             Dim selFreq As String
             Dim inSelMode As Integer
             Dim selMode As Byte
-            Select Case sWhichVFO
+            Select Case btnVFO.Text
                 Case "VFO-A"
                     ' The button shows the VFO being switched to. The copy button is set so that
                     ' it copies from the now-active VFO into the other one.
