@@ -18,7 +18,7 @@ Partial Public Class CTR
         Dim tempNum As Integer
         ' Stays 0 except for a 10-character Icom reply.
         Dim inOffset As Integer = 0
-        Dim MemNum As String
+        Dim memName As String
         Dim tempNotes As String
         Dim tempMem As String
         ' Captured before any update so that the frequency and mode changes can be detected later.
@@ -290,9 +290,9 @@ Calc_Freq:
                 End If
 Show_Mem_Name:
                 'If so, display the label and set the button to Edit
-                MemNum = Trim(Convert.ToString(grdList.Item(tempNum, 1)))
-                If MemNum.Length > 0 Then
-                    lblName.Text = MemNum
+                memName = Trim(Convert.ToString(grdList.Item(tempNum, 1)))
+                If memName.Length > 0 Then
+                    lblName.Text = memName
                 ElseIf Mid(lblName.Text, 1, 3) <> "DX:" Then
                     lblName.Text = stDefaultName
                 End If

@@ -288,14 +288,11 @@ Partial Public Class CTR
     ''' </summary>
     Public Sub btnOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOK.Click
         Dim strFreq As String
-        Dim t As New SYSTEMTIME
         Dim inTemp As Integer
 
         '=====================================
         'Process KeyPad based on ReturnType
         '=====================================
-
-        With t
 
             strFreq = txtFreqInput.Text
 
@@ -452,10 +449,10 @@ Partial Public Class CTR
                     End If
 
                 Case "LOGEDITSTX"
-                    txtLogEditSTX.Text = Convert.ToString(strFreq)
+                    txtLogEditSTX.Text = strFreq
 
                 Case "LOGEDITSRX"
-                    txtLogEditSRX.Text = Convert.ToString(strFreq)
+                    txtLogEditSRX.Text = strFreq
 
                 ' Memory-bar slot key "N-M": N is 1 to 12 and picks array index N-1; M is 1 or 2.
                 ' For example, "10-2" gives Mid("10-2", 1, 2) = "10", so index 9.
@@ -519,7 +516,6 @@ Partial Public Class CTR
                     ResetScope(strFreq)
 
             End Select
-        End With
 
         DisableKeyPad()
 
@@ -532,17 +528,17 @@ Partial Public Class CTR
     Private Sub UnformatFreq(ByRef freq As String)
         ' keeps only the digits of freq
 
-        Dim s2 As String
+        Dim freqDigits As String
         Dim i As Integer
 
         For i = 1 To freq.Length
             Select Case Mid(freq, i, 1)
                 Case "0", "1", "2", "3", "4", "5", "6", "7", "8", "9"
-                    s2 = s2 & Mid(freq, i, 1)
+                    freqDigits = freqDigits & Mid(freq, i, 1)
             End Select
         Next
 
-        freq = s2
+        freq = freqDigits
 
     End Sub
 
@@ -698,7 +694,6 @@ Partial Public Class CTR
 
     Private Sub mnuSetCOMPort_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSetCOMPort.Click
 
-        Dim response As MsgBoxResult
         Dim inTemp As Integer
 
         inTemp = SerialPort.ComPort
@@ -722,7 +717,7 @@ Partial Public Class CTR
                 SaveIniFile()
 
             Catch
-                response = MsgBox("Unable to set COM Port " & s, MsgBoxStyle.OkOnly, "COM Port error")
+                MsgBox("Unable to set COM Port " & s, MsgBoxStyle.OkOnly, "COM Port error")
             End Try
         End If
 

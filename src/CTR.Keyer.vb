@@ -10,13 +10,10 @@ Partial Public Class CTR
         Const nul As Byte = 0
         Dim stChr As String
         Dim Cmd(0) As Byte
-        Dim i As Integer
-        Dim n As Integer
         Dim tbSelL As Integer
         Dim tbSelR As Integer
 
         Cmd(0) = nul
-        n = Len(msg)    'a stored message never set is Nothing, which msg.Length threw on
         msg = UCase(msg)
         If msg.Length = 0 Then Exit Sub
         If Not boKeyerOnline Then
@@ -93,7 +90,7 @@ Partial Public Class CTR
                     Else
                         txtKeyBuffer.Text = txtKeyBuffer.Text & msg
                     End If
-                    tbSelL += msg.Length    'after the inserted text; +1 left the caret inside it, so the next message split it
+                    tbSelL += msg.Length    'after the inserted text
                     With txtKeyBuffer
                         .SelectionStart = tbSelL
                     End With
@@ -215,8 +212,7 @@ Partial Public Class CTR
     ''' </summary>
     Private Sub mnuKeyCQ1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuKeyCQ1.Click
         Dim c As String
-        c = stKeyCQ1
-        c = InputBox("Enter CQ string #1...", "CQ #1", c)
+        c = InputBox("Enter CQ string #1...", "CQ #1", stKeyCQ1)
         If c.Length > 0 Then
             stKeyCQ1 = c
         End If
@@ -224,8 +220,7 @@ Partial Public Class CTR
 
     Private Sub mnuKeyCQ2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuKeyCQ2.Click
         Dim c As String
-        c = stKeyCQ2
-        c = InputBox("Enter CQ string #2...", "CQ #2", c)
+        c = InputBox("Enter CQ string #2...", "CQ #2", stKeyCQ2)
         If c.Length > 0 Then
             stKeyCQ2 = c
         End If
@@ -233,8 +228,7 @@ Partial Public Class CTR
 
     Private Sub mnuKeyTnx_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuKeyTnx.Click
         Dim c As String
-        c = stKeyTnx
-        c = InputBox("Enter Opening msg...", "Tnx", c)
+        c = InputBox("Enter Opening msg...", "Tnx", stKeyTnx)
         If c.Length > 0 Then
             stKeyTnx = c
         End If
@@ -242,8 +236,7 @@ Partial Public Class CTR
 
     Private Sub mnuKeyRST_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuKeyRST.Click
         Dim c As String
-        c = stKeyRST
-        c = InputBox("Enter the RST string...", "RST", c)
+        c = InputBox("Enter the RST string...", "RST", stKeyRST)
         If c.Length > 0 Then
             stKeyRST = c
         End If
@@ -251,8 +244,7 @@ Partial Public Class CTR
 
     Private Sub mnuKeyQTH_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuKeyQTH.Click
         Dim c As String
-        c = stKeyQTH
-        c = InputBox("Enter the QTH string...", "QTH", c)
+        c = InputBox("Enter the QTH string...", "QTH", stKeyQTH)
         If c.Length > 0 Then
             stKeyQTH = c
         End If
@@ -260,8 +252,7 @@ Partial Public Class CTR
 
     Private Sub mnuKeyName_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuKeyName.Click
         Dim c As String
-        c = stKeyName
-        c = InputBox("Enter the NAME string...", "NAME", c)
+        c = InputBox("Enter the NAME string...", "NAME", stKeyName)
         If c.Length > 0 Then
             stKeyName = c
         End If
@@ -269,8 +260,7 @@ Partial Public Class CTR
 
     Private Sub mnuKeyBrag_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuKeyBrag.Click
         Dim c As String
-        c = stKeyBrag
-        c = InputBox("Enter a Brag msg (rig/wx)...", "Brag", c)
+        c = InputBox("Enter a Brag msg (rig/wx)...", "Brag", stKeyBrag)
         If c.Length > 0 Then
             stKeyBrag = c
         End If
@@ -278,8 +268,7 @@ Partial Public Class CTR
 
     Private Sub mnuKeyBk2U_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuKeyBk2U.Click
         Dim c As String
-        c = stKeyBk2U
-        c = InputBox("Enter the BK2U string...", "Bk2U", c)
+        c = InputBox("Enter the BK2U string...", "Bk2U", stKeyBk2U)
         If c.Length > 0 Then
             stKeyBk2U = c
         End If
@@ -287,8 +276,7 @@ Partial Public Class CTR
 
     Private Sub mnuKeyCT1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuKeyCT1.Click
         Dim c As String
-        c = stKeyCT1
-        c = InputBox("Enter Contest string #1...", "Contest #1", c)
+        c = InputBox("Enter Contest string #1...", "Contest #1", stKeyCT1)
         If c.Length > 0 Then
             stKeyCT1 = c
         End If
@@ -296,16 +284,14 @@ Partial Public Class CTR
 
     Private Sub mnuKeyCT2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuKeyCT2.Click
         Dim c As String
-        c = stKeyCT2
-        c = InputBox("Enter Contest string #2...", "Contest #2", c)
+        c = InputBox("Enter Contest string #2...", "Contest #2", stKeyCT2)
         If c.Length > 0 Then
             stKeyCT2 = c
         End If
     End Sub
 
     Private Sub btnKeyOptionsOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnKeyOptionsOK.Click
-        ' Set hands the panel's settings to the keyer (these send only while it is on-line); before,
-        ' they reached it only at the next ConfigWinKey.
+        ' Set hands the panel's settings to the keyer (these send only while it is on-line).
         SetKeyMode()
         SetKeyOutput()
         SetKeySideTone()
@@ -358,8 +344,8 @@ Partial Public Class CTR
     End Sub
 
     Private Sub btnKeyClear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnKeyClear.Click
-        Const nul As Byte = 10
-        Dim Cmd() As Byte = {nul}
+        Const cmdClearBuffer As Byte = 10
+        Dim Cmd() As Byte = {cmdClearBuffer}
         Me.TxKeyerMsg(Cmd)
         Tx2Keyer(ControlChars.SOH)
         ' Restores the "Pause" text so a later Tx2Keyer call is not treated as paused.
@@ -372,8 +358,8 @@ Partial Public Class CTR
     End Sub
 
     Private Sub btnKeyTune_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnKeyTune.Click
-        Const nul As Byte = 11
-        Dim Cmd() As Byte = {nul, 0}
+        Const cmdKeyImmediate As Byte = 11
+        Dim Cmd() As Byte = {cmdKeyImmediate, 0}
         If btnKeyTune.Text = "Tune" Then
             Cmd(1) = 1
             TxKeyerMsg(Cmd)
@@ -652,7 +638,7 @@ SkipKeyerOnlineStart:
     Private Sub ConfigWinKey()
         Const nul As Byte = 0
         Dim Cmd() As Byte = {nul, nul}
-        Dim CmdFarns() As Byte = {&H5, &H5, &H2D, &HFF}
+        Dim CmdSpeedPot() As Byte = {&H5, &H5, &H2D, &HFF}
         boKeyOpen = False
         inExpectedRx = nul   'reset wait for character input var
 
@@ -681,7 +667,7 @@ SkipKeyerOnlineStart:
         DelayTime(50)
         SetKeyFarnsSp()
         DelayTime(50)
-        TxKeyerMsg(CmdFarns)
+        TxKeyerMsg(CmdSpeedPot)
         DelayTime(50)
         Cmd(0) = 0
         Cmd(1) = 2
@@ -690,8 +676,8 @@ SkipKeyerOnlineStart:
     End Sub
 
     Private Sub SetKeyFarnsSp()
-        Const nul As Byte = 13
-        Dim Cmd() As Byte = {nul, 0}
+        Const cmdFarnsworth As Byte = 13
+        Dim Cmd() As Byte = {cmdFarnsworth, 0}
         Dim n As Integer
         If boKeyerOnline Then
             ' Convert.ToInt32 throws on empty or non-numeric text, and CByte throws above 255.
@@ -703,8 +689,8 @@ SkipKeyerOnlineStart:
 
 
     Private Sub SetKeyMode()
-        Const nul As Byte = 14
-        Dim Cmd() As Byte = {nul, 0}
+        Const cmdSetMode As Byte = 14
+        Dim Cmd() As Byte = {cmdSetMode, 0}
         Dim mode As Integer
         If boKeyerOnline Then
             mode = &H44
@@ -734,12 +720,11 @@ SkipKeyerOnlineStart:
     End Sub
 
     Private Sub SetKeyOutput()
-        Const nul As Byte = 9
-        Dim Cmd() As Byte = {nul, 0}
+        Const cmdPinConfig As Byte = 9
+        Dim Cmd() As Byte = {cmdPinConfig, 0}
         Dim mode As Integer
         If boKeyerOnline Then
-            ' The pins follow the keyer output list (cboKeyOutput), not cboKeyMode's paddle mode
-            ' as this once read. With no selection, mode stays 0.
+            ' The pins follow the keyer output list (cboKeyOutput). With no selection, mode stays 0.
             Select Case cboKeyOutput.SelectedIndex
                 Case 0      'Paddle A
                     mode = 5
@@ -756,8 +741,8 @@ SkipKeyerOnlineStart:
     End Sub
 
     Private Sub SetKeySideTone()
-        Const nul As Byte = 1
-        Dim Cmd() As Byte = {nul, 0}
+        Const cmdSidetone As Byte = 1
+        Dim Cmd() As Byte = {cmdSidetone, 0}
         Dim freq As Integer
         If boKeyerOnline Then
             ' The byte is the list position plus one, so the first entry sends 1. Reordering the
@@ -769,15 +754,13 @@ SkipKeyerOnlineStart:
     End Sub
 
     Private Sub OpenKeyerComPort()
-        Dim portnum As Integer
         With KeyerSerialPort
             ' A port that is already enabled skips opening and is treated as online.
             If Not .Enabled Then
                 Try
                     ' The port number is characters 4-5 of the combo text: "COM3" gives 3 and
                     ' "COM12" gives 12.
-                    portnum = Convert.ToInt32(Mid(cboKeyerComPort.Text, 4, 2))
-                    .ComPort = portnum
+                    .ComPort = Convert.ToInt32(Mid(cboKeyerComPort.Text, 4, 2))
                     .Enabled = True
                 Catch ex As Exception
                     MessageBox.Show("Unable to open COM" + CStr(.ComPort) + ControlChars.Cr + ControlChars.Cr + "If this is a Bluetooth port, make sure the port is enabled and connected to the Bluetooth device.")

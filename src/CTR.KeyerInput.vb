@@ -6,23 +6,6 @@ Imports System.Runtime.InteropServices
 Partial Public Class CTR
     Inherits System.Windows.Forms.Form
 
-#Region "Structures"
-    ''' <summary>
-    ''' Eight 16-bit fields in this order, so the layout matches the Win32 SYSTEMTIME when passed to
-    ''' native code; do not reorder.
-    ''' </summary>
-    Structure SYSTEMTIME
-        Dim wYear As UInt16
-        Dim wMonth As UInt16
-        Dim wDayOfWeek As UInt16
-        Dim wDay As UInt16
-        Dim wHour As UInt16
-        Dim wMinute As UInt16
-        Dim wSecond As UInt16
-        Dim wMilliseconds As UInt16
-    End Structure
-#End Region
-
 #Region "Radio stuff"
     Private gettingName As Boolean
     Private demoKeyerCTR As Long

@@ -56,24 +56,20 @@ Partial Public Class CTR
                             Case 57600
                                 myStoreNum = "236"
                         End Select
-                        ' comBTM is the same port object as SerialPort. Clearing it at the end
-                        ' drops only this local reference and leaves the port open.
-                        Dim comBTM As SerialNET.Port = SerialPort
-                        comBTM.Write("+++" & vbCr)       'to "echo" for testing only
-                        comBTM.Purge(True, True)
+                        SerialPort.Write("+++" & vbCr)       'to "echo" for testing only
+                        SerialPort.Purge(True, True)
                         ' Each command is followed by a purge and a 300 ms wait, about 1.2 s in
                         ' all on the calling thread.
                         DelayTime(300)                                                  'msec
-                        comBTM.Write("ATSW20," & myStoreNum & ",0,1,0" & vbCr)              'set baud rate
-                        comBTM.Purge(True, True)
+                        SerialPort.Write("ATSW20," & myStoreNum & ",0,1,0" & vbCr)              'set baud rate
+                        SerialPort.Purge(True, True)
                         DelayTime(300)
-                        comBTM.Write("ATSW24,2,0,0,0" & vbCr)                           'set power tx level as set in the port
-                        comBTM.Purge(True, True)
+                        SerialPort.Write("ATSW24,2,0,0,0" & vbCr)                           'set power tx level as set in the port
+                        SerialPort.Purge(True, True)
                         DelayTime(300)
-                        comBTM.Write("ATMD" & vbCr)                                     'set as master-no sniffing
-                        comBTM.Purge(True, True)
+                        SerialPort.Write("ATMD" & vbCr)                                     'set as master-no sniffing
+                        SerialPort.Purge(True, True)
                         DelayTime(300)
-                        comBTM = Nothing
                     Case 2                                                              'type2
                         'future
                 End Select
@@ -105,8 +101,7 @@ Partial Public Class CTR
             If inScanning = 0 And (mnuHardwarePTT.Checked = True Or mnuSoftwarePTT.Checked = True) Then
                 btnPTT.Visible = flag
             Else
-                ' Integer 0 and 1 assigned to Boolean properties convert to False and True.
-                btnPTT.Visible = 0
+                btnPTT.Visible = False
             End If
             mnuHardwarePTT.Enabled = Not flag
             Select Case cboRadio.SelectedIndex
@@ -114,7 +109,7 @@ Partial Public Class CTR
                     Select Case cboModel.SelectedIndex
                         Case inYaesu757
                             ' inYaesu757 never gets software PTT, whether on-line or off.
-                            mnuSoftwarePTT.Enabled = 0
+                            mnuSoftwarePTT.Enabled = False
                         Case Else
                             mnuSoftwarePTT.Enabled = Not flag
                     End Select
@@ -131,12 +126,12 @@ Partial Public Class CTR
                 ' The VFO mode controls appear only for inYaesu847, and going off-line hides them
                 ' for every radio.
                 If cboRadio.SelectedIndex = inYaesu And cboModel.SelectedIndex = inYaesu847 Then
-                    cboVFOMode.Visible = 1
-                    chkVFOMode.Visible = 1
+                    cboVFOMode.Visible = True
+                    chkVFOMode.Visible = True
                     cboVFOMode.Enabled = chkVFOMode.Checked
                 End If
             Else
-                chkDXClstrScan4DX.Checked = 0                       'reset scan4dx
+                chkDXClstrScan4DX.Checked = False                       'reset scan4dx
                 lblName.Text = stDefaultName
                 With btnOnLine
                     .BackColor = Color.SpringGreen
@@ -158,20 +153,20 @@ Partial Public Class CTR
                 End With
                 prgSMtr.Value = 0
 
-                cboVFOMode.Visible = 0
-                chkVFOMode.Visible = 0
+                cboVFOMode.Visible = False
+                chkVFOMode.Visible = False
                 ' ReadFreqMode chooses the inYaesu847 request by this index, so the next connect
                 ' starts from index 0.
                 cboVFOMode.SelectedIndex = 0
-                chkVFOMode.Checked = 0
+                chkVFOMode.Checked = False
 
-                cboToneType.Visible = 0
-                cboTone.Visible = 0
-                cboDCS.Visible = 0
-                txtTxOffset.Visible = 0
-                lblTxOffset.Visible = 0
-                btnCtrlEdit.Visible = 0
-                btnCtrlSave.Visible = 0
+                cboToneType.Visible = False
+                cboTone.Visible = False
+                cboDCS.Visible = False
+                txtTxOffset.Visible = False
+                lblTxOffset.Visible = False
+                btnCtrlEdit.Visible = False
+                btnCtrlSave.Visible = False
             End If
         Catch
         End Try
@@ -299,7 +294,7 @@ Partial Public Class CTR
                             End If
                             ' The first 12 characters of the history entry are taken as the
                             ' frequency.
-                            myFreq = Microsoft.VisualBasic.Mid(Convert.ToString(cboHistory.Text), 1, 12)
+                            myFreq = Microsoft.VisualBasic.Mid(cboHistory.Text, 1, 12)
 
                         Case inScanList
                             If grdList.CurrentRowIndex < (freqList.Rows.Count - 1) Then
@@ -354,31 +349,31 @@ Partial Public Class CTR
                                 myFreq = txtFreqScroll.Text
                             End If
                             UnformatFreq(myFreq)
-                            Dim myFreqNDS As Double = Convert.ToInt64(myFreq)
+                            Dim freqHz As Double = Convert.ToInt64(myFreq)
                             ' For example, 118000000 plus 8333 is 118008333. The digit third from
                             ' the end is 3, so the tail stays "333", and the next step gives
                             ' 118016666 with "666". Any other digit in that place sets the last
                             ' three digits to "000".
                             If inSliderRes = 8333 Then
-                                Dim myFreq2000 As String = Convert.ToString(myFreqNDS + Convert.ToInt64(inSliderRes))
-                                If Microsoft.VisualBasic.Mid(myFreq2000, myFreq2000.Length - 2, 1) = "3" Then
-                                    Mid(myFreq2000, myFreq2000.Length - 2, 3) = "333"     'ten hz
-                                ElseIf Microsoft.VisualBasic.Mid(myFreq2000, myFreq2000.Length - 2, 1) = "6" Then
-                                    Mid(myFreq2000, myFreq2000.Length - 2, 3) = "666"     'ten hz
+                                Dim stepFreqText As String = Convert.ToString(freqHz + Convert.ToInt64(inSliderRes))
+                                If Microsoft.VisualBasic.Mid(stepFreqText, stepFreqText.Length - 2, 1) = "3" Then
+                                    Mid(stepFreqText, stepFreqText.Length - 2, 3) = "333"     'ten hz
+                                ElseIf Microsoft.VisualBasic.Mid(stepFreqText, stepFreqText.Length - 2, 1) = "6" Then
+                                    Mid(stepFreqText, stepFreqText.Length - 2, 3) = "666"     'ten hz
                                 Else
-                                    Mid(myFreq2000, myFreq2000.Length - 2, 3) = "000"     'ten hz
+                                    Mid(stepFreqText, stepFreqText.Length - 2, 3) = "000"     'ten hz
                                 End If
-                                myFreqNDS = Convert.ToInt64(myFreq2000)
+                                freqHz = Convert.ToInt64(stepFreqText)
                             Else
-                                myFreqNDS = myFreqNDS + Convert.ToInt64(inSliderRes)
+                                freqHz = freqHz + Convert.ToInt64(inSliderRes)
                             End If
                             myFreq = txtScanEnd.Text
                             UnformatFreq(myFreq)
-                            Dim myScanEndNDS As Double = Convert.ToInt64(myFreq)                    'get end frequency
+                            Dim scanEndHz As Double = Convert.ToInt64(myFreq)                    'get end frequency
                             ' Once the next step passes the end frequency, the scan restarts from
                             ' txtScanStart.
-                            If myFreqNDS <= myScanEndNDS Then
-                                myFreq = Convert.ToString(myFreqNDS)
+                            If freqHz <= scanEndHz Then
+                                myFreq = Convert.ToString(freqHz)
                                 If myFreq.Length < 7 Then myFreq = "." & myFreq
                             Else
                                 myFreq = txtScanStart.Text                        'get start frequency
@@ -427,7 +422,7 @@ Partial Public Class CTR
                                 End If
                             Else
                                 TxScopeFreq()
-                                txtFreqScroll.Visible = 0
+                                txtFreqScroll.Visible = False
                                 picScope.Invalidate()
                             End If
                             ' Leaving here skips the timeout recovery, history save and list-lock

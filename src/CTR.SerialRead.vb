@@ -28,10 +28,7 @@ Partial Public Class CTR
 
         btRxByte = SerialNET.Port.StringToByteArray(Data)
         If Data.Length > 0 And boKeyerOnline Then
-            Dim hexOut As String
-
             For i As Integer = 0 To btRxByte.Length - 1
-                hexOut = Hex(btRxByte(i))
                 stKeyRxBuff = stKeyRxBuff & Chr(btRxByte(i))
             Next
 

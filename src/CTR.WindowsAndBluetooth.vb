@@ -230,43 +230,41 @@ Exit_hscLogEditSelect_ValueChanged:
     Private Sub picBtnBar_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picBtnBar.MouseUp
         Dim btnNum As Integer = 0
         Dim setBtn As Integer = 0
-        Dim tmpX As Integer
 
         ' The bar holds six buttons 37 pixels wide, and X picks the button: 0-36 is button 1,
         ' 37-73 button 2, and so on, with 185 and beyond for button 6. Within a button, the
         ' top-left corner means set from the display (1) and the bottom-right corner means set by
         ' keypad (2); anywhere else is a plain click (0). For example, X 40, Y 5 is button 2 with
         ' setBtn 1, while X 50, Y 5 is a plain click on button 2.
-        tmpX = e.X
-        If tmpX < 37 Then
+        If e.X < 37 Then
             btnNum = 1
             If e.Y < 10 And e.X < 10 Then
                 setBtn = 1
             ElseIf e.Y > 22 And e.X > 25 Then
                 setBtn = 2
             End If
-        ElseIf tmpX < 74 Then
+        ElseIf e.X < 74 Then
             btnNum = 2
             If e.Y < 10 And e.X < 47 Then
                 setBtn = 1
             ElseIf e.Y > 22 And e.X > 63 Then
                 setBtn = 2
             End If
-        ElseIf tmpX < 111 Then
+        ElseIf e.X < 111 Then
             btnNum = 3
             If e.Y < 10 And e.X < 84 Then
                 setBtn = 1
             ElseIf e.Y > 22 And e.X > 99 Then
                 setBtn = 2
             End If
-        ElseIf tmpX < 148 Then
+        ElseIf e.X < 148 Then
             btnNum = 4
             If e.Y < 10 And e.X < 121 Then
                 setBtn = 1
             ElseIf e.Y > 22 And e.X > 136 Then
                 setBtn = 2
             End If
-        ElseIf tmpX < 185 Then
+        ElseIf e.X < 185 Then
             btnNum = 5
             If e.Y < 10 And e.X < 158 Then
                 setBtn = 1
@@ -292,36 +290,36 @@ Exit_hscLogEditSelect_ValueChanged:
         ' place.
         Try
             Dim tmp As String
-            Dim bR As Integer
+            Dim vfoOffset As Integer
             Dim temp As String
 
             '   Set range for A or B side
             If btnVFO.Text = "VFO-B" Then
-                bR = 6
+                vfoOffset = 6
             Else
-                bR = 0
+                vfoOffset = 0
             End If
             Select Case setBtn
                 Case 0
                     '   Tune Radio to this frequency if the band is different
-                    tmp = Convert.ToString(btnBarFreq(btn + bR - 1))
+                    tmp = Convert.ToString(btnBarFreq(btn + vfoOffset - 1))
                     FormatFreq(tmp)
                     ' Clicking a button whose frequency is already displayed switches to the other
                     ' VFO. It then tunes that side's stored frequency for the same button instead.
                     If tmp = txtFreq.Text Then
                         Select Case btnVFO.Text
                             Case "VFO-A"
-                                bR = 6
+                                vfoOffset = 6
                                 btnVFO.Text = "VFO-B"
                                 btnAB.Text = "A=B"
                                 picBtnBar.Image = ImageList2.Images.Item(1)
                             Case "VFO-B"
-                                bR = 0
+                                vfoOffset = 0
                                 btnVFO.Text = "VFO-A"
                                 btnAB.Text = "B=A"
                                 picBtnBar.Image = ImageList2.Images.Item(0)
                         End Select
-                        tmp = Convert.ToString(btnBarFreq(btn + bR - 1))
+                        tmp = Convert.ToString(btnBarFreq(btn + vfoOffset - 1))
                         FormatFreq(tmp)
                         picBtnBar.Refresh()
                     End If
@@ -331,7 +329,7 @@ Exit_hscLogEditSelect_ValueChanged:
                     txtFreqScroll.Visible = True
                     TxFreq(tmp)
 
-                    temp = Convert.ToString(btnBarMode(btn + bR - 1))
+                    temp = Convert.ToString(btnBarMode(btn + vfoOffset - 1))
 
                     ' Mode, tone and offset changes are spaced by 200 ms pauses rather than made
                     ' back to back.
@@ -344,21 +342,21 @@ Exit_hscLogEditSelect_ValueChanged:
                         ' Tone type 0 means no tone and clears both tone fields. Otherwise the
                         ' stored tone goes to whichever of the tone or DCS lists is visible at
                         ' that point.
-                        Dim m As Integer = Convert.ToInt32(btnBarToneType(btn + bR - 1))
+                        Dim m As Integer = Convert.ToInt32(btnBarToneType(btn + vfoOffset - 1))
                         cboToneType.SelectedIndex = m
                         If m > 0 Then
                             DelayTime(200)
                             If cboTone.Visible Then
-                                cboTone.Text = Convert.ToString(btnBarTone(btn + bR - 1))
+                                cboTone.Text = Convert.ToString(btnBarTone(btn + vfoOffset - 1))
                             ElseIf cboDCS.Visible Then
-                                cboDCS.Text = Convert.ToString(btnBarTone(btn + bR - 1))
+                                cboDCS.Text = Convert.ToString(btnBarTone(btn + vfoOffset - 1))
                             End If
                         Else
                             cboDCS.Text = ""
                             cboTone.Text = ""
                         End If
                         DelayTime(200)
-                        txtTxOffset.Text = Convert.ToString(btnBarTxOffset(btn + bR - 1))
+                        txtTxOffset.Text = Convert.ToString(btnBarTxOffset(btn + vfoOffset - 1))
                         TxOffset(False)
                         DelayTime(200)
                     End If
@@ -369,11 +367,11 @@ Exit_hscLogEditSelect_ValueChanged:
                     If setBtn = 1 Then
                         txtFreqInput.Text = txtFreq.Text
                     Else
-                        txtFreqInput.Text = Convert.ToString(btnBarFreq(btn + bR - 1))
+                        txtFreqInput.Text = Convert.ToString(btnBarFreq(btn + vfoOffset - 1))
                     End If
                     ' This tells the keypad which array entry and which method to apply on return.
                     ' For example, "9-2" means button 3 on VFO-B, set by keypad.
-                    txtKeyPadReturnType.Text = CStr(btn + bR) & "-" & CStr(setBtn)
+                    txtKeyPadReturnType.Text = CStr(btn + vfoOffset) & "-" & CStr(setBtn)
                     lblKeyPad.Text = "SET " & btnVFO.Text & " BUTTON " & CStr(btn)
                     EnableKeyPad()
             End Select
@@ -577,12 +575,10 @@ Exit_hscLogEditSelect_ValueChanged:
                             tmpMsg = ""
 
                         Case 2
-                            Dim snd As SerialNET.Port
-                            snd = SerialPort
                             ' This is sent without a carriage return, unlike the commands that
                             ' follow.
-                            snd.Write("$$$")
-                            snd.Purge(True, True)
+                            SerialPort.Write("$$$")
+                            SerialPort.Purge(True, True)
                             DelayTime(300)
 
                             Select Case cboBlueBaud.SelectedIndex
@@ -604,22 +600,22 @@ Exit_hscLogEditSelect_ValueChanged:
                                     baudRate = ""
                             End Select
 
-                            snd.Write("ST,255" & vbCr)
-                            snd.Purge(True, True)
+                            SerialPort.Write("ST,255" & vbCr)
+                            SerialPort.Purge(True, True)
                             DelayTime(300)
 
                             tmpMsg = Trim(txtBlueName.Text)
                             If tmpMsg.Length > 0 Then
                                 lblBlueAirProgress.Text = "Saving unit name = " & tmpMsg
-                                snd.Write("SN," & txtBlueName.Text & vbCr)
-                                snd.Purge(True, True)
+                                SerialPort.Write("SN," & txtBlueName.Text & vbCr)
+                                SerialPort.Purge(True, True)
                                 DelayTime(300)
                             End If
 
                             If baudRate <> "" Then
                                 lblBlueAirProgress.Text = "Saving Baud Rate =" & cboBlueBaud.Text
-                                snd.Write("SU," & baudRate & vbCr)
-                                snd.Purge(True, True)
+                                SerialPort.Write("SU," & baudRate & vbCr)
+                                SerialPort.Purge(True, True)
                                 DelayTime(600)
                                 mnuBaud.Text = "Baud=" & cboBlueBaud.Text
                                 ' cboBlueBaud.Text must be a whole number. Otherwise this throws,
@@ -628,8 +624,8 @@ Exit_hscLogEditSelect_ValueChanged:
                                 SetMnuBaudCheck(A)
                             End If
 
-                            snd.Write("R,1" & vbCr)
-                            snd.Purge(True, True)
+                            SerialPort.Write("R,1" & vbCr)
+                            SerialPort.Purge(True, True)
                             DelayTime(500)
 
                             '   CLOSE
