@@ -747,7 +747,7 @@ SkipKeyerOnlineStart:
         If boKeyerOnline Then
             ' The byte is the list position plus one, so the first entry sends 1. Reordering the
             ' list changes what is sent, and no selection sends 0.
-            freq = (CInt(cboKeySideTone.SelectedIndex) + 1)
+            freq = (cboKeySideTone.SelectedIndex + 1)
             Cmd(1) = CByte(freq)
             TxKeyerMsg(Cmd)
         End If

@@ -1,7 +1,7 @@
 Option Explicit On
 Imports System.IO.Ports
 Imports System.IO
-Imports Serialnet
+Imports SerialNET
 
 
 Partial Public Class CTR

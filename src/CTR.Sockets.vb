@@ -248,9 +248,9 @@ Partial Public Class CTR
         End Try
     End Sub
 
-    Private Sub RadioSocTxRx(ByVal cmd As [Byte](), ByVal tx As Boolean)
+    Private Sub RadioSocTxRx(ByVal cmd As Byte(), ByVal tx As Boolean)
         Dim inRxLen As Integer
-        Dim bytes As [Byte]() = New [Byte](255) {}
+        Dim bytes As Byte() = New Byte(255) {}
         Dim i As Integer
         Dim strX As String                      'for decoding the Rx values
         Static statx As Boolean
